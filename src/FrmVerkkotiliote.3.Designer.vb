@@ -1,0 +1,4 @@
+Partial Class frmVerkkotiliote
+    Inherits System.Windows.Forms.Form
+
+End Class
