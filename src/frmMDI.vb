@@ -4,7 +4,7 @@ Public Class frmMDI
         versio_historia()  '29.6.2010
         'Tehtävät kun formi luodaan, lataamisen aikana
 
-        gJuurenPolku = CurDir.Substring(0, 1) & ":\winyr\"
+        gJuurenPolku = IO.Path.GetPathRoot(CurDir) & "winyr\"
         ' The root folder is created on the current directory's drive so that later paths under it
         ' exist.
         If FileIO.FileSystem.DirectoryExists(gJuurenPolku) = False Then

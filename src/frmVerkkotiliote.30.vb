@@ -201,7 +201,7 @@ a:
                     vi = v.ToString.Substring(2, 2)
                     Dim kk As Integer = Month(grd.Item(1, j).Value)
                     km = no(kk.ToString, 2)
-                    Dim pp As Integer = Day(grd.Item(1, j).Value)
+                    Dim pp As Integer = Microsoft.VisualBasic.Day(grd.Item(1, j).Value)
                     vi = vi + km + no(pp.ToString, 2)
                     Dim arkist As String = "0"
                     ' Reference, name and amount must all be non-empty.
