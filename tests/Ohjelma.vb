@@ -37,6 +37,7 @@ Public Module Ohjelma
         mSaie.IsBackground = True
         mSaie.Start()
         valmis.WaitOne()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() mMdi.Invoke(Sub() System.Windows.Forms.Application.ExitThread())
     End Sub
 
     ''' <summary>The statement view inside frmMDI, as its Load opened it.</summary>
@@ -110,6 +111,97 @@ Public Module Ohjelma
                    CType(t.GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialogi), Button).PerformClick()
                End Sub
     End Function
+
+    ''' <summary>
+    ''' Puts the statement view back to its designer defaults for the controls that the tests use,
+    ''' with txtTili 1910, txtTosno 100 and txtVuosi 2020, an empty grid, an empty rules table saved
+    ''' to a file of its own and nothing unsaved, so that no save dialog interrupts an interpret.
+    ''' </summary>
+    Public Sub Alusta(v As frmVerkkotiliote)
+        For Each t In {v.txtLahdeAineisto, v.txtLaji, v.txtKustP, v.txtLsno, v.txtViitteenLopusta, v.txtViitteenMerkista,
+                       v.txtViitteenMerkkia, v.txtPakkopaivays, v.txtOletusdebet, v.txtOletuskredit, v.txtMyyntisaamistili,
+                       v.txtOstovelkatili, v.txtEtsi}
+            t.Text = ""
+        Next
+        v.txtTili.Text = "1910" : v.txtTosno.Text = "100" : v.txtVuosi.Text = "2020"
+        For Each o In {v.optEiMuunneta, v.optLsnoAina, v.optPKVVVV, v.optKaikkiTapahtumat}
+            o.Checked = True
+        Next
+        v.chkTosnoJuokseva.Checked = True : v.chkKysyEnnenKorvausta.Checked = True
+        v.chkMuunnaAakkoset.Checked = False : v.chkTaukoTulkinnassa.Checked = False
+        v.chkAvaaTallennettuTulkintatulosMuistiossa.Checked = False
+        v.grd.Rows.Clear()
+        Saannot(v)
+        v.lblVastatilitiedosto.Text = gJuurenPolku & "testit.vas"
+        gTulkinnanTyyppi = ""
+    End Sub
+
+    ''' <summary>
+    ''' Fills the counter-account rules table with "key=account" rules, marked saved. A last rule
+    ''' that matches nothing follows them: Mono's grid hides the last row of its bound table.
+    ''' </summary>
+    Public Sub Saannot(v As frmVerkkotiliote, ParamArray saannot() As String)
+        Dim taulu = CType(v.grdVastatilit.DataSource, DataView).Table
+        taulu.Clear()
+        For Each s In saannot.Concat({"#ei osu#=0"})
+            taulu.Rows.Add(s.Split("="c))
+        Next
+        GetType(frmVerkkotiliote).GetField("mTartteeTallentaaVastatilit", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(v, False)
+    End Sub
+
+    ''' <summary>Chooses the bank, format and copy method as a user picks them from the lists.</summary>
+    Public Sub Valitse(v As frmVerkkotiliote, pankki As String, muoto As String, tapa As String)
+        For Each pari In {(v.cboPankki, pankki), (v.cboVerkkopankkimuoto, muoto), (v.cboKopiointitapa, tapa)}
+            Dim i = pari.Item1.Items.IndexOf(pari.Item2)
+            Assert.True(i >= 0, pari.Item2 & " puuttuu listasta")
+            pari.Item1.SelectedIndex = i
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Interprets teksti with the chosen rule from the defaults of Alusta; asetukset are
+    ''' "control=value" pairs set before the click.
+    ''' </summary>
+    Public Sub Tulkitse(v As frmVerkkotiliote, pankki As String, muoto As String, tapa As String, teksti As String,
+                        ParamArray asetukset() As String)
+        Alusta(v)
+        Valitse(v, pankki, muoto, tapa)
+        For Each a In asetukset
+            Dim osat = a.Split({"="c}, 2)
+            v.Controls.Find(osat(0), True).Single.Text = osat(1)
+        Next
+        v.txtLahdeAineisto.Text = teksti
+        v.cmdTulkitse.PerformClick()
+    End Sub
+
+    ''' <summary>The grid's rows as "Pvm|Selite1|Selite2|Debet|Kredit|Summa", or the columns asked for.</summary>
+    Public Function Rivit(v As frmVerkkotiliote, ParamArray sarakkeet() As Integer) As String()
+        If sarakkeet.Length = 0 Then sarakkeet = {1, 5, 6, 7, 8, 9}
+        Return v.grd.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).
+            Select(Function(r) String.Join("|", sarakkeet.Select(Function(c) CStr(r.Cells(c).Value)))).ToArray
+    End Function
+
+    ''' <summary>The full path of a file under the tests' data folder.</summary>
+    Public Function Data(nimi As String) As String
+        Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", nimi)
+    End Function
+
+    ''' <summary>
+    ''' The interpreter test: the data file syote is interpreted with the rule, with asetukset as
+    ''' space-separated "control=value" pairs ("@" stands for the file's path), and the rows must be
+    ''' odotetut, with no dialog on the way.
+    ''' </summary>
+    Public Sub TarkistaTulkinta(pankki As String, muoto As String, tapa As String, syote As String, asetukset As String, odotetut() As String)
+        Dim polku = Data(syote)
+        Dim tulos As String() = Nothing
+        Dim dialogit = Aja(Sub()
+                               Tulkitse(Nakyma, pankki, muoto, tapa, IO.File.ReadAllText(polku),
+                                        asetukset.Replace("@", polku).Split({" "c}, StringSplitOptions.RemoveEmptyEntries))
+                               tulos = Rivit(Nakyma)
+                           End Sub)
+        Assert.Empty(dialogit)
+        Assert.Equal(odotetut, tulos)
+    End Sub
 
     Private Function Kaikki(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Kaikki(x)))

@@ -1,0 +1,14 @@
+''' <summary>
+''' One test per OP interpreting rule, through the real form: the input in tests/data/tulkinnat/op,
+''' the rows as "Pvm|Selite1|Selite2|Debet|Kredit|Summa".
+''' </summary>
+Public Class TulkinnatOpTestit
+
+    <Theory>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tilitapahtumat csv", "tulkinnat/op/tapahtumat_csv.txt", "",
+                "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00", "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
+    Public Sub Tulkinta(pankki As String, muoto As String, tapa As String, syote As String, asetukset As String, ParamArray odotetut() As String)
+        TarkistaTulkinta(pankki, muoto, tapa, syote, asetukset, odotetut)
+    End Sub
+
+End Class
