@@ -768,16 +768,6 @@ VastatilitTallennettu:
                         Next r1
                     End If
                 End If
-                ' Defaults are applied in the same pass as the exact match. The Selite1 and
-                ' Selite2 substring passes below therefore only see '????' on a side whose default
-                ' box is empty. With both default boxes filled, substring keys in the table never
-                ' take effect.
-                If grd.Item(7, r).Value = "????" Then
-                    grd.Item(7, r).Value = ar
-                End If
-                If grd.Item(8, r).Value = "????" Then
-                    grd.Item(8, r).Value = yr
-                End If
             Next r
             ' Second pass: the key only has to occur somewhere in Selite1, e.g. key 'VUOKRA'
             ' matches 'VUOKRA TOIMISTO'. Again the last matching table row wins. Keys are not
@@ -824,7 +814,7 @@ VastatilitTallennettu:
 
                 ' This sits between the Selite1 and Selite2 passes. A row debited to txtTili whose
                 ' Lsno is non-empty and accepted by fe_vainNumeroita gets the receivable account
-                ' as Kredit. That replaces any counter account or default found so far, and since
+                ' as Kredit. That replaces any counter account found so far, and since
                 ' the cell is no longer '????', the Selite2 pass leaves it alone.
                 If Not txtMyyntisaamistili.Text.Trim = "" Then
                     If (fe_vainNumeroita(grd.Item(4, r).Value) And grd.Item(4, r).Value <> "") And grd.Item(7, r).Value = txtTili.Text Then
@@ -873,6 +863,13 @@ VastatilitTallennettu:
                             End If
                         Next r1
                     End If
+                End If
+                ' The defaults are the last fallback, for a side that no pass above resolved.
+                If grd.Item(7, r).Value = "????" Then
+                    grd.Item(7, r).Value = ar
+                End If
+                If grd.Item(8, r).Value = "????" Then
+                    grd.Item(8, r).Value = yr
                 End If
             Next
 

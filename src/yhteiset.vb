@@ -343,10 +343,9 @@ Module yhteiset
                     Catch
                         Exit Do
                     End Try
+                    ' Chr maps each byte through the current system ANSI code page.
                     a = Chr(i)
-                    ' ChrW maps each byte to the same code point, which reads the file as Latin-1
-                    ' rather than through the system code page.
-                    tekstiUnicode = tekstiUnicode & ChrW(i)
+                    tekstiUnicode = tekstiUnicode & a
                 Loop
                 ' BinaryWriter.Write(String) writes a length prefix followed by UTF-8, not raw
                 ' text.

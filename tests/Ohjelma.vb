@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Runtime.InteropServices
 Imports System.Threading
 Imports TapahtumatNetistaTaldaniaKirjanpitoon.My
 
@@ -137,15 +138,17 @@ Public Module Ohjelma
     End Sub
 
     ''' <summary>
-    ''' Fills the counter-account rules table with "key=account" rules, marked saved. A last rule
-    ''' that matches nothing follows them: Mono's grid hides the last row of its bound table.
+    ''' Fills the counter-account rules table with "key=account" rules, marked saved, and binds the
+    ''' grid to it again as Load does: Mono's grid keeps stale rows after the table is cleared.
     ''' </summary>
     Public Sub Saannot(v As frmVerkkotiliote, ParamArray saannot() As String)
         Dim taulu = CType(v.grdVastatilit.DataSource, DataView).Table
         taulu.Clear()
-        For Each s In saannot.Concat({"#ei osu#=0"})
+        For Each s In saannot
             taulu.Rows.Add(s.Split("="c))
         Next
+        v.grdVastatilit.DataSource = Nothing
+        v.grdVastatilit.DataSource = taulu.DefaultView
         GetType(frmVerkkotiliote).GetField("mTartteeTallentaaVastatilit", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(v, False)
     End Sub
 
@@ -160,7 +163,7 @@ Public Module Ohjelma
 
     ''' <summary>
     ''' Interprets teksti with the chosen rule from the defaults of Alusta; asetukset are
-    ''' "control=value" pairs set before the click.
+    ''' "control=value" pairs set before the click ("opt...=" checks an option, "chk...=False" clears).
     ''' </summary>
     Public Sub Tulkitse(v As frmVerkkotiliote, pankki As String, muoto As String, tapa As String, teksti As String,
                         ParamArray asetukset() As String)
@@ -168,7 +171,14 @@ Public Module Ohjelma
         Valitse(v, pankki, muoto, tapa)
         For Each a In asetukset
             Dim osat = a.Split({"="c}, 2)
-            v.Controls.Find(osat(0), True).Single.Text = osat(1)
+            Dim c = v.Controls.Find(osat(0), True).Single
+            If TypeOf c Is RadioButton Then
+                CType(c, RadioButton).Checked = True
+            ElseIf TypeOf c Is CheckBox Then
+                CType(c, CheckBox).Checked = CBool(osat(1))
+            Else
+                c.Text = osat(1)
+            End If
         Next
         v.txtLahdeAineisto.Text = teksti
         v.cmdTulkitse.PerformClick()
@@ -202,6 +212,48 @@ Public Module Ohjelma
         Assert.Empty(dialogit)
         Assert.Equal(odotetut, tulos)
     End Sub
+
+    ''' <summary>
+    ''' OP "tilitapahtumat csv" text from "pvm;nimi;viite;summa" rows, under its header line. The
+    ''' interpreter gives the rows back from the last to the first.
+    ''' </summary>
+    Public Function OpTapahtumat(ParamArray rivit() As String) As String
+        Return """Kirjauspäivä"";""Saaja/Maksaja"";""Tilinumero"";""Viite"";""Määrä EUR""" & vbCrLf &
+            String.Concat(rivit.Select(Function(r) r.Split(";"c)).Select(Function(k) String.Format("""{0}"";""{1}"";""FI00"";""{2}"";""{3}""", k(0), k(1), k(2).PadLeft(20, "0"c), k(3)) & vbCrLf))
+    End Function
+
+    ''' <summary>Interprets OP "tilitapahtumat csv" rows as OpTapahtumat writes them.</summary>
+    Public Sub TulkitseOp(v As frmVerkkotiliote, rivit() As String, ParamArray asetukset() As String)
+        Tulkitse(v, "OP", "Yrityksen OP-verkkopalvelu", "tilitapahtumat csv", OpTapahtumat(rivit), asetukset)
+    End Sub
+
+    <DllImport("libc")> Private Function dup(fd As Integer) As Integer
+    End Function
+    <DllImport("libc")> Private Function dup2(fd As Integer, fd2 As Integer) As Integer
+    End Function
+
+    ''' <summary>
+    ''' Runs toimi as Aja does, with the standard output that the programs it starts inherit going to
+    ''' a file, and returns what they print there within five seconds.
+    ''' </summary>
+    Public Function Tuloste(toimi As Action, ParamArray vastaukset() As Action(Of Form)) As String
+        Dim polku = IO.Path.GetTempFileName()
+        Dim vanha = dup(1)
+        Using tiedosto = IO.File.Open(polku, IO.FileMode.Open, IO.FileAccess.Write, IO.FileShare.ReadWrite)
+            dup2(CInt(tiedosto.SafeFileHandle.DangerousGetHandle()), 1)
+            Try
+                Aja(toimi, vastaukset)
+                For i = 1 To 50
+                    If New IO.FileInfo(polku).Length > 0 Then Exit For
+                    Thread.Sleep(100)
+                Next
+                Thread.Sleep(200)
+            Finally
+                dup2(vanha, 1)
+            End Try
+        End Using
+        Return IO.File.ReadAllText(polku)
+    End Function
 
     Private Function Kaikki(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Kaikki(x)))
