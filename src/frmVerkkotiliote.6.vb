@@ -47,7 +47,7 @@ Partial Public Class frmVerkkotiliote
             rahamaara = fe_KorvaaMerkki(rahamaara, ".", "")
             rahamaara = rahamaara.Trim
             Dim arvo = fe_yleisVal(rahamaara)
-            rahamaara = arvo.ToString("N2")
+            rahamaara = arvo.ToString("###########0.00")
             rahamaara = Summana(rahamaara)
             grd.Rows.Add(txtTosno.Text, paiva, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite, maararivi, kt1, kt2, rahamaara)
         Next
