@@ -440,12 +440,16 @@ Kirjaus:
 
                 statt = D.Substring(ctr, 1)
 
-                While ctr >= 0 And (Val(statt) <> 0 Or statt = "0" Or statt = " " Or statt = "," Or statt = "-")
+                While ctr > 0 And (Val(statt) <> 0 Or statt = "0" Or statt = " " Or statt = "," Or statt = "-")
                     vmr = statt & vmr
                     ctr = ctr - 1
                     statt = D.Substring(ctr, 1)
 
                 End While
+
+                If ctr = 0 And (Val(statt) <> 0 Or statt = "0" Or statt = " " Or statt = "," Or statt = "-") Then
+                    vmr = statt & vmr
+                End If
 
                 If vmr.Contains("-") Then
                     S = "????"
