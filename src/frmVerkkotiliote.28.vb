@@ -24,6 +24,7 @@ Partial Public Class frmVerkkotiliote
             If t >= UBound(Rivi) Then Exit Sub
 
             ylaRivi = htmlTapahtumanPaivays(aRivi)
+            ylaRivi = ylaRivi.Substring(0, 2) & "." & ylaRivi.Substring(2, 2) & "." & txtVuosi.Text
             vaink = Rivi(t).Substring(82).Trim
             l = ""
             ' Reads the amount backwards from the end of the line. Digits, minus and spaces are
