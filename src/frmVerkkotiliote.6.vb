@@ -253,6 +253,7 @@ Partial Public Class frmVerkkotiliote
         Dim selite As String, maararivi As String, rahamaara As String
         For i = 0 To UBound(erat)
             Dim rivi = erat(i)
+            rivi = rivi.Replace(vbCr, "")
             rtiedot = rivi.Split(vbTab)
             If UBound(rtiedot) < 2 Then Continue For
             ' Fields 0, 1 and 3 are quoted, and the quotes are stripped. Field 2, the amount, is
