@@ -666,7 +666,6 @@ unohtui:
             ' The sign is removed after the direction test, and the amount is written with two
             ' decimals.
             SaajaMaksaja = Format(fe_yleisVal(SaajaMaksaja), "0.00")
-            grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, vsumma, Selite, tunn, ITilio, SaajaMaksaja)
             ' A date at j+5 means the block had five lines and that date starts the next one, so j
             ' moves by 5; otherwise the block had six lines.
             If yhteiset.fe_isdate(vsumma) Then
@@ -675,6 +674,7 @@ unohtui:
             Else
                 j = j + 6
             End If
+            grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, vsumma, Selite, tunn, ITilio, SaajaMaksaja)
 
         End While
 
