@@ -282,12 +282,12 @@ Partial Public Class frmVerkkotiliote
                 If UBound(rivilajittelu) < 2 Then
                     ' Semicolons are the fallback. Only the type field is stripped of its first
                     ' and last character, and the other fields are used as they stand. The date is
-                    ' split on backslashes, month first.
+                    ' split on slashes, month first.
                     rivilajittelu = rivi.Split(";")
                 End If
 
                 Dim pvv_rv As String = rivilajittelu(0)
-                Dim pvastalyt() As String = pvv_rv.Split("\")
+                Dim pvastalyt() As String = pvv_rv.Split("/")
                 Dim pv, kk, vv As String
                 pv = pvastalyt(1)
                 kk = pvastalyt(0)
