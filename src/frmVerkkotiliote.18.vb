@@ -470,6 +470,12 @@ Partial Public Class frmVerkkotiliote
                             ' jos ei ole euro niin selite muodostuu valuutasta ja summasta
                             Case Else
 
+                                If rivilajittelu(10).Substring(1, rivilajittelu(10).Length - 2).Contains("-") Then
+                                    maara = "-0,00"
+                                Else
+                                    maara = "0,00"
+                                End If
+
                                 määrä = rivilajittelu(7).Substring(1, rivilajittelu(7).Length - 2) & " " &
                                     rivilajittelu(10).Substring(1, rivilajittelu(10).Length - 2)
 
