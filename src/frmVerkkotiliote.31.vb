@@ -487,7 +487,7 @@ Valmis:
         Dim tasaiseksiLeikattuRivi() As String
 
         tapahtumaRivi = txtLahdeAineisto.Text
-        tasaiseksiLeikattuRivi = tapahtumaRivi.Split(vbCr)
+        tasaiseksiLeikattuRivi = tapahtumaRivi.Replace(vbLf, "").Split(vbCr)
 
         pv = 0
         Do While pv < UBound(tasaiseksiLeikattuRivi)
