@@ -352,7 +352,7 @@ Partial Public Class frmVerkkotiliote
                 TiliD = Me.txtTili.Text
                 arvo = osat(10)
                 arvo = Summana(arvo)
-                grd.Rows.Add(Me.txtTosno.Text, pvm, laji, kustp, lsno, erittely, InvoiceNo, TiliS, TiliD, arvo)
+                grd.Rows.Add(Me.txtTosno.Text, pvm, laji, kustp, lsno, erittely, InvoiceNo, TiliD, TiliS, arvo)
             End If
             i = i - 1
         End While
