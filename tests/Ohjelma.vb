@@ -30,6 +30,9 @@ Public Module Ohjelma
                                KaynnistyksenDialogit = Vastaten(Sub()
                                                                     mMdi = MyProject.Forms.frmMDI
                                                                     mMdi.Show()
+                                                                    ' As large as on a desktop: with no window manager to maximize it, the
+                                                                    ' window stays so low that the result grid shows no row.
+                                                                    mMdi.Size = New Drawing.Size(1600, 1100)
                                                                 End Sub, {Painike("Cancel")})
                                valmis.Set()
                                System.Windows.Forms.Application.Run()
@@ -117,6 +120,7 @@ Public Module Ohjelma
     ''' Puts the statement view back to its designer defaults for the controls that the tests use,
     ''' with txtTili 1910, txtTosno 100 and txtVuosi 2020, an empty grid, an empty rules table saved
     ''' to a file of its own and nothing unsaved, so that no save dialog interrupts an interpret.
+    ''' The current cell is let go before the grid is cleared: Mono's grid keeps its row otherwise.
     ''' </summary>
     Public Sub Alusta(v As frmVerkkotiliote)
         For Each t In {v.txtLahdeAineisto, v.txtLaji, v.txtKustP, v.txtLsno, v.txtViitteenLopusta, v.txtViitteenMerkista,
@@ -131,9 +135,11 @@ Public Module Ohjelma
         v.chkTosnoJuokseva.Checked = True : v.chkKysyEnnenKorvausta.Checked = True
         v.chkMuunnaAakkoset.Checked = False : v.chkTaukoTulkinnassa.Checked = False
         v.chkAvaaTallennettuTulkintatulosMuistiossa.Checked = False
+        v.grd.CurrentCell = Nothing
         v.grd.Rows.Clear()
         Saannot(v)
         v.lblVastatilitiedosto.Text = gJuurenPolku & "testit.vas"
+        v.lblTiedostonimi.Text = "(avatun tiedoston nimi)"
         gTulkinnanTyyppi = ""
     End Sub
 

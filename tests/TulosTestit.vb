@@ -1,0 +1,87 @@
+''' <summary>The result: copied to the clipboard, written as a KTL file, saved and read back.</summary>
+Public Class TulosTestit
+
+    Private Shared ReadOnly Tapahtumat As String() = {"05.03.2020;ASIAKAS OY;12344;+125,50", "06.03.2020;ÄÄNI KY;1232;+10,00",
+                                                      "07.03.2020;KOLMAS OY;1245;+1,00", "08.03.2020;PAPERI OY;;-40,00"}
+
+    ''' <summary>The demo copies two rows, after saving the form state.</summary>
+    <Fact>
+    Public Sub LeikepoydalleKaksiRivia()
+        Dim oma = gJuurenPolku & "verkkote.oma"
+        Dim teksti = ""
+        Assert.Empty(Aja(Sub()
+                             TulkitseOp(Nakyma, Tapahtumat)
+                             IO.File.Delete(oma)
+                             Nakyma.cmdLeikepoydalle.PerformClick()
+                             teksti = Clipboard.GetText()
+                         End Sub))
+        Assert.Equal("100" & vbTab & "8.3.2020" & vbTab & vbTab & vbTab & vbTab & "PAPERI OY" & vbTab & vbTab & "????" & vbTab & "1910" & vbTab & "40,00" & vbCrLf &
+                     "101" & vbTab & "7.3.2020" & vbTab & vbTab & vbTab & vbTab & "KOLMAS OY" & vbTab & "1245" & vbTab & "1910" & vbTab & "????" & vbTab & "1,00" & vbCrLf, teksti)
+        Assert.True(IO.File.Exists(oma))
+    End Sub
+
+    ''' <summary>
+    ''' The KTL file: a header with the service code twice, a record per reference payment (two in
+    ''' the demo) and a trailer. Opening the file afterwards fails under Mono, after it is written.
+    ''' </summary>
+    <Fact>
+    Public Sub KtlTiedosto()
+        Dim tiedosto = gJuurenPolku & "~ktltulo.txt"
+        Aja(Sub() TulkitseOp(Nakyma, Tapahtumat))
+        IO.File.Delete(tiedosto)
+        Record.Exception(Sub() Aja(Sub() Nakyma.cmdKTL.PerformClick(), Syota("12345")))
+        Const Loppu As String = "Taldania Tapahtumat Netistä -ohjelman luoma apuaineisto"
+        Assert.Equal({"0" & Space(12) & "12345    1" & "12345    " & Loppu,
+                      "3" & Space(14) & "200307200307" & Space(16) & "00000000000000001245" & "KOLMAS OY   " & "1 " & "0000000100" & "0 0",
+                      "3" & Space(14) & "200306200306" & Space(16) & "00000000000000001232" & "AANI KY     " & "1 " & "0000001000" & "0 0",
+                      "9" & Space(52) & Loppu, ""}, IO.File.ReadAllText(tiedosto).Split({vbCrLf}, StringSplitOptions.None))
+    End Sub
+
+    ''' <summary>A result saved under a timestamp is read back; reading over rows asks first, and No keeps them.</summary>
+    <Fact>
+    Public Sub TallennaJaLueTulkinta()
+        Dim polku = ""
+        Dim alkuperainen As String() = Nothing, kielletty As String() = Nothing, luettu As String() = Nothing
+        Dim dialogit = Aja(Sub()
+                               TulkitseOp(Nakyma, Tapahtumat)
+                               alkuperainen = Rivit(Nakyma, 0, 1, 2, 3, 4, 5, 6, 7, 8, 9)
+                               Nakyma.cmdTallennaTulkinta.PerformClick()
+                               polku = Nakyma.lblRivejaKpl.Text.Replace("Tallennettu tulkinta nimelle ", "")
+                               Nakyma.grd(5, 0).Value = "MUUTETTU"
+                               Nakyma.cmdLueTulkinta.PerformClick()
+                               kielletty = Rivit(Nakyma, 0, 1, 2, 3, 4, 5, 6, 7, 8, 9)
+                               Nakyma.cmdLueTulkinta.PerformClick()
+                               luettu = Rivit(Nakyma, 0, 1, 2, 3, 4, 5, 6, 7, 8, 9)
+                           End Sub, Tulos(DialogResult.No), Tulos(DialogResult.Yes), Sub(f) Tiedosto(polku)(f))
+        Assert.StartsWith(gJuurenPolku & Now.ToString("yyyy-MM-dd-"), polku)
+        Assert.EndsWith(".tul", polku)
+        Assert.StartsWith("100|8.3.2020||||MUUTETTU|", kielletty(0))
+        Assert.Equal(3, dialogit.Count)
+        Assert.Equal(alkuperainen, luettu)
+    End Sub
+
+    ''' <summary>Saved with a chosen name and opened in Notepad, the stand-in that prints it.</summary>
+    <Fact>
+    Public Sub TallennaTulkintaNimella()
+        Dim polku = IO.Path.Combine(IO.Path.GetTempPath(), "tulkinta.tul")
+        IO.File.Delete(polku)
+        Aja(Sub() TulkitseOp(Nakyma, {"05.03.2020;ASIAKAS OY;12344;+125,50"}, "chkAvaaTallennettuTulkintatulosMuistiossa=True"))
+        Dim tuloste = Ohjelma.Tuloste(Sub() Nakyma.cmdTallennaTulkintaNimella.PerformClick(), Tiedosto(polku))
+        Dim odotettu = "100" & vbTab & "5.3.2020" & vbTab & vbTab & vbTab & vbTab & "ASIAKAS OY" & vbTab & "12344" & vbTab & "1910" & vbTab & "????" & vbTab & "125,50" & vbTab & vbCrLf
+        Assert.Equal(odotettu, IO.File.ReadAllText(polku))
+        Assert.Equal(odotettu, tuloste)
+        Assert.Equal("Tallennettu tulkinta nimelle " & polku, Nakyma.lblRivejaKpl.Text)
+    End Sub
+
+    <Theory>
+    <InlineData("cmdTallennaTulkinta")>
+    <InlineData("cmdTallennaTulkintaNimella")>
+    Public Sub TallennusIlmanRiveja(painike As String)
+        Dim dialogit = Aja(Sub()
+                               Alusta(Nakyma)
+                               CType(Nakyma.Controls.Find(painike, True).Single, Button).PerformClick()
+                           End Sub)
+        Assert.Equal({"ei tallennettavia rivejä. Tulkitse ensin"}, dialogit)
+    End Sub
+
+End Class
