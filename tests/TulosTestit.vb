@@ -7,10 +7,11 @@ Public Class TulosTestit
     ''' <summary>The demo copies two rows, after saving the form state.</summary>
     <Fact>
     Public Sub LeikepoydalleKaksiRivia()
-        Dim oma = gJuurenPolku & "verkkote.oma"
+        Dim oma = ""
         Dim teksti = ""
         Assert.Empty(Aja(Sub()
                              TulkitseOp(Nakyma, Tapahtumat)
+                             oma = gJuurenPolku & "verkkote.oma"
                              IO.File.Delete(oma)
                              Nakyma.cmdLeikepoydalle.PerformClick()
                              teksti = Clipboard.GetText()
@@ -26,8 +27,8 @@ Public Class TulosTestit
     ''' </summary>
     <Fact>
     Public Sub KtlTiedosto()
-        Dim tiedosto = gJuurenPolku & "~ktltulo.txt"
         Aja(Sub() TulkitseOp(Nakyma, Tapahtumat))
+        Dim tiedosto = gJuurenPolku & "~ktltulo.txt"
         IO.File.Delete(tiedosto)
         Record.Exception(Sub() Aja(Sub() Nakyma.cmdKTL.PerformClick(), Syota("12345")))
         Const Loppu As String = "Taldania Tapahtumat Netistä -ohjelman luoma apuaineisto"

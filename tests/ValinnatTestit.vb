@@ -56,7 +56,7 @@ Public Class ValinnatTestit
     <Fact>
     Public Sub LopetusTallentaaTilan()
         Dim oma = IO.Path.Combine(IO.Path.GetPathRoot(Environment.CurrentDirectory), "winyr", "verkkote.oma")
-        IO.File.Delete(oma)
+        If IO.File.Exists(oma) Then IO.File.Delete(oma)
         Dim ohjelma = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TapahtumatNetistaTaldaniaKirjanp.exe")
         Using p = Process.Start(New ProcessStartInfo("mono", """" & ohjelma & """") With {.UseShellExecute = False})
             Try
