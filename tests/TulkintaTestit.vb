@@ -105,9 +105,9 @@ Public Class TulkintaTestit
 
     ''' <summary>Running voucher numbers from txtTosno 100, by the bank's grouping.</summary>
     <Theory>
-    <InlineData("Amex", "Amex", "korttitapahtumat csv", "tyot/amex.txt", "100 101 102")>
+    <InlineData("Amex", "Amex", "korttitapahtumat csv", "tulkinnat/kortit/amex_csv.txt", "100 101")>
     <InlineData("TITO", "TITO", "TITO", "tyot/tito.txt", "100 100 100 101")>
-    <InlineData("Revolut", "Revolut Business", "Transaction Statement (Fee omalle rivilleen)", "tyot/revolut.txt", "100 100 100 101 102")>
+    <InlineData("Revolut", "Revolut Business", "Transaction Statement (Fee omalle rivilleen)", "tulkinnat/muut/revolut_transaction_statement.txt", "100 100 100 101")>
     <InlineData("Muu pääkirja", "csv pääkirja", "csv pääkirja 1", "tyot/paakirja.txt", "100 100 101")>
     Public Sub JuoksevatTositenumerot(pankki As String, muoto As String, tapa As String, syote As String, odotetut As String)
         Dim r As String() = Nothing
@@ -126,8 +126,8 @@ Public Class TulkintaTestit
     ''' <summary>The totals follow the bank account, or the ledger's account for Evelia's purchase and sales ledgers.</summary>
     <Theory>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tilitapahtumat csv", "", "Panot 1 kpl, yhteensä      1 234,50", "Otot 1 kpl, yhteensä       40,00", 2)>
-    <InlineData("Evelia", "Ostolaskupäiväkirja", "pdf Ostopäiväkirja", "tyot/evelia_osto.txt", "Panot 0 kpl, yhteensä       0,00", "Otot 2 kpl, yhteensä      1 550,50", 2)>
-    <InlineData("Evelia", "Myyntilaskupäiväkirja", "pdf Laskupäiväkirja", "tyot/evelia_myynti.txt", "Panot 3 kpl, yhteensä      1 364,56", "Otot 0 kpl, yhteensä       0,00", 3)>
+    <InlineData("Evelia", "Ostolaskupäiväkirja", "pdf Ostopäiväkirja", "tulkinnat/muut/evelia_pdf_ostopaivakirja.txt", "Panot 0 kpl, yhteensä       0,00", "Otot 1 kpl, yhteensä      1 240,00", 1)>
+    <InlineData("Evelia", "Myyntilaskupäiväkirja", "pdf Laskupäiväkirja", "tulkinnat/muut/evelia_pdf_laskupaivakirja.txt", "Panot 1 kpl, yhteensä      1 240,00", "Otot 0 kpl, yhteensä       0,00", 1)>
     Public Sub SummatJaRivimaara(pankki As String, muoto As String, tapa As String, syote As String, panot As String, otot As String, riveja As Integer)
         Dim r As String() = Nothing
         Assert.Empty(Aja(Sub()
