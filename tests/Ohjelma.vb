@@ -190,6 +190,11 @@ Public Module Ohjelma
         v.cmdTulkitse.PerformClick()
     End Sub
 
+    ''' <summary>Clicks the statement view's button of this name.</summary>
+    Public Sub Napsauta(nimi As String)
+        CType(Nakyma.Controls.Find(nimi, True).Single, Button).PerformClick()
+    End Sub
+
     ''' <summary>The grid's rows as "Pvm|Selite1|Selite2|Debet|Kredit|Summa", or the columns asked for.</summary>
     Public Function Rivit(v As frmVerkkotiliote, ParamArray sarakkeet() As Integer) As String()
         If sarakkeet.Length = 0 Then sarakkeet = {1, 5, 6, 7, 8, 9}

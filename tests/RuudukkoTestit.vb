@@ -15,7 +15,7 @@ Public Class RuudukkoTestit
         Dim r As String() = Nothing
         Dim dialogit = Aja(Sub()
                                Tulkitse3()
-                               CType(Nakyma.Controls.Find(painike, True).Single, Button).PerformClick()
+                               Napsauta(painike)
                                r = Rivit(Nakyma, 0, 1, 4, 5, 6)
                            End Sub, Tulos(DialogResult.Yes))
         Assert.Single(dialogit)
@@ -59,21 +59,10 @@ Public Class RuudukkoTestit
                              Tulkitse3()
                              Nakyma.grd.CurrentCell = Nakyma.grd(0, alkurivi)
                              Nakyma.txtEtsi.Text = haku
-                             CType(Nakyma.Controls.Find(painike, True).Single, Button).PerformClick()
+                             Napsauta(painike)
                              solu = Nakyma.grd.CurrentCell.ColumnIndex & "," & Nakyma.grd.CurrentCell.RowIndex
                          End Sub))
         Assert.Equal("5," & odotettuRivi, solu)
-    End Sub
-
-    <Theory>
-    <InlineData("cmdEtsi")>
-    <InlineData("cmdEtsiEd")>
-    Public Sub EtsiIlmanRiveja(painike As String)
-        Dim dialogit = Aja(Sub()
-                               Alusta(Nakyma)
-                               CType(Nakyma.Controls.Find(painike, True).Single, Button).PerformClick()
-                           End Sub)
-        Assert.Equal({"Ei tulkittuja rivejä, joista etsiä. Tulkitse ensin tiliote"}, dialogit)
     End Sub
 
 End Class

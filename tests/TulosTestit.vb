@@ -74,15 +74,18 @@ Public Class TulosTestit
         Assert.Equal("Tallennettu tulkinta nimelle " & polku, Nakyma.lblRivejaKpl.Text)
     End Sub
 
+    ''' <summary>With no rows, saving and searching say so.</summary>
     <Theory>
-    <InlineData("cmdTallennaTulkinta")>
-    <InlineData("cmdTallennaTulkintaNimella")>
-    Public Sub TallennusIlmanRiveja(painike As String)
+    <InlineData("cmdTallennaTulkinta", "ei tallennettavia rivejä. Tulkitse ensin")>
+    <InlineData("cmdTallennaTulkintaNimella", "ei tallennettavia rivejä. Tulkitse ensin")>
+    <InlineData("cmdEtsi", "Ei tulkittuja rivejä, joista etsiä. Tulkitse ensin tiliote")>
+    <InlineData("cmdEtsiEd", "Ei tulkittuja rivejä, joista etsiä. Tulkitse ensin tiliote")>
+    Public Sub IlmanRiveja(painike As String, viesti As String)
         Dim dialogit = Aja(Sub()
                                Alusta(Nakyma)
-                               CType(Nakyma.Controls.Find(painike, True).Single, Button).PerformClick()
+                               Napsauta(painike)
                            End Sub)
-        Assert.Equal({"ei tallennettavia rivejä. Tulkitse ensin"}, dialogit)
+        Assert.Equal({viesti}, dialogit)
     End Sub
 
 End Class
