@@ -19,11 +19,15 @@ Public Class VastatiliTestit
     Private Shared Function Luettu(polku As String) As String()
         Dim ds As New DataSet
         ds.ReadXml(polku)
-        Return If(ds.Tables.Count = 0, {}, ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)) & "=" & CStr(r(1))).ToArray)
+        Return If(ds.Tables.Count = 0, {}, SaantoRivit(ds.Tables(0)))
     End Function
 
     Private Shared Function Taulu() As String()
-        Return CType(Nakyma.grdVastatilit.DataSource, DataView).Table.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)) & "=" & CStr(r(1))).ToArray
+        Return SaantoRivit(CType(Nakyma.grdVastatilit.DataSource, DataView).Table)
+    End Function
+
+    Private Shared Function SaantoRivit(t As DataTable) As String()
+        Return t.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)) & "=" & CStr(r(1))).ToArray
     End Function
 
     <Fact>
