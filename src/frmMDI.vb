@@ -4,7 +4,7 @@ Public Class frmMDI
         versio_historia()  '29.6.2010
         'Tehtävät kun formi luodaan, lataamisen aikana
 
-        gJuurenPolku = IO.Path.GetPathRoot(CurDir) & "winyr\"
+        gJuurenPolku = IO.Path.GetPathRoot(CurDir) & "winyr" & IO.Path.DirectorySeparatorChar
         ' The root folder is created on the current directory's drive so that later paths under it
         ' exist.
         If FileIO.FileSystem.DirectoryExists(gJuurenPolku) = False Then

@@ -61,17 +61,23 @@ Public Class TulosTestit
         Assert.Equal(alkuperainen, luettu)
     End Sub
 
-    ''' <summary>Saved with a chosen name and opened in Notepad, the stand-in that prints it.</summary>
-    <Fact>
-    Public Sub TallennaTulkintaNimella()
+    ''' <summary>
+    ''' Saved under a timestamp in the data folder or with a chosen name, and opened in Notepad, the
+    ''' stand-in that prints it.
+    ''' </summary>
+    <Theory>
+    <InlineData("cmdTallennaTulkinta", False)>
+    <InlineData("cmdTallennaTulkintaNimella", True)>
+    Public Sub TallennaJaAvaaMuistiossa(painike As String, nimella As Boolean)
         Dim polku = IO.Path.Combine(IO.Path.GetTempPath(), "tulkinta.tul")
         IO.File.Delete(polku)
         Aja(Sub() TulkitseOp(Nakyma, {"05.03.2020;ASIAKAS OY;12344;+125,50"}, "chkAvaaTallennettuTulkintatulosMuistiossa=True"))
-        Dim tuloste = Ohjelma.Tuloste(Sub() Nakyma.cmdTallennaTulkintaNimella.PerformClick(), Tiedosto(polku))
+        Dim tuloste = Ohjelma.Tuloste(Sub() Napsauta(painike), Tiedosto(polku))
+        Dim tallennettu = Nakyma.lblRivejaKpl.Text.Replace("Tallennettu tulkinta nimelle ", "")
         Dim odotettu = "100" & vbTab & "5.3.2020" & vbTab & vbTab & vbTab & vbTab & "ASIAKAS OY" & vbTab & "12344" & vbTab & "1910" & vbTab & "????" & vbTab & "125,50" & vbTab & vbCrLf
-        Assert.Equal(odotettu, IO.File.ReadAllText(polku))
+        If nimella Then Assert.Equal(polku, tallennettu)
+        Assert.Equal(odotettu, IO.File.ReadAllText(tallennettu))
         Assert.Equal(odotettu, tuloste)
-        Assert.Equal("Tallennettu tulkinta nimelle " & polku, Nakyma.lblRivejaKpl.Text)
     End Sub
 
     ''' <summary>With no rows, saving and searching say so.</summary>

@@ -1,4 +1,4 @@
-''' <summary>Bringing in the text: paste, open a file with and without "Muunna ääkköset", clear.</summary>
+''' <summary>Bringing in the text: paste, open or drop a file with and without "Muunna ääkköset", clear.</summary>
 Public Class TuontiTestit
 
     Private Const Teksti As String = "05.03.2020 KÄSITYÖ OY € 12,50 – viite 12344" & vbCrLf
@@ -37,6 +37,22 @@ Public Class TuontiTestit
                                Nakyma.cmdAvaaAlkuperainen.PerformClick()
                            End Sub, Tiedosto(polku))
         Assert.Single(dialogit)
+        Assert.Equal(sisalto, Nakyma.txtLahdeAineisto.Text)
+        Assert.Equal(polku, Nakyma.lblTiedostonimi.Text)
+    End Sub
+
+    ''' <summary>A file dropped on the text box is read as "Avaa.." reads it, here as ANSI text.</summary>
+    <Fact>
+    Public Sub PudotaTiedosto()
+        Dim sisalto = String.Concat(Enumerable.Repeat("05.03.2020 Hämeenlinna € 12,50" & vbCrLf, 6))
+        Dim polku = IO.Path.Combine(IO.Path.GetTempPath(), "pudotettu.txt")
+        IO.File.WriteAllBytes(polku, Text.Encoding.GetEncoding(1252).GetBytes(sisalto))
+        Dim pudotus As New DragEventArgs(New DataObject(DataFormats.FileDrop, {polku}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
+        Dim dialogit = Aja(Sub()
+                               Alusta(Nakyma)
+                               GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Nakyma.txtLahdeAineisto, {pudotus})
+                           End Sub)
+        Assert.Empty(dialogit)
         Assert.Equal(sisalto, Nakyma.txtLahdeAineisto.Text)
         Assert.Equal(polku, Nakyma.lblTiedostonimi.Text)
     End Sub
