@@ -11,6 +11,7 @@ Public Class frmMDI
             FileIO.FileSystem.CreateDirectory(gJuurenPolku)
         End If
         gSoftanPolku = gJuurenPolku
+        gAppPath = Application.StartupPath & IO.Path.DirectorySeparatorChar
 
         'Tunnistuskoodien määrittelyt pinnaksi 10.3.2020
         gDemoversio = False : gKampanja = False

@@ -334,9 +334,7 @@ Partial Public Class frmVerkkotiliote
 
                 merkisto_LueANSItiedostoUnicodeTiedostoksi(d.FileName)      'poistaa rivinvaihtomerkit ja muikkarit sekä tallentaa tekstinä unicode utf-8 ilman BOM:ia Globalit.gAppPath + "~unicode.tmp"-tiedostoon
                 Dim xx As String = System.IO.File.ReadAllText(gAppPath + "~unicode.tmp")
-                ' The first two characters of the temp file are dropped, so the file must hold at
-                ' least two.
-                txtLahdeAineisto.Text = xx.Substring(2)
+                txtLahdeAineisto.Text = xx
             End If
 
         Else
@@ -376,7 +374,7 @@ Partial Public Class frmVerkkotiliote
             lblTiedostonimi.Text = lblTiedostonimi.Text
             merkisto_LueANSItiedostoUnicodeTiedostoksi(lblTiedostonimi.Text)  'poistaa rivinvaihtomerkit ja muikkarit sekä tallentaa tekstinä unicode utf-8 ilman BOM:ia Globalit.gAppPath + "~unicode.tmp"-tiedostoon
             Dim xx As String = System.IO.File.ReadAllText(gAppPath + "~unicode.tmp")
-            txtLahdeAineisto.Text = xx.Substring(2)
+            txtLahdeAineisto.Text = xx
         Else
             If lblTiedostonimi.Text.Substring(lblTiedostonimi.Text.Length - 4, 4) = ".pdf" Then
                 MsgBox("En voi avata pdf-tiedostoa sellaisenaan. Tarkoitus on, että kävisit maalaamassa ja kopioimassa pdf-tiedoston sisällön ja liittäisit sen alla olevaan tekstikenttään. Taikka tallenna kopioitu tieto tekstitiedostoksi ja avaa tähän tekstitiedosto.")

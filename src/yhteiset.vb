@@ -347,9 +347,7 @@ Module yhteiset
                     a = Chr(i)
                     tekstiUnicode = tekstiUnicode & a
                 Loop
-                ' BinaryWriter.Write(String) writes a length prefix followed by UTF-8, not raw
-                ' text.
-                out.Write(tekstiUnicode)
+                out.Write(tekstiUnicode.ToCharArray())
                 out.Close()
             End Using
             sp.Close()

@@ -22,13 +22,13 @@ Public Class TuontiTestit
 
     ''' <summary>
     ''' Checked, the file is read as it is (UTF-8); unchecked, its bytes are read as ANSI text, so
-    ''' €, – and Ä come through from Windows-1252 bytes.
+    ''' €, – and Ä come through from Windows-1252 bytes, here from a file over 16 KB.
     ''' </summary>
     <Theory>
-    <InlineData(True, 65001)>
-    <InlineData(False, 1252)>
-    Public Sub AvaaAlkuperainen(muunnaAakkoset As Boolean, koodisivu As Integer)
-        Dim sisalto = String.Concat(Enumerable.Repeat(Teksti, 4))
+    <InlineData(True, 65001, 4)>
+    <InlineData(False, 1252, 400)>
+    Public Sub AvaaAlkuperainen(muunnaAakkoset As Boolean, koodisivu As Integer, kertaa As Integer)
+        Dim sisalto = String.Concat(Enumerable.Repeat(Teksti, kertaa))
         Dim polku = IO.Path.Combine(IO.Path.GetTempPath(), "tiliote" & koodisivu & ".txt")
         IO.File.WriteAllBytes(polku, Text.Encoding.GetEncoding(koodisivu).GetBytes(sisalto))
         Dim dialogit = Aja(Sub()
@@ -41,10 +41,10 @@ Public Class TuontiTestit
         Assert.Equal(polku, Nakyma.lblTiedostonimi.Text)
     End Sub
 
-    ''' <summary>A file dropped on the text box is read as "Avaa.." reads it, here as ANSI text.</summary>
+    ''' <summary>A file dropped on the text box is read as "Avaa.." reads it, here a short line as ANSI text.</summary>
     <Fact>
     Public Sub PudotaTiedosto()
-        Dim sisalto = String.Concat(Enumerable.Repeat("05.03.2020 Hämeenlinna € 12,50" & vbCrLf, 6))
+        Dim sisalto = "05.03.2020 Hämeenlinna € 12,50" & vbCrLf
         Dim polku = IO.Path.Combine(IO.Path.GetTempPath(), "pudotettu.txt")
         IO.File.WriteAllBytes(polku, Text.Encoding.GetEncoding(1252).GetBytes(sisalto))
         Dim pudotus As New DragEventArgs(New DataObject(DataFormats.FileDrop, {polku}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
