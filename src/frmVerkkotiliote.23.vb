@@ -106,7 +106,7 @@ Partial Public Class frmVerkkotiliote
                 Loop While i < UBound(d) And d(i).Length < 2 ' kunnes tyhjä rivi
 
                 If i = UBound(d) Then
-                    Return ' loppu
+                    Exit Do ' loppu
                 End If
                 If UBound(l) = 3 Then
                     tulos = l(3)
@@ -124,16 +124,17 @@ Partial Public Class frmVerkkotiliote
                     End If
 
                     ' Searching goes on until a line has a + or - sign, a comma in the decimal
-                    ' position before it and a nonzero Val.
-                    Do While i < UBound(d) And (lasku <> "+" And lasku <> "-" Or vviiva <> "," Or Val(d(i)) = 0) ' tutkiminen loppuu, kun löytyy lasku-määräinen ja luku-arvo
+                    ' position before it and a nonzero value, so "0,50-" counts. At the last line
+                    ' the search stops and that line is taken as the amount.
+                    Do While i < UBound(d) And (lasku <> "+" And lasku <> "-" Or vviiva <> "," Or Val(d(i).Replace(",", ".")) = 0) ' tutkiminen loppuu, kun löytyy lasku-määräinen ja luku-arvo
 
                         Do
                             ' ajetaan "määrättyinä vuosina"
                             i = i + 1
-                        Loop While i < UBound(d) And (d(i).Length < 2 Or fe_numero(d(i)) = 0) ' kunnes tyhjä rivi
+                        Loop While i < UBound(d) And (d(i).Length < 2 Or fe_numero(d(i).Replace(",", ".")) = 0) ' kunnes tyhjä rivi
 
                         If i = UBound(d) Then
-                            Return ' loppu
+                            Exit Do ' loppu
                         End If
                         ' onko viite mukana
                         If d(i).Length = 21 Then
@@ -301,7 +302,7 @@ Partial Public Class frmVerkkotiliote
 
                     Loop
 
-                    If i = UBound(mjmj) Then Return
+                    If i = UBound(mjmj) And Not Selite.EndsWith("+") And Not Selite.EndsWith("-") Then Exit Do
 
                     If Selite.EndsWith("+") Or Selite.EndsWith("-") Then  ' rivinloppuun ilmoitettu yhteissumma
 
@@ -415,7 +416,7 @@ Partial Public Class frmVerkkotiliote
                     End If
                 End If
 
-                If (lahde.EndsWith("+") Or lahde.EndsWith("-")) And fe_vainNumeroita(lahde.Substring(Len(lahde) - 2, 1)) Then  ' rivinloppuun ilmoitettu yhteissumma
+                If (lahde.EndsWith("+") Or lahde.EndsWith("-")) AndAlso fe_vainNumeroita(lahde.Substring(Len(lahde) - 2, 1)) Then  ' rivinloppuun ilmoitettu yhteissumma
                     AInes = lahde.Split(Chr(32))
                     Arvo = AInes(UBound(AInes))
                     lahde = ""
@@ -430,7 +431,7 @@ Partial Public Class frmVerkkotiliote
 
                     Loop
 
-                    If (apu4.EndsWith("+") Or apu4.EndsWith("-")) And fe_vainNumeroita(apu4.Substring(Len(apu4) - 2, 1)) Then  ' rivinloppuun ilmoitettu yhteissumma
+                    If (apu4.EndsWith("+") Or apu4.EndsWith("-")) AndAlso fe_vainNumeroita(apu4.Substring(Len(apu4) - 2, 1)) Then  ' rivinloppuun ilmoitettu yhteissumma
                         ' Here the amount is the last tab field, while the space-separated copy
                         ' splits on spaces.
                         AInes = apu4.Split(Chr(9))
@@ -494,7 +495,7 @@ Partial Public Class frmVerkkotiliote
                 l2 = kolumnit(ind) & "      "
             Loop
             ' With no further date line the block is the last one. It ends at the next line
-            ' containing a comma, and kolmrivi makes the loop return after that row.
+            ' containing a comma, and kolmrivi makes the loop return after that block.
             If ind > UBound(kolumnit) Then
                 ind = L1 + 1
                 l2 = kolumnit(ind) & "      "
@@ -514,6 +515,7 @@ Partial Public Class frmVerkkotiliote
             maksaja = ""
             lahde = ""
             Selite = ""
+            Arvo = ""
             '  maksaja ja päiväys puuttunut
             If L = 6 Then
                 apu = kolumnit(L1 + 1) & "         "
@@ -636,14 +638,15 @@ Partial Public Class frmVerkkotiliote
             Arvo = fe_KorvaaMerkki(Arvo, "-", "")
             Arvo = fe_KorvaaMerkki(Arvo, ".", "")
             Arvo = Arvo.Trim
-            ' A block without an amount adds no row, but L1 still moves on.
+            ' A block without an amount adds no row. After the last block the loop returns
+            ' either way; otherwise L1 moves on.
             If Not Arvo = "" Then
 
 
                 grd.Rows.Add(txtTosno.Text, maksaja, txtLaji.Text, txtKustP.Text, txtLsno.Text, lahde, Selite, lasku, cn, Arvo)
 
-                If kolmrivi Then Return
             End If
+            If kolmrivi Then Return
             L1 = L1 + 2
 
         End While
@@ -694,6 +697,7 @@ Partial Public Class frmVerkkotiliote
             rideja = ind - alku + 2
             If ind < rideja Then Return
             l = kolumnit(ind)
+            Arvo = ""
             If l.Length >= 3 Then  ' testataan mahdollinen summa
 
                 Arvo = ""
@@ -735,7 +739,7 @@ Partial Public Class frmVerkkotiliote
             ind = ind - 3
 
             ' In this method lasku holds the date and asti the debit account.
-            lasku = kolumnit(ind) & txtVuosi.Text
+            lasku = kolumnit(ind).Trim & txtVuosi.Text
             If Arvo.Contains("-") Then
                 cn = txtTili.Text
                 asti = "????"

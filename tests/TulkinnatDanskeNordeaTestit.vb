@@ -10,6 +10,10 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY|LASKU 1234|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "tilitapahtumat maalaamalla, selaintyyppi 2", "tulkinnat/danske/danske_business_tapmaal_selain2.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "tilitapahtumat maalaamalla, selaintyyppi 2", "tulkinnat/danske/danske_business_tapmaal_selain2_tyhjasumma.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "tilitapahtumat maalaamalla, selaintyyppi 2", "tulkinnat/danske/danske_business_tapmaal_selain2_viimeinenilmansummaa.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
     <InlineData("Danske Bank", "Business Online", "tilitapahtumat maalaamalla, selaintyyppi 3", "tulkinnat/danske/danske_business_tapmaal_selain3.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "tilitapahtumat maalaamalla, selaintyyppi 4", "tulkinnat/danske/danske_business_tapmaal_selain4.txt", "",
@@ -42,8 +46,17 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY|TILISIIRTO|1910|????|1234,50", "9.3.2020|KAUPPA AB|KORTTIOSTO|????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-muotoinen verkkotiliote maalaamalla", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-muotoinen verkkotiliote maalaamalla", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_eirivinvaihtoa.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-muotoinen verkkotiliote maalaamalla", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_kesken.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-muotoinen verkkotiliote maalaamalla", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_sentit.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|NORDEA|Tilinhoitomaksu|????|1910|0,50",
+                "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, selain IE", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_IE.txt", "",
                 "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "6.3.2020|SÄHKÖ OY||????|1910|45,60")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, selain IE", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_IE_eirivinvaihtoa.txt", "",
+                "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "9.3.2020|KAUPPA AB|KORTTIOSTO|????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2, selain IE", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_selain_IE.txt", "",
@@ -72,6 +85,10 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "6.3.2020|SÄHKÖ OY||????|1910|45,60")>
     <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "html-verkkotiliote maalaamalla, selain Firefox", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_firefox.txt", "",
                 "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "9.3.2020|KAUPPA AB||????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "html-verkkotiliote maalaamalla, selain Firefox", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_firefox_tyhjarivi.txt", "",
+                "5.3.2020|ASIAKAS OY||1910|????|1234,50", "9.3.2020|KAUPPA AB||????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "html-verkkotiliote maalaamalla, selain Firefox", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_firefox_kesken.txt", "",
+                "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "9.3.2020|KAUPPA AB||1910|????|")>
     <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "tekstimuotoinen verkkotiliote", "tulkinnat/nordea/nordea_cn_tiliote_txt.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|OSTOPÄIVÄ 08.03.2020|????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "tapahtumat csv", "tulkinnat/nordea/nordea_csv.txt", "",
