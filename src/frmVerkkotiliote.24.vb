@@ -219,7 +219,7 @@ Partial Public Class frmVerkkotiliote
                 indeksi = indeksi - 1
                 arvo = rivi20.Substring(indeksi + 1, 1)
                 If arvo <> "0" And Val(arvo) = 0 Then
-                    indeksi = fe_cposr(rivi20.Substring(0, indeksi), ".")
+                    indeksi = fe_cposr(rivi20.Substring(0, indeksi), ".") - 1
                 End If
             End If
 

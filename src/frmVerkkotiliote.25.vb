@@ -56,7 +56,7 @@ Partial Public Class frmVerkkotiliote
                 eka_pilkku_sij = fe_cposr(rivi, ".")
                 eka_pilkku_sij = eka_pilkku_sij - 1
                 Dim myöh As String = rivi.Substring(eka_pilkku_sij + 1, 1)
-                If myöh <> "0" And Val(myöh) = 0 Then eka_pilkku_sij = fe_cposr(rivi.Substring(0, eka_pilkku_sij), ".")
+                If myöh <> "0" And Val(myöh) = 0 Then eka_pilkku_sij = fe_cposr(rivi.Substring(0, eka_pilkku_sij), ".") - 1
             End If
 
             If eka_pilkku_sij > 0 Then
@@ -134,8 +134,9 @@ Partial Public Class frmVerkkotiliote
                 End If
             End If
 
-            ' The message is taken from the line two below the date line.
-            seuraava = laus(k + 2)
+            ' The message is taken from the line two below the date line, when the text has one.
+            seuraava = ""
+            If k + 2 <= UBound(laus) Then seuraava = laus(k + 2)
 
             merk = SisainenTrim(merk)
             ' The argument order must match the grid columns. tulk_camt053 adds rows in the same
@@ -180,7 +181,9 @@ Partial Public Class frmVerkkotiliote
             Dim maara As Integer = Val(node.Descendants(namspce & "NtryDtls").Descendants(namspce & "Btch").Descendants(namspce & "NbOfTxs").Value)
 
             Dim latraukset = From tapahtuma In node.Descendants(namspce & "NtryDtls").Descendants(namspce & "TxDtls")
-            If latraukset.Count = 0 Then namspce = "" : latraukset = From tapahtuma In node.Descendants(namspce & "NtryDtls").Descendants(namspce & "TxDtls")
+            ' Failing that, TxDtls without a namespace are looked for. The namespace found above
+            ' stays, so an entry without TxDtls still reads its own date and amount.
+            If latraukset.Count = 0 Then latraukset = From tapahtuma In node.Descendants("NtryDtls").Descendants("TxDtls")
 
             ' An entry with several TxDtls gives a total row holding the statement account, then
             ' one row per transaction with "****" on that side.

@@ -18,6 +18,10 @@ Public Class TulkinnatHandelsbankenAktiaTestit
                 "9.3.2020|PAPERIKAUPPA||????|1910|40,00", "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
     <InlineData("Handelsbanken", "Yritysverkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/hand/hand_yr_pdf.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITE 12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA|TOIMISTOTARVIKKEET|????|1910|40,00")>
+    <InlineData("Handelsbanken", "Yritysverkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/hand/hand_yr_pdf_lyhenne.txt", "",
+                "5.3.2020|ASIAKAS OY 1 1 234.50 + ESIM|VIITE 12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA|TOIMISTOTARVIKKEET|????|1910|40,00")>
+    <InlineData("Handelsbanken", "Yritysverkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/hand/hand_yr_pdf_viimeinen.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITE 12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA||????|1910|40,00")>
     <InlineData("Handelsbanken", "Yritysverkkopankki", "html-muotoinen verkkotiliote maalaamalla", "tulkinnat/hand/hand_yr_html.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA|TOIMISTOTARVIKKEET|????|1910|40,00")>
     <InlineData("Handelsbanken", "Henkilöasiakkaan verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/hand/hand_hlo_tapmaal.txt", "",
@@ -49,6 +53,8 @@ Public Class TulkinnatHandelsbankenAktiaTestit
     <InlineData("Aktia", "Verkkopankki", "etsi tilitapahtumat, maalaamalla", "tulkinnat/aktia/aktia_hlo_etsitapmaal.txt", "",
                 "5.3.2020|ASIAKAS OY |VIITESIIRTO|1910|????|234,50", "6.3.2020|PAPERIKAUPPA OY |KORTTIOSTO|????|1910|40,00")>
     <InlineData("Aktia", "Verkkopankki", "tiliote tekstitiedostona", "tulkinnat/aktia/aktia_yr_tiliote_txt.txt", "",
+                "5.3.2020|VIITESIIRTO ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|KORTTIOSTO|PAPERIKAUPPA OY HELSINKI|????|1910|40,00")>
+    <InlineData("Aktia", "Verkkopankki", "tiliote tekstitiedostona", "tulkinnat/aktia/aktia_yr_tiliote_txt_lyhenne.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|KORTTIOSTO|PAPERIKAUPPA OY HELSINKI|????|1910|40,00")>
     <InlineData("S-Pankki", "Yritysten verkkopankki", "LähiTapiola verkkotiliote pdf maalaamalla", "tulkinnat/aktia/spankki_lahitapiola_yr_pdf.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA|OSTOT|????|1910|40,00")>

@@ -63,6 +63,9 @@ Public Class TulkinnatKortitMuutTestit
                 "19.3.2020|Asiakas Oy|Konsultointi|1700|????|100,00", "29.3.2020|Asiakas Oy|Hyvitys|????|1700|12,00")>
     <InlineData("XML-tiliote", "camt.053", "camt.053", "tulkinnat/muut/camt053.xml", "",
                 "5.3.2020|Asiakas Oy|12344|1910|????|125.50", "9.3.2020|Paperikauppa|Toimistotarvikkeet|????|1910|40.00")>
+    <InlineData("XML-tiliote", "camt.053", "camt.053", "tulkinnat/muut/camt053_ilman_txdtls.xml", "",
+                "5.3.2020|Asiakas Oy|12344|1910|????|125.50", "6.3.2020||PALVELUMAKSU|????|1910|2.50",
+                "9.3.2020|Paperikauppa|Toimistotarvikkeet|????|1910|40.00")>
     <InlineData("TITO", "TITO", "TITO", "tulkinnat/muut/tito.txt", "",
                 "5.3.2020|ASIAKAS OY                         |12344|1910|????|125,50",
                 "9.3.2020|PAPERIKAUPPA                       |KORTTIOSTO                         |????|1910|40,00")>
