@@ -45,8 +45,9 @@ Partial Public Class frmVerkkotiliote
         Dim Velkatili, TiliNettituloon As String
         For Each nd In obj
             t0 = nd.Elements(cns + "BookgDt").Elements(cns + "Dt").Value
-            ' This needs BookgDt/Dt with at least 10 characters, yyyy-mm-dd, which is reordered to
-            ' dd.mm.yyyy. A missing or shorter value throws.
+            If t0 Is Nothing Then t0 = nd.Elements(cns + "BookgDt").Elements(cns + "DtTm").Value
+            ' This needs BookgDt/Dt or BookgDt/DtTm with at least 10 characters, starting
+            ' yyyy-mm-dd, which is reordered to dd.mm.yyyy. A missing or shorter value throws.
             t0 = t0.Substring(8, 2) & "." & t0.Substring(5, 2) & "." & t0.Substring(0, 4)
 
             selite1 = ""
@@ -179,7 +180,8 @@ Partial Public Class frmVerkkotiliote
             summa2 = fe_KorvaaMerkki(summa2, ".", "")
             summa2 = Summana(summa2)
 
-            selite1 = rows(i + 2)
+            ' A dated row on the last line but one has no row two below, and gets no message.
+            If i + 2 <= UBound(rows, 1) Then selite1 = rows(i + 2) Else selite1 = ""
 
             selite1 = ilmanEtunollia(selite1)
             grd.Rows.Add(txtTosno.Text, t0, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite2, selite1, Velkatili, TiliNettituloon, summa2)
@@ -250,7 +252,7 @@ Partial Public Class frmVerkkotiliote
                     End If
                     selite1 = selite1.Trim
                     summa1 = siv(UBound(siv))
-                    selite2 = ilmanEtunollia(vRows(i + 2))
+                    If i + 2 <= UBound(vRows) Then selite2 = ilmanEtunollia(vRows(i + 2)) Else selite2 = ""
 
                     If summa1.Contains("-") Then
                         TiliNettituloon = txtTili.Text
@@ -283,8 +285,10 @@ Partial Public Class frmVerkkotiliote
                     summa1 = siv(UBound(siv))
                     If siv(0) = "JE" Then
                         selite2 = Trim(vRows(i + 1))
-                    Else
+                    ElseIf i + 2 <= UBound(vRows) Then
                         selite2 = ilmanEtunollia(vRows(i + 2))
+                    Else
+                        selite2 = ""
                     End If
 
 
@@ -390,7 +394,7 @@ Partial Public Class frmVerkkotiliote
                 s1 = selite1.Substring(p + 1, 1)
 
                 If s1 <> "0" And Val(s1) = 0 Then
-                    p = fe_cposr(selite1.Substring(0, p), ".")
+                    p = fe_cposr(selite1.Substring(0, p), ".") - 1
                 End If
 
             End If
@@ -435,7 +439,7 @@ Partial Public Class frmVerkkotiliote
             If s2.StartsWith(s1) Then s2 = s2.Substring(s1.Length)
             s2 = s2.Trim
 
-            If s2.Substring(0, 2) = ", " Then s2 = s2.Substring(2)
+            If s2.StartsWith(", ") Then s2 = s2.Substring(2)
             s2 = s2.Trim
 
             s2 = " " & s2
@@ -539,7 +543,7 @@ Partial Public Class frmVerkkotiliote
 
             ' Codes 700 to 799 have a four-character prefix removed from the description.
             If lj >= 700 And lj <= 799 Then
-                selite0 = selite0.Substring(4)
+                selite0 = Mid(selite0, 5)
             End If
 
             If lj = 702 Then

@@ -131,7 +131,7 @@ Partial Public Class frmVerkkotiliote
                 ' is taken as not belonging to the amount, and the search is repeated on the text
                 ' before it.
                 If numeroTarkistus <> "0" And Val(numeroTarkistus) = 0 Then
-                    LahtoKohta = fe_cposr(y.Substring(0, LahtoKohta), ".")
+                    LahtoKohta = fe_cposr(y.Substring(0, LahtoKohta), ".") - 1
                 End If
             End If
 
@@ -178,7 +178,7 @@ Partial Public Class frmVerkkotiliote
 
             selite = selite.Trim
 
-            If selite.Substring(0, 2) = ", " Then
+            If selite.StartsWith(", ") Then
                 selite = selite.Substring(2)
             End If
 
@@ -286,10 +286,10 @@ Partial Public Class frmVerkkotiliote
                 saaja = ""
             End If
 
-            ' For codes 700–799 the code and the following space are cut from jatko, so jatko must
-            ' be at least four characters long here.
+            ' For codes 700–799 the code and the following space are cut from jatko; a bare code
+            ' leaves it empty.
             If vaade >= 700 And vaade <= 799 Then
-                jatko = jatko.Substring(4)
+                jatko = Mid(jatko, 5)
             End If
 
             If vaade = 702 Then
@@ -403,7 +403,7 @@ Partial Public Class frmVerkkotiliote
                 LahtoKohta = LahtoKohta - 1
                 Dim numeroTarkistus As String = y.Substring(LahtoKohta + 1, 1)
                 If numeroTarkistus <> "0" And Val(numeroTarkistus) = 0 Then
-                    LahtoKohta = fe_cposr(y.Substring(0, LahtoKohta), ".")
+                    LahtoKohta = fe_cposr(y.Substring(0, LahtoKohta), ".") - 1
                 End If
             End If
 
@@ -444,7 +444,7 @@ Partial Public Class frmVerkkotiliote
 
             selite = selite.Trim
 
-            If selite.Substring(0, 2) = ", " Then
+            If selite.StartsWith(", ") Then
                 selite = selite.Substring(2)
             End If
 
@@ -519,7 +519,7 @@ Partial Public Class frmVerkkotiliote
             End If
 
 
-            Dim vaade As Integer = Val(jatko.Substring(0, 3))
+            Dim vaade As Integer = Val(Mid(jatko, 1, 3))
             If vaade = 720 Then
                 saaja = s(indeksi + 2)
             End If
@@ -529,7 +529,7 @@ Partial Public Class frmVerkkotiliote
             End If
 
             If vaade >= 700 And vaade <= 799 Then
-                jatko = jatko.Substring(4)
+                jatko = Mid(jatko, 5)
             End If
 
             If vaade = 702 Then
@@ -567,8 +567,8 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Public Sub tulk_omasp_yr_pdf_verkkotiliote_maal()
 
-        ' Only KIRJAUSPÄIVÄ headers override the date here, and the payee is always taken from one
-        ' or two lines below.
+        ' Only KIRJAUSPÄIVÄ headers override the date here, and the payee is taken from one or two
+        ' lines below.
         Dim lahtotiedot As String = Me.txtLahdeAineisto.Text
 
         lahtotiedot = lahtotiedot.Replace("" & vbCr, "")
@@ -617,7 +617,7 @@ Partial Public Class frmVerkkotiliote
                 LahtoKohta = LahtoKohta - 1
                 Dim numeroTarkistus As String = y.Substring(LahtoKohta + 1, 1)
                 If numeroTarkistus <> "0" And Val(numeroTarkistus) = 0 Then
-                    LahtoKohta = fe_cposr(y.Substring(0, LahtoKohta), ".")
+                    LahtoKohta = fe_cposr(y.Substring(0, LahtoKohta), ".") - 1
                 End If
             End If
 
@@ -656,7 +656,7 @@ Partial Public Class frmVerkkotiliote
 
             selite = selite.Trim
 
-            If selite.Substring(0, 2) = ", " Then
+            If selite.StartsWith(", ") Then
                 selite = selite.Substring(2)
             End If
 
@@ -713,6 +713,9 @@ Partial Public Class frmVerkkotiliote
             Dim saaja As String
             If s(indeksi).Contains(" JE ") Then
                 saaja = s(indeksi + 1).Trim
+            ElseIf indeksi + 2 > UBound(s) Then
+                ' A dated line on the last line has no line two below, and gets no payee.
+                saaja = ""
             Else
                 saaja = s(indeksi + 2).Trim
 

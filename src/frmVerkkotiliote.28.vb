@@ -430,7 +430,7 @@ Partial Public Class frmVerkkotiliote
 
             ' A first field like "05.03." is a date without a year. Otherwise the date is the
             ' second field and the description the third.
-            If r(0).Substring(2, 1) = "." And r(0).Substring(5, 1) = "." And r(0).Length = 6 Then
+            If r(0).Length = 6 AndAlso r(0).Substring(2, 1) = "." AndAlso r(0).Substring(5, 1) = "." Then
                 pvm = r(0) & txtVuosi.Text
                 selite = Rivi(t + 1).Trim
                 viite = Rivi(t + 2).Trim

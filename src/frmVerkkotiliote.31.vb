@@ -243,7 +243,7 @@ Valmis:
                     ' descriptions are on this same line and the date is on the line above.
                     If treduLiput(UBound(treduLiput) - 1) = tapvRivinRivinumero.ToString.Trim Then
                         Dim nollaanviemispaiva() As String = alkupVastvm(pv).Split("/")
-                        viimVastvm = nollaanviemispaiva(1)
+                        If UBound(nollaanviemispaiva) >= 1 Then viimVastvm = nollaanviemispaiva(1)
                         Selite1 = nollaanviemispaiva(0)
                         Dim kentat() As String = alkupVastvm(pv).Split(" ")
                         Maara = kentat(UBound(kentat)) 'Määrä
@@ -417,7 +417,7 @@ Valmis:
                 If Tulolaji = "+" Then
                     ' A non-zero character at position 187 puts "****" in place of the bank
                     ' account. Records ending before position 187 count as zero.
-                    If tietenIsoKirjainRivi(pv).Length < 187 Then
+                    If tietenIsoKirjainRivi(pv).Length < 188 Then
                         Vastatili = txtTili.Text
                     ElseIf Val(tietenIsoKirjainRivi(pv).Substring(187, 1)) = 0 Then
                         Vastatili = txtTili.Text
@@ -426,7 +426,7 @@ Valmis:
                     End If
                     Tilinumero = "????"
                 Else
-                    If tietenIsoKirjainRivi(pv).Length < 187 Then
+                    If tietenIsoKirjainRivi(pv).Length < 188 Then
                         Tilinumero = txtTili.Text
                     ElseIf Val(tietenIsoKirjainRivi(pv).Substring(187, 1)) = 0 Then
                         Tilinumero = txtTili.Text
@@ -440,7 +440,7 @@ Valmis:
                 ' a zero row is followed by a non-zero one, the "????" placeholder in the previous
                 ' row becomes "****".
                 If grd.Rows.Count > 0 Then
-                    If Val("" & grd.Item(2, grd.Rows.Count - 1).Value.ToString) = 0 And Val(tietenIsoKirjainRivi(pv).Substring(187, 1)) <> 0 Then
+                    If Val("" & grd.Item(2, grd.Rows.Count - 1).Value.ToString) = 0 And Val(tietenIsoKirjainRivi(pv).PadRight(188).Substring(187, 1)) <> 0 Then
                         If grd.Item(7, grd.Rows.Count - 1).Value.ToString = "????" Then
                             grd.Item(7, grd.Rows.Count - 1).Value = "****"
                         ElseIf grd.Item(8, grd.Rows.Count - 1).Value.ToString = "????" Then
@@ -449,7 +449,7 @@ Valmis:
                     End If
                 End If
 
-                grd.Rows.Add(txtTosno.Text, Tapvm3, tietenIsoKirjainRivi(pv).Substring(187, 1), txtKustP.Text, txtLsno.Text, Selite1, Selite2, Vastatili, Tilinumero, Maara)
+                grd.Rows.Add(txtTosno.Text, Tapvm3, tietenIsoKirjainRivi(pv).PadRight(188).Substring(187, 1), txtKustP.Text, txtLsno.Text, Selite1, Selite2, Vastatili, Tilinumero, Maara)
                 pv = pv + 1
             Else
                 pv = pv + 1

@@ -94,8 +94,7 @@ Partial Public Class frmVerkkotiliote
         Dim saldo As Double = 0
         Dim edLimi As String = ""
 
-        ' The last element of the split is never examined.
-        Do While (rivi < UBound(splitLines))
+        Do While (rivi <= UBound(splitLines))
             Dim rivineContent As String = splitLines(rivi)
 
             ' A four-digit DDMM line sets the date for the following rows, e.g. "0504" gives
@@ -363,7 +362,7 @@ Partial Public Class frmVerkkotiliote
             ' Zero rows are not skipped here. Column 7 holds the debit amount; when it is not
             ' positive, the amount comes from column 8 as a credit. Column 3 gives the voucher
             ' number and column 6 the date.
-            If UBound(save_conted) >= 7 Then
+            If UBound(save_conted) >= 10 Then
                 save_03 = save_conted(3)
                 save_06 = save_conted(6)
                 save_02 = save_conted(2)
@@ -411,7 +410,7 @@ Partial Public Class frmVerkkotiliote
         For rivinro = 1 To UBound(data_lines)
             save_all = data_lines(rivinro)
             save_conted = save_all.Split(";")
-            If UBound(save_conted) >= 7 Then
+            If UBound(save_conted) >= 19 Then
                 save_01 = save_conted(19)
                 save_02 = save_conted(11)
                 save_03 = ""

@@ -36,14 +36,26 @@ Public Class TulkinnatHandelsbankenAktiaTestit
                 "5.3.2020|VIITESIIRTO|12344|1910|????|1234,50", "9.3.2020|KORTTIOSTO|PAPERIKAUPPA|????|1910|40,00")>
     <InlineData("OmaSp", "Yritysverkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/hand/omasp_yr_pdf.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA|TOIMISTOTARVIKKEET|????|1910|40,00")>
+    <InlineData("OmaSp", "Yritysverkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/hand/omasp_yr_pdf_piste_viimeinen.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA||????|1910|40,00")>
+    <InlineData("OmaSp", "Yritysverkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/hand/omasp_yr_pdf_ei_summaa.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA|200309123456789012|????|????|")>
     <InlineData("Aktia", "Yritysverkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/aktia/aktia_yr_tapmaal.txt", "",
                 "5.3.2020|VIITESIIRTO|ASIAKAS OY|1910|????|1234,50", "6.3.2020|KORTTIOSTO|PAPERIKAUPPA OY|????|1910|40,00")>
     <InlineData("Aktia", "Yritysverkkopankki", "html-muotoinen verkkotiliote maalaamalla", "tulkinnat/aktia/aktia_yr_html.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS OY|00000000000000012344|1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA|PAPERIKAUPPA OY HELSINKI|????|1910|40,00")>
     <InlineData("Aktia", "Yritysverkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/aktia/aktia_yr_pdf.txt", "",
                 "5.3.2020|VIITESIIRTO||1910|????|1234,50", "6.3.2020|KORTTIOSTO|PAPERIKAUPPA OY|????|1910|40,00")>
+    <InlineData("Aktia", "Yritysverkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/aktia/aktia_yr_pdf_piste_koodi.txt", "",
+                "5.3.2020|VIITESIIRTO||1910|????|1234,50", "6.3.2020||PAPERIKAUPPA OY|????|1910|40,00")>
+    <InlineData("Aktia", "Yritysverkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/aktia/aktia_yr_pdf_ei_summaa.txt", "",
+                "5.3.2020|VIITESIIRTO||1910|????|1234,50", "6.3.2020|PALVELUMAKSU||????|????|")>
     <InlineData("Aktia", "Yritysverkkopankki", "tiliote/kontoutdrag pdf", "tulkinnat/aktia/aktia_yr_pdf_kontoutdrag.txt", "",
                 "5.3.2020|VIITESIIRTO||1910|????|1234,50", "6.3.2020|KORTTIOSTO|PAPERIKAUPPA OY|????|1910|40,00")>
+    <InlineData("Aktia", "Yritysverkkopankki", "tiliote/kontoutdrag pdf", "tulkinnat/aktia/aktia_yr_pdf_piste_koodi.txt", "",
+                "5.3.2020|VIITESIIRTO||1910|????|1234,50", "6.3.2020||PAPERIKAUPPA OY|????|1910|40,00")>
+    <InlineData("Aktia", "Yritysverkkopankki", "tiliote/kontoutdrag pdf", "tulkinnat/aktia/aktia_yr_pdf_ei_summaa.txt", "",
+                "5.3.2020|VIITESIIRTO||1910|????|1234,50", "6.3.2020|PALVELUMAKSU||????|????|")>
     <InlineData("Aktia", "Verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/aktia/aktia_hlo_tapmaal.txt", "",
                 "5.3.2020|VIITESIIRTO|ASIAKAS OY|1910|????|234,50", "6.3.2020|KORTTIOSTO|PAPERIKAUPPA OY|????|1910|40,00")>
     <InlineData("Aktia", "Verkkopankki", "etsi tilitapahtumat, maalaamalla", "tulkinnat/aktia/aktia_hlo_etsitapmaal.txt", "",
@@ -56,6 +68,8 @@ Public Class TulkinnatHandelsbankenAktiaTestit
                 "5.3.2020|00000000000000012344|ASIAKAS OY|1910|????|234,50", "6.3.2020|000000000000|PAPERIKAUPPA OY|????|1910|40,00")>
     <InlineData("S-Pankki", "Yritysten verkkopankki", "verkkotiliote pdf maalaamalla", "tulkinnat/aktia/spankki_yr_tiliote_pdf.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "6.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
+    <InlineData("S-Pankki", "Yritysten verkkopankki", "verkkotiliote pdf maalaamalla", "tulkinnat/aktia/spankki_yr_tiliote_pdf_ilman_kauttaviivaa.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "6.3.2020|PALVELUMAKSU 2 -5,00||????|1910|5,00")>
     <InlineData("S-Pankki", "Verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/aktia/spankki_hlo_tapmaal.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|234,50", "6.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
     <InlineData("S-Pankki", "Verkkopankki", "verkkotiliote pdf maalaamalla", "tulkinnat/aktia/spankki_hlo_tiliote_pdf.txt", "",
@@ -68,14 +82,26 @@ Public Class TulkinnatHandelsbankenAktiaTestit
                 "5.3.2020|VIITESIIRTO ASIAKAS OY||1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA OY||????|1910|40,00")>
     <InlineData("POP", "Yritysverkkopalvelu", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/aktia/pop_yr_pdf.txt", "",
                 "5.3.2020|VIITESIIRTO||1910|????|1234,50", "6.3.2020|KORTTIOSTO|PAPERIKAUPPA OY|????|1910|40,00")>
+    <InlineData("POP", "Yritysverkkopalvelu", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/aktia/pop_yr_pdf_piste_tab.txt", "",
+                "5.3.2020|VIITESIIRTO||1910|????|1234,50", "6.3.2020||PAPERIKAUPPA OY|????|1910|40,00")>
+    <InlineData("POP", "Yritysverkkopalvelu", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/aktia/pop_yr_pdf_koodi.txt", "",
+                "5.3.2020|VIITESIIRTO||1910|????|1234,50", "6.3.2020||PAPERIKAUPPA OY|????|1910|40,00")>
+    <InlineData("POP", "Yritysverkkopalvelu", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/aktia/pop_yr_pdf_ei_summaa.txt", "",
+                "5.3.2020|VIITESIIRTO||1910|????|1234,50", "6.3.2020|PALVELUMAKSU||????|????|")>
     <InlineData("POP", "Yritysverkkopalvelu", "tilitapahtumat maalaamalla", "tulkinnat/aktia/pop_yr_tapmaal.txt", "",
                 "6.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00", "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50")>
     <InlineData("Ålandsbanken", "Internetkonttori", "tilitapahtumat maalaamalla", "tulkinnat/aktia/alands_yr_tapmaal.txt", "",
                 "5.3.2020|ASIAKAS OY|FI12 3456 7890 1234 56|1910|????|1234,50", "6.3.2020|PAPERIKAUPPA OY|FI98 7654 3210 9876 54|????|1910|40,00")>
     <InlineData("Ålandsbanken", "Internetkonttori", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/aktia/alands_yr_pdf.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA OY|OSTOT|????|1910|40,00")>
+    <InlineData("Ålandsbanken", "Internetkonttori", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/aktia/alands_yr_pdf_viimeinen.txt", "",
+                "5.3.2020|VIITESIIRTO ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA OY||????|1910|40,00")>
     <InlineData("Ålandsbanken", "Internetkonttori", "pdf-muotoinen verkkotiliote maalaamalla 2", "tulkinnat/aktia/alands_yr_pdf2.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA OY|OSTOT|????|1910|40,00")>
+    <InlineData("Ålandsbanken", "Internetkonttori", "pdf-muotoinen verkkotiliote maalaamalla 2", "tulkinnat/aktia/alands_yr_pdf2_viimeinen.txt", "",
+                "5.3.2020|VIITESIIRTO ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("Ålandsbanken", "Internetkonttori", "pdf-muotoinen verkkotiliote maalaamalla 2", "tulkinnat/aktia/alands_yr_pdf2_viimeinen_ilman_lajia.txt", "",
+                "5.3.2020|VIITESIIRTO ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA OY||????|1910|40,00")>
     Public Sub Tulkinta(pankki As String, muoto As String, tapa As String, syote As String, asetukset As String, ParamArray odotetut() As String)
         TarkistaTulkinta(pankki, muoto, tapa, syote, asetukset, odotetut)
     End Sub

@@ -66,6 +66,9 @@ Public Class TulkinnatKortitMuutTestit
     <InlineData("TITO", "TITO", "TITO", "tulkinnat/muut/tito.txt", "",
                 "5.3.2020|ASIAKAS OY                         |12344|1910|????|125,50",
                 "9.3.2020|PAPERIKAUPPA                       |KORTTIOSTO                         |????|1910|40,00")>
+    <InlineData("TITO", "TITO", "TITO", "tulkinnat/muut/tito_lyhyt.txt", "",
+                "5.3.2020|ASIAKAS OY                         |12344|1910|????|125,50",
+                "9.3.2020|PAPERIKAUPPA                       |KORTTIOSTO                         |????|1910|40,00")>
     <InlineData("Ecom", "Ecom", "Ostopäiväkirja", "tulkinnat/muut/ecom_ostopaivakirja.txt", "txtOstovelkatili=2871",
                 "5.3.2020| Paperi Oy ||4000|2871|1240,00", "20.3.2020| Paperi Oy ||2871|4000|50,00")>
     <InlineData("Ecom", "Ecom", "Laskutuspäiväkirjan tilierittely", "tulkinnat/muut/ecom_laskutuspaivakirjan_tilierittely.txt", "txtMyyntisaamistili=1700",
@@ -78,9 +81,18 @@ Public Class TulkinnatKortitMuutTestit
                 "0.0.2000|Pankkitili||1910|****|1234,50", "0.0.2000|Myynti||****|3000|5000,00")>
     <InlineData("Muu pääkirja", "csv pääkirja", "csv pääkirja 3", "tulkinnat/muut/csv_paakirja_3.txt", "",
                 "5.3.2020|Asiakas Oy maksu||1910|****|1240,00", "12.3.2020|Paperi Oy lasku||****|1910|310,50")>
+    <InlineData("Muu pääkirja", "csv pääkirja", "csv pääkirja 3", "tulkinnat/muut/csv_paakirja_3_yhteensa.txt", "",
+                "5.3.2020|Asiakas Oy maksu||1910|****|1240,00", "12.3.2020|Paperi Oy lasku||****|1910|310,50")>
     <InlineData("Muu pääkirja", "csv pääkirja", "Lean System (Roima)", "tulkinnat/muut/csv_paakirja_4_lean_system.txt", "",
                 "5.3.2020|Asiakas Oy maksu||1910|****|1240,00", "12.3.2020|Paperi Oy lasku||****|1910|310,50")>
+    <InlineData("Muu pääkirja", "csv pääkirja", "Lean System (Roima)", "tulkinnat/muut/csv_paakirja_4_lean_system_yhteensa.txt", "",
+                "5.3.2020|Asiakas Oy maksu||1910|****|1240,00", "12.3.2020|Paperi Oy lasku||****|1910|310,50")>
     <InlineData("Muu tiliote", "muu tiliote", "muu tiliote K", "tulkinnat/muut/muu_tiliote_K.txt", "",
+                "5.3.2020|Maksu Asiakas Oy||****|1700|1240,00",
+                "5.3.2020|Maksu Asiakas Oy||1910|****|1240,00",
+                "5.3.2020|Ostolasku Paperi Oy||2871|****|310,50",
+                "5.3.2020|Ostolasku Paperi Oy||****|1910|310,50")>
+    <InlineData("Muu tiliote", "muu tiliote", "muu tiliote K", "tulkinnat/muut/muu_tiliote_K_ilman_rivinvaihtoa.txt", "",
                 "5.3.2020|Maksu Asiakas Oy||****|1700|1240,00",
                 "5.3.2020|Maksu Asiakas Oy||1910|****|1240,00",
                 "5.3.2020|Ostolasku Paperi Oy||2871|****|310,50",
