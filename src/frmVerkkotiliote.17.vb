@@ -72,7 +72,7 @@ flatLoppuun:
                 If kat.Substring(2, 1) = "." And kat.Substring(5, 1) = "." Then
                     kat1 = t(i + 1) & "          "
 
-                    If FoundMaksuTs Or (kat1.Substring(2, 1) <> "." Or kat1.Substring(5, 1) <> ".") And (Not kat1.Contains("Danske-tili - Tiliotenumero") And Not kat1.StartsWith("Danske Bank Oyj") And Not t(i + 2).StartsWith("Rekisteröity")) Then
+                    If FoundMaksuTs Or (kat1.Substring(2, 1) <> "." Or kat1.Substring(5, 1) <> ".") And (Not kat1.Contains("Danske-tili - Tiliotenumero") And Not kat1.StartsWith("Danske Bank Oyj") And Not (i + 2 <= UBound(t) AndAlso t(i + 2).StartsWith("Rekisteröity"))) Then
                         päivä = kat.Substring(0, 6) + txtVuosi.Text
                         lisät = ""
                         If Not FoundMaksuTs Then
@@ -90,17 +90,17 @@ flatLoppuun:
                         ' Walks left from the decimal comma over digits and thousand dots; "0" is
                         ' tested on its own because Val("0") is 0. For "MAKSU 1.234,56-" this
                         ' gives "1.234,56-", then "1234,56-".
-                        Do While d > 0 And (Val(s.Substring(d, 1)) <> 0 Or s.Substring(d, 1) = "0" Or s.Substring(d, 1) = ".")
+                        Do While d > 0 AndAlso (Val(s.Substring(d, 1)) <> 0 Or s.Substring(d, 1) = "0" Or s.Substring(d, 1) = ".")
                             d = d - 1
                         Loop
-                        summa = s.Substring(d + 1)
+                        summa = s.Substring(Math.Max(d + 1, 0))
                         summa = summa.Replace(".", "")
 
 
                         n = lisät.Length - 1
                         ' Strips the trailing amount, sign and spaces off the description, leaving
                         ' "MAKSU" in the example above.
-                        Do While n > 0 And (Val(lisät.Substring(n, 1)) <> 0 Or lisät.Substring(n, 1) = "0" Or lisät.Substring(n, 1) = "." Or lisät.Substring(n, 1) = "," Or lisät.Substring(n, 1) = " " Or lisät.Substring(n, 1) = "+" Or lisät.Substring(n, 1) = "-")
+                        Do While n > 0 AndAlso (Val(lisät.Substring(n, 1)) <> 0 Or lisät.Substring(n, 1) = "0" Or lisät.Substring(n, 1) = "." Or lisät.Substring(n, 1) = "," Or lisät.Substring(n, 1) = " " Or lisät.Substring(n, 1) = "+" Or lisät.Substring(n, 1) = "-")
                             n = n - 1
                         Loop
                         lisät = lisät.Substring(0, n + 1)

@@ -90,10 +90,10 @@ Partial Public Class frmVerkkotiliote
                 ' contains "/ ".
                 If rivi.Substring(rivi.Length - 3, 1) = "," And rivi.Contains("/ ") Then
 
-                    ' InStr is 1-based, so mj is the 0-based index just after the dot, and the
-                    ' five characters taken start with the year. The line must contain "."
-                    ' followed by txtVuosi.
-                    Dim mj As Integer = InStr(rivi, "." & txtVuosi.Text)
+                    ' InStrRev is 1-based, so mj is the 0-based index just after the last dot
+                    ' before the amount, and the five characters taken start with the year,
+                    ' whichever year that is.
+                    Dim mj As Integer = InStrRev(rivi, ".", InStrRev(rivi, " "))
 
                     t_sel = rivi.Substring(mj).Substring(0, 5)
 
@@ -117,7 +117,7 @@ Partial Public Class frmVerkkotiliote
 
                     ' And binds tighter than Or, so the scan stops at either a transaction line or
                     ' the total line.
-                    Do While porautus < UBound(rivit) And Not (mutrjono.Substring(mutrjono.Length - 3, 1) = "," And mutrjono.Contains("/ ") Or mutrjono.StartsWith("LASKU YHTEENSÄ"))
+                    Do While porautus < UBound(rivit) And Not (mutrjono.Length > 3 AndAlso mutrjono.Substring(mutrjono.Length - 3, 1) = "," And mutrjono.Contains("/ ") Or mutrjono.StartsWith("LASKU YHTEENSÄ"))
                         porautus += 1
                         mutrjono = yhteiset.ilmanRivinvaihtoja(rivit(porautus))
                     Loop
@@ -550,7 +550,7 @@ Partial Public Class frmVerkkotiliote
                 pvm = pvm.Substring(6, 2) & "." &
                       pvm.Substring(4, 2) & "." & pvm.Substring(0, 4)
 
-                Dim rivin_selite As String = s.selite.ToString
+                Dim rivin_selite As String = If(s.selite, "")
                 Dim maara As String = ""
 
                 Dim selvite As String

@@ -40,13 +40,15 @@ Partial Public Class frmVerkkotiliote
                     Dim ms As Integer = InStr(Rivit(i), " " & lask & " ", CompareMethod.Binary)
 
                     Selite = Rivit(i).Substring(0, ms - 1).Trim
-                    D = Rivit(i).Substring(ms + 2).Trim
+                    D = Rivit(i).Substring(ms + lask.ToString.Length + 1).Trim
+                    LS_selite = ""
 
 
                     ' Needs i > 0. "Kirjauspäivä " is 13 characters, so the next six are the day
-                    ' and month. "xx.xx." marks a row whose date has to be filled in by hand.
+                    ' and month, and the year comes from txtVuosi as in the other layouts.
+                    ' "xx.xx." marks a row whose date has to be filled in by hand.
                     If Rivit(i - 1).StartsWith("Kirjauspäivä ") Then
-                        Pvm = Rivit(i - 1).Substring(13, 6)
+                        Pvm = Rivit(i - 1).Substring(13, 6) & txtVuosi.Text
                     Else
                         Pvm = "xx.xx."
                     End If
@@ -195,7 +197,7 @@ Kirjaus:
 
                 ' Only rows whose first field looks like "31.01.2017", with dots at indexes 2 and
                 ' 5, are taken as transactions.
-                If R(0).Substring(2, 1) = "." And R(0).Substring(5, 1) = "." Then
+                If R(0).Length > 5 AndAlso R(0).Substring(2, 1) = "." AndAlso R(0).Substring(5, 1) = "." Then
 
                     Pvm = R(0)
                     Selite = R(4)
@@ -326,9 +328,10 @@ Kirjaus:
             If Rivi.Length < 10 Then Continue For
 
             Pvm = Rivi.Substring(0, 10).Trim
-            ' Drops the last character of the line. With CRLF text this is the CR left by
-            ' Split(vbLf).
-            D = Rivi.Substring(10, Rivi.Length - 11)
+            ' Drops the CR that Split(vbLf) leaves at the end of a CRLF line. Lines too short to
+            ' hold more than the date and a few characters are skipped.
+            D = Rivi.Substring(10).Replace(vbCr, "")
+            If Len(D) <= 4 Then Continue For
 
 
 
@@ -595,7 +598,7 @@ Kirjaus:
 
 
             Dim Rivi As String = Rivit(i)
-            If Rivi.Length < 10 Then Continue For
+            If Rivi.Length < 12 Then Continue For
 
             Pvm = Rivi.Substring(0, 10).Trim
             ' Index 12 skips the ten date characters and the two characters after them.
@@ -659,7 +662,7 @@ Kirjaus:
 
 
             Dim Rivi As String = Rivit(i)
-            If Rivi.Length < 10 Then Continue For
+            If Rivi.Length < 12 Then Continue For
 
             Pvm = Rivi.Substring(0, 10).Trim
             D = Rivi.Substring(12, Rivi.Length - 12)
@@ -717,14 +720,15 @@ Kirjaus:
 
             D = Rivi.Trim
 
-            ' Longer runs are replaced first. If two spaces went first, a five-space gap would
-            ' become two separators and a space, which shifts the field indexes.
+            ' Longer runs are replaced first. A gap of more than six spaces still becomes several
+            ' separators in a row; the empty fields between them are dropped, so every gap is one
+            ' field break.
             D = fe_KorvaaMerkki(D, "     ", Chr(255))
             D = fe_KorvaaMerkki(D, "    ", Chr(255))
             D = fe_KorvaaMerkki(D, "   ", Chr(255))
             D = fe_KorvaaMerkki(D, "  ", Chr(255))
 
-            Dim texts() = D.Split(Chr(255))
+            Dim texts() = D.Split(New Char() {Chr(255)}, StringSplitOptions.RemoveEmptyEntries)
 
             Dim S1 As String = texts(0).Trim
             Dim S2 As String = ""
@@ -815,8 +819,9 @@ Kirjaus:
         Dim Rivit() As String = S.Split(vbLf)
 
         ' Pairs are counted from the last line, so the last pasted line must be an amount line.
-        ' The line above it carries the date and description fields.
-        For i = UBound(Rivit) To 0 Step -2
+        ' The line above it carries the date and description fields. An unpaired first line is
+        ' left out.
+        For i = UBound(Rivit) To 1 Step -2
 
             Dim Selite As String
             Dim LS_selite As String

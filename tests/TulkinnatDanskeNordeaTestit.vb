@@ -38,7 +38,11 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "tilitapahtumat maalaamalla, tyyppi 2", "tulkinnat/nordea/nordea_classic_tapmaal_tyyppi2.txt", "",
                 "5.3.2020|TILISIIRTO|ASIAKAS OY|1910|????|1234,50", "9.3.2020|KORTTIOSTO|KAUPPA AB|????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "tilitapahtumat maalaamalla, tyyppi 2", "tulkinnat/nordea/nordea_classic_tapmaal_tyyppi2_lyhytrivi.txt", "",
+                "5.3.2020|TILISIIRTO|ASIAKAS OY|1910|????|1234,50", "9.3.2020|KORTTIOSTO|KAUPPA AB|????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/nordea/nordea_classic_tapmaal.txt", "",
+                "5.3.2020|ASIAKAS OY|TILISIIRTO|1910|????|1234,50", "9.3.2020|KAUPPA AB|KORTTIOSTO|????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/nordea/nordea_classic_tapmaal_lyhytrivi.txt", "",
                 "5.3.2020|ASIAKAS OY|TILISIIRTO|1910|????|1234,50", "9.3.2020|KAUPPA AB|KORTTIOSTO|????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-muotoinen verkkotiliote maalaamalla", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
@@ -54,17 +58,27 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|OSTOPÄIVÄ 08.03.2020|????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/nordea/nordea_yr_pdf_tiliote_maalaamalla.txt", "",
                 "5.3.2020|ASIAKAS OY|Viite 12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/nordea/nordea_yr_pdf_tiliote_maalaamalla_keskinumero.txt", "",
+                "5.3.2020|ASIAKAS OY|Viite 12344|1910|????|1234,50", "9.3.2020|KORTTIOSTO||????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/nordea/nordea_yr_pdf_tiliote_maalaamalla_sata.txt", "optVainOtot=",
+                "9.3.2020|KORTTIOSTO||????|1910|12,00")>
     <InlineData("Nordea", "Henkilöasiakkaan verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/nordea/nordea_hlo_tapmaal.txt", "",
                 "5.3.2020|ASIAKAS OY|FI98 7654 3210 9876 54|1910|????|1234,50", "9.3.2020|KAUPPA AB||????|1910|12,00")>
     <InlineData("Nordea", "Henkilöasiakkaan verkkopankki", "tapahtumaluettelo ajalta txt", "tulkinnat/nordea/nordea_hlo_tapahtumaluettelo_ajalta_txt.txt", "",
                 "5.3.2020|Asiakas Oy|12344|1910|????|1234,50", "6.3.2020|Sähkö Oy|Sähkölasku maaliskuu|????|1910|45,60")>
+    <InlineData("Nordea", "Henkilöasiakkaan verkkopankki", "tapahtumaluettelo ajalta txt", "tulkinnat/nordea/nordea_hlo_tapahtumaluettelo_ajalta_txt_lyhytkentta.txt", "",
+                "5.3.2020|Asiakas Oy|12344|1910|????|1234,50")>
     <InlineData("Nordea", "Henkilöasiakkaan verkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/nordea/nordea_hlo_pdf_tiliote_maalaamalla.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB||????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "tilitapahtumat maalaamalla", "tulkinnat/nordea/nordea_cn_tapmaal.txt", "",
                 "5.3.2020|ASIAKAS OY||1910|????|1234,50", "9.3.2020|KAUPPA AB||????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "tilitapahtumat maalaamalla", "tulkinnat/nordea/nordea_cn_tapmaal_pitkavali.txt", "",
+                "5.3.2020|ASIAKAS OY||1910|????|1234,50", "9.3.2020|KAUPPA AB||????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "tilitapahtumat maalaamalla, selaintyyppi 2", "tulkinnat/nordea/nordea_cn_tapmaal_selain2.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB||????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "tilitapahtumat maalaamalla, selaintyyppi 3", "tulkinnat/nordea/nordea_cn_tapmaal_selain3.txt", "",
+                "9.3.2020|KAUPPA AB||????|1910|12,00", "5.3.2020|ASIAKAS OY||1910|????|1234,50")>
+    <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "tilitapahtumat maalaamalla, selaintyyppi 3", "tulkinnat/nordea/nordea_cn_tapmaal_selain3_tyhjarivi.txt", "",
                 "9.3.2020|KAUPPA AB||????|1910|12,00", "5.3.2020|ASIAKAS OY||1910|????|1234,50")>
     <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "html-muotoinen verkkotiliote maalaamalla", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>

@@ -22,6 +22,8 @@ Public Class TulkinnatHandelsbankenAktiaTestit
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA|TOIMISTOTARVIKKEET|????|1910|40,00")>
     <InlineData("Handelsbanken", "Henkilöasiakkaan verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/hand/hand_hlo_tapmaal.txt", "",
                 "9.3.2020|KORTTIOSTO|PAPERIKAUPPA|????|1910|40,00", "5.3.2020|VIITESIIRTO|ASIAKAS OY|1910|????|234,50")>
+    <InlineData("Handelsbanken", "Henkilöasiakkaan verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/hand/hand_hlo_tapmaal_lyhytrivi.txt", "",
+                "9.3.2020|KORTTIOSTO|PAPERIKAUPPA|????|1910|40,00", "5.3.2020|VIITESIIRTO|ASIAKAS OY|1910|????|234,50")>
     <InlineData("Handelsbanken", "Henkilöasiakkaan verkkopankki", "tilitapahtumat maalaamalla, selaintyyppi 2", "tulkinnat/hand/hand_hlo_tapmaal_selain_2.txt", "",
                 "9.3.2020|PAPERIKAUPPA||????|1910|40,00", "5.3.2020|ASIAKAS OY||1910|????|234,50")>
     <InlineData("Handelsbanken", "Henkilöasiakkaan verkkopankki", "tilitapahtumat maalaamalla, selaintyyppi 3", "tulkinnat/hand/hand_hlo_tapmaal_selain_3.txt", "",

@@ -30,6 +30,13 @@ Public Class TulkinnatKortitMuutTestit
                 "5.3.2020|K-MARKET KAMPPI HELSINKI||????|****|45,90",
                 "12.3.2020|HOTELLI TORNI HELSINKI||????|****|12,55",
                 "12.3.2020|Nordea Business Card||****|1910|58,45")>
+    <InlineData("Mastercard", "Nordea Business Card", "korttilasku maalaamalla, malli 2", "tulkinnat/kortit/nordea_business_card_2_edellinen_vuosi.txt", "",
+                "28.12.2019|K-MARKET KAMPPI HELSINKI||????|****|45,90",
+                "12.1.2020|HOTELLI TORNI HELSINKI||????|****|12,55",
+                "12.1.2020|Nordea Business Card||****|1910|58,45")>
+    <InlineData("Mastercard", "Nordea Business Card", "korttilasku maalaamalla, malli 2", "tulkinnat/kortit/nordea_business_card_2_tyhjarivi.txt", "",
+                "5.3.2020|K-MARKET KAMPPI HELSINKI||????|****|45,90",
+                "5.3.2020|Nordea Business Card||****|1910|45,9")>
     <InlineData("PayPal", "PayPal", "tapahtumat csv", "tulkinnat/kortit/paypal_csv.txt", "",
                 "12.3.2020|Verkkokauppa Ltd||****|????|45,90", "5.3.2020|Asiakas Oy||????|****|96,80")>
     <InlineData("PayPal", "PayPal", "tapahtumat csv, tyyppi 2", "tulkinnat/kortit/paypal_csv_2.txt", "",
@@ -44,6 +51,8 @@ Public Class TulkinnatKortitMuutTestit
                 "12.3.2020|PayPal nettomyynti|Verkkokauppa Ltd|****|????|45,90")>
     <InlineData("Finvoice", "Finvoice", "Finvoice verkkolasku xml", "tulkinnat/kortit/finvoice.xml", "lblTiedostonimi=@",
                 "5.3.2020|TUOTE-1||????|****|45,90", "15.3.2020|HYVITYS-1||****|????|12,00")>
+    <InlineData("Finvoice", "Finvoice", "Finvoice verkkolasku xml", "tulkinnat/kortit/finvoice_ei_tuotetunnusta.xml", "lblTiedostonimi=@",
+                "5.3.2020|||????|****|45,90")>
     <InlineData("Holvi", "Holvi käyttötili", "Tiliote pdf maalaamalla", "tulkinnat/kortit/holvi_pdf.txt", "",
                 "5.3.2020|Asiakas Oy|12345|1910|????|100,00", "12.3.2020|Paperikauppa Oy|Lasku 55|????|1910|45,90")>
     <InlineData("Holvi", "Holvi käyttötili", "Tiliote pdf maalaamalla, tyyppi 2", "tulkinnat/kortit/holvi_pdf_2.txt", "",
