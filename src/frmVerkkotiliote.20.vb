@@ -20,7 +20,7 @@ Partial Public Class frmVerkkotiliote
 
             aineistorivi_6 = erittelyn_paarivit(laskuri_e_1).Trim
 
-            If aineistorivi_6.Length >= 10 Then
+            If aineistorivi_6.Length >= 12 Then
                 paivays = aineistorivi_6.Substring(0, 10).Trim
 
                 selitys = aineistorivi_6.Substring(12, aineistorivi_6.Length - 12)
@@ -245,7 +245,7 @@ Partial Public Class frmVerkkotiliote
                 laskuri_erat_2 = 1
                 ' The words after the date form the description up to a word starting with "*" or
                 ' up to the last word. The last word is always taken as the amount.
-                Do While Not erat(laskuri_erat_2).Substring(0, 1) = "*" And laskuri_erat_2 < UBound(erat)
+                Do While laskuri_erat_2 < UBound(erat) AndAlso Not erat(laskuri_erat_2).StartsWith("*")
                     tap_2 = tap_2 & " " & erat(laskuri_erat_2)
                     laskuri_erat_2 = laskuri_erat_2 + 1
                 Loop
@@ -338,11 +338,11 @@ Partial Public Class frmVerkkotiliote
                 ' Because rows are read bottom-up, the following lines were already visited. When
                 ' a "Fee: " line follows, it is kept for the fee rows, and the line after it is
                 ' appended to this row's text.
-                If Len(erittelyn_paarivit(laskuri_e_1 + 1)) > 6 Then
+                If laskuri_e_1 < UBound(erittelyn_paarivit) AndAlso Len(erittelyn_paarivit(laskuri_e_1 + 1)) > 6 Then
 
                     If erittelyn_paarivit(laskuri_e_1 + 1).Substring(0, 5) = "Fee: " Then
                         kustp_4 = erittelyn_paarivit(laskuri_e_1 + 1)
-                        aineistorivi_6 = aineistorivi_6 & " " & erittelyn_paarivit(laskuri_e_1 + 2)
+                        If laskuri_e_1 + 2 <= UBound(erittelyn_paarivit) Then aineistorivi_6 = aineistorivi_6 & " " & erittelyn_paarivit(laskuri_e_1 + 2)
                     End If
 
                 End If
@@ -484,7 +484,9 @@ Partial Public Class frmVerkkotiliote
                 selitys = ""
                 tilino_1 = fe_etsiSana(rivi_5, 1, " ").trim
 
-                Do While True
+                ' The search stops at the first pasted line, and the description then stays
+                ' empty when no prefix was found.
+                Do While laskuri_e_1 > 0
 
                     laskuri_e_1 = laskuri_e_1 - 1
                     rivi_5 = erittelyn_paarivit(laskuri_e_1).Trim

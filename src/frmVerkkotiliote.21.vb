@@ -200,7 +200,7 @@ Partial Public Class frmVerkkotiliote
         For Laskuri = UBound(HloLinjat) To 0 Step -1
             HloRivi = HloLinjat(Laskuri)
 
-            If HloRivi.Length < 10 Then Continue For
+            If HloRivi.Length < 12 Then Continue For
 
             Tap = HloRivi.Substring(0, 10).Trim
 
@@ -269,7 +269,7 @@ Partial Public Class frmVerkkotiliote
         For Laskuri = UBound(HloLinjat) To 0 Step -1
             HloRivi = HloLinjat(Laskuri)
 
-            If HloRivi.Length < 10 Then Continue For
+            If HloRivi.Length < 12 Then Continue For
 
             Tap = HloRivi.Substring(0, 10).Trim
 
@@ -283,10 +283,6 @@ Partial Public Class frmVerkkotiliote
             Dim apulisa() As String = Selite.Split(Chr(255))
 
             Dim Saaja As String = ""
-            ' Saaja is every field but the last two, each followed by a space.
-            For I = 0 To UBound(apulisa) - 2
-                Saaja = Saaja & apulisa(I).Trim & " "
-            Next
 
             Dim Summa As String = apulisa(UBound(apulisa))
             Dim Maksaja As String
@@ -301,6 +297,10 @@ Partial Public Class frmVerkkotiliote
                 N -= 1
                 Etsi = apulisa(N)
             Loop
+            ' Saaja is every field before the payer, each followed by a space.
+            For I = 0 To N - 1
+                Saaja = Saaja & apulisa(I).Trim & " "
+            Next
 
             Maksaja = Etsi
 
@@ -617,8 +617,9 @@ Partial Public Class frmVerkkotiliote
         Do While tap > 4
             Dim tapp As Integer = tap
             Dim rivi As String = lin(tapp) & "      "
-            ' Either a dot at position 2 or a dot at position 5 ends this search.
-            Do While Not (rivi.Substring(2, 1) = ".") And Not (rivi.Substring(5, 1) = ".")
+            ' Either a dot at position 2 or a dot at position 5 ends this search, or else the
+            ' first line, which then ends the loop below.
+            Do While tapp > 0 And Not (rivi.Substring(2, 1) = ".") And Not (rivi.Substring(5, 1) = ".")
                 tapp -= 1
                 rivi = lin(tapp) & "      "
             Loop

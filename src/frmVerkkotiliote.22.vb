@@ -299,13 +299,16 @@ Partial Public Class frmVerkkotiliote
                     pp = ilmanRivinvaihtoja(taulu(i + 11))
 
 
+                ' A three-line block has no fourth-last line, and line i + 5 lies beyond it. The
+                ' date line taken as the amount has no comma, so the comma search below finds the
+                ' amount and the payee.
                 Case Else
-                    pv = ilmanRivinvaihtoja(taulu(i + 5))
-                    pp_o = ilmanRivinvaihtoja(taulu(i + rnro - 4))
+                    If rnro > 3 Then pv = ilmanRivinvaihtoja(taulu(i + 5))
+                    If rnro > 3 Then pp_o = ilmanRivinvaihtoja(taulu(i + rnro - 4))
                     pp = ilmanRivinvaihtoja(taulu(i + rnro - 3))
             End Select
 
-            If pp_o.Trim = "" Then
+            If pp_o.Trim = "" And rnro > 3 Then
                 apu = 4
                 Do While rnro - apu > 5 And ilmanRivinvaihtoja(taulu(i + rnro - apu)).Trim = ""
                     apu += 1
@@ -404,7 +407,7 @@ Partial Public Class frmVerkkotiliote
         Do While i > 4
             apu = i
             pp_o = taulu(apu) & "      "
-            Do While pp_o.Substring(2, 1) <> "." And pp_o.Substring(5, 1) <> "."
+            Do While apu > 0 And pp_o.Substring(2, 1) <> "." And pp_o.Substring(5, 1) <> "."
                 apu = apu - 1
                 pp_o = taulu(apu) & "      "
             Loop
@@ -499,7 +502,7 @@ Partial Public Class frmVerkkotiliote
         Do While i > 4
             apu = i
             pp_o = taulu(apu) & "      "
-            Do While (pp_o.Substring(2, 1) <> "." And pp_o.Substring(5, 1) <> ".") Or Val(pp_o) = 0
+            Do While apu > 0 And ((pp_o.Substring(2, 1) <> "." And pp_o.Substring(5, 1) <> ".") Or Val(pp_o) = 0)
                 apu = apu - 1
                 pp_o = taulu(apu) & "      "
             Loop

@@ -14,6 +14,10 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "tilitapahtumat maalaamalla, selaintyyppi 4", "tulkinnat/danske/danske_business_tapmaal_selain4.txt", "",
                 "5.3.2020|ASIAKAS OY||1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "tilitapahtumat maalaamalla, selaintyyppi 4", "tulkinnat/danske/danske_business_tapmaal_selain4_kolmerivia.txt", "",
+                "5.3.2020|ASIAKAS OY||1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "tilitapahtumat maalaamalla, selaintyyppi 4", "tulkinnat/danske/danske_business_tapmaal_selain4_kesken.txt", "",
+                "5.3.2020|ASIAKAS OY||1910|????|1234,50")>
     <InlineData("Danske Bank", "Business Online", "tilitapahtumat tiedostoon csv, tyyppi 2", "tulkinnat/danske/danske_csv_tapa2.txt", "",
                 "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|RF18539007547034|????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "tilitapahtumat tiedostoon csv", "tulkinnat/danske/danske_csv.txt", "",
@@ -55,6 +59,8 @@ Public Class TulkinnatDanskeNordeaTestit
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/nordea/nordea_yr_pdf_tiliote_maalaamalla.txt", "",
                 "5.3.2020|ASIAKAS OY|Viite 12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
     <InlineData("Nordea", "Henkilöasiakkaan verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/nordea/nordea_hlo_tapmaal.txt", "",
+                "5.3.2020|ASIAKAS OY|FI98 7654 3210 9876 54|1910|????|1234,50", "9.3.2020|KAUPPA AB||????|1910|12,00")>
+    <InlineData("Nordea", "Henkilöasiakkaan verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/nordea/nordea_hlo_tapmaal_pvmrivi.txt", "",
                 "5.3.2020|ASIAKAS OY|FI98 7654 3210 9876 54|1910|????|1234,50", "9.3.2020|KAUPPA AB||????|1910|12,00")>
     <InlineData("Nordea", "Henkilöasiakkaan verkkopankki", "tapahtumaluettelo ajalta txt", "tulkinnat/nordea/nordea_hlo_tapahtumaluettelo_ajalta_txt.txt", "",
                 "5.3.2020|Asiakas Oy|12344|1910|????|1234,50", "6.3.2020|Sähkö Oy|Sähkölasku maaliskuu|????|1910|45,60")>

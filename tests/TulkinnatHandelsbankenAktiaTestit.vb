@@ -46,7 +46,13 @@ Public Class TulkinnatHandelsbankenAktiaTestit
                 "5.3.2020|VIITESIIRTO||1910|????|1234,50", "6.3.2020|KORTTIOSTO|PAPERIKAUPPA OY|????|1910|40,00")>
     <InlineData("Aktia", "Verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/aktia/aktia_hlo_tapmaal.txt", "",
                 "5.3.2020|VIITESIIRTO|ASIAKAS OY|1910|????|234,50", "6.3.2020|KORTTIOSTO|PAPERIKAUPPA OY|????|1910|40,00")>
+    <InlineData("Aktia", "Verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/aktia/aktia_hlo_tapmaal_pvmrivi.txt", "",
+                "5.3.2020|VIITESIIRTO|ASIAKAS OY|1910|????|234,50", "6.3.2020|KORTTIOSTO|PAPERIKAUPPA OY|????|1910|40,00")>
     <InlineData("Aktia", "Verkkopankki", "etsi tilitapahtumat, maalaamalla", "tulkinnat/aktia/aktia_hlo_etsitapmaal.txt", "",
+                "5.3.2020|ASIAKAS OY |VIITESIIRTO|1910|????|234,50", "6.3.2020|PAPERIKAUPPA OY |KORTTIOSTO|????|1910|40,00")>
+    <InlineData("Aktia", "Verkkopankki", "etsi tilitapahtumat, maalaamalla", "tulkinnat/aktia/aktia_hlo_etsitapmaal_ryhmat.txt", "",
+                "5.3.2020|ASIAKAS OY |VIITESIIRTO|1910|????|1234,50", "6.3.2020|PAPERIKAUPPA OY |KORTTIOSTO|????|1910|40,00")>
+    <InlineData("Aktia", "Verkkopankki", "etsi tilitapahtumat, maalaamalla", "tulkinnat/aktia/aktia_hlo_etsitapmaal_pvmrivi.txt", "",
                 "5.3.2020|ASIAKAS OY |VIITESIIRTO|1910|????|234,50", "6.3.2020|PAPERIKAUPPA OY |KORTTIOSTO|????|1910|40,00")>
     <InlineData("Aktia", "Verkkopankki", "tiliote tekstitiedostona", "tulkinnat/aktia/aktia_yr_tiliote_txt.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|KORTTIOSTO|PAPERIKAUPPA OY HELSINKI|????|1910|40,00")>
@@ -63,6 +69,8 @@ Public Class TulkinnatHandelsbankenAktiaTestit
     <InlineData("S-Pankki", "Verkkopankki", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/aktia/spankki_hlo_tiliote_pdf_tyyppi2.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA||????|1910|40,00")>
     <InlineData("S-Pankki", "Verkkopankki", "VISA pdf-laskun tapahtumat maalaamalla", "tulkinnat/aktia/spankki_hlo_visa_pdf_tapmaal.txt", "",
+                "5.3.2020|PAPERIKAUPPA OY HELSINKI||????|****|40,00", "10.3.2020|SUORITUS KIITOS||****|????|500,00")>
+    <InlineData("S-Pankki", "Verkkopankki", "VISA pdf-laskun tapahtumat maalaamalla", "tulkinnat/aktia/spankki_hlo_visa_pdf_tapmaal_valit.txt", "",
                 "5.3.2020|PAPERIKAUPPA OY HELSINKI||????|****|40,00", "10.3.2020|SUORITUS KIITOS||****|????|500,00")>
     <InlineData("POP", "Yritysverkkopalvelu", "html-muotoinen verkkotiliote maalaamalla", "tulkinnat/aktia/pop_yr_html.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS OY||1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA OY||????|1910|40,00")>

@@ -96,8 +96,17 @@ Public Class TulkinnatKortitMuutTestit
                 "20.3.2020|Supplier Inc||????|****|98,50",
                 "20.3.2020|Fee||????|****|1.50",
                 "5.3.2020|Asiakas Oy||1910|????|240.00")>
+    <InlineData("Revolut", "Revolut Business", "Transaction Statement", "tulkinnat/muut/revolut_transaction_statement_viimeinen_rivi.txt", "",
+                "12.3.2020|Paperi Oy||????|1910|310.50", "5.3.2020|Asiakas Oy||1910|????|240.00")>
+    <InlineData("Revolut", "Revolut Business", "Transaction Statement (Fee omalle rivilleen)", "tulkinnat/muut/revolut_transaction_statement_fee_viimeisena.txt", "",
+                "20.3.2020|Supplier Inc||****|1910|100.00",
+                "20.3.2020|Supplier Inc||????|****|98,50",
+                "20.3.2020|Fee||????|****|1.50",
+                "5.3.2020|Asiakas Oy||1910|????|240.00")>
     <InlineData("TransferWise", "TransferWise", "EUR statement", "tulkinnat/muut/transferwise_eur_statement.txt", "",
                 "12.3.2020|Paperi Oy||????|1910|310.50", "5.3.2020|Asiakas Oy||1910|????|240.00")>
+    <InlineData("TransferWise", "TransferWise", "EUR statement", "tulkinnat/muut/transferwise_eur_statement_tuntematon.txt", "",
+                "12.3.2020|Paperi Oy||????|1910|310.50", "5.3.2020|||1910|????|91.00")>
     <InlineData("Evelia", "Ostolaskupäiväkirja", "pdf Ostopäiväkirja", "tulkinnat/muut/evelia_pdf_ostopaivakirja.txt", "txtOstovelkatili=2871",
                 "5.3.2020|Paperi Oy||????|2871|1240,00")>
     <InlineData("Evelia", "Myyntilaskupäiväkirja", "pdf Laskupäiväkirja", "tulkinnat/muut/evelia_pdf_laskupaivakirja.txt", "txtMyyntisaamistili=1700",

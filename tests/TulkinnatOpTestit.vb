@@ -11,9 +11,13 @@ Public Class TulkinnatOpTestit
                 "5.3.2020|NETS lasku|1234561|1910|????|100,00", "5.3.2020|NETS hyvityslasku|1234587|????|1910|30,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tilitapahtumat maalaamalla", "tulkinnat/op/yr_tapmaal.txt", "",
                 "9.3.2020|FI98 7654 3210 9876 54|PAPERIKAUPPA OY|????|1910|40,00", "5.3.2020|FI12 3456 7890 1234 56|ASIAKAS OY|1910|????|1234,50")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tilitapahtumat maalaamalla", "tulkinnat/op/yr_tapmaal_otsikot.txt", "",
+                "9.3.2020|FI98 7654 3210 9876 54|PAPERIKAUPPA OY|????|1910|40,00", "5.3.2020|FI12 3456 7890 1234 56|ASIAKAS OY|1910|????|1234,50")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tilitapahtumat maalaamalla, selaintyyppi 2", "tulkinnat/op/yr_tapmaal_selain2.txt", "",
                 "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00", "5.3.2020|ASIAKAS OY|Viite: 12344|1910|????|234,50")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tilitapahtumat maalaamalla, selaintyyppi 3", "tulkinnat/op/yr_tapmaal_selain3.txt", "",
+                "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00", "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tilitapahtumat maalaamalla, selaintyyppi 3", "tulkinnat/op/yr_tapmaal_selain3_otsikot.txt", "",
                 "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00", "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tilitapahtumat csv", "tulkinnat/op/tapahtumat_csv.txt", "",
                 "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00", "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
@@ -50,6 +54,8 @@ Public Class TulkinnatOpTestit
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tapahtumat Kultalinkistä, tab-eroteltu", "tulkinnat/op/kultalinkki_tab.txt", "",
                 "5.3.2020|ASIAKAS OY|00000000000000012345|1910|????|1234,50", "6.3.2020|KAUPPA OY||????|1910|45,20")>
     <InlineData("OP", "OP-verkkopalvelu", "tilitapahtumat maalaamalla", "tulkinnat/op/hlo_tapmaal.txt", "",
+                "6.3.2020|KAUPPA OY|Lasku 123|????|1910|45,20", "5.3.2020|ASIAKAS OY|Viite: 00000000000000012345|1910|????|1234,50")>
+    <InlineData("OP", "OP-verkkopalvelu", "tilitapahtumat maalaamalla", "tulkinnat/op/hlo_tapmaal_otsikot.txt", "",
                 "6.3.2020|KAUPPA OY|Lasku 123|????|1910|45,20", "5.3.2020|ASIAKAS OY|Viite: 00000000000000012345|1910|????|1234,50")>
     <InlineData("OP", "OP-verkkopalvelu", "tilitapahtumat maalaamalla, selaintyyppi 2", "tulkinnat/op/hlo_tapmaal_selain2.txt", "",
                 "6.3.2020|KAUPPA OY||????|1910|45,20", "5.3.2020|ASIAKAS OY||1910|????|1234,50")>
