@@ -190,6 +190,7 @@ Partial Public Class frmVerkkotiliote
             If latraukset.Count > 1 Then
 
                 p = node.Elements(namspce & "BookgDt").Elements(namspce & "Dt").Value
+                If p Is Nothing Then p = node.Elements(namspce & "BookgDt").Elements(namspce & "DtTm").Value
 
                 ' YYYY-MM-DD becomes DD.MM.YYYY: characters 8-9 give the day, 5-6 the month and
                 ' 0-3 the year.
@@ -215,6 +216,7 @@ Partial Public Class frmVerkkotiliote
 
                 For Each latraus In latraukset
                     p = node.Elements(namspce & "BookgDt").Elements(namspce & "Dt").Value
+                    If p Is Nothing Then p = node.Elements(namspce & "BookgDt").Elements(namspce & "DtTm").Value
                     p = p.Substring(8, 2) & "." & p.Substring(5, 2) & "." & p.Substring(0, 4)
                     Dim kielx As String
                     kieli = ""
@@ -256,6 +258,7 @@ Partial Public Class frmVerkkotiliote
                 Next
             Else
                 p = node.Elements(namspce & "BookgDt").Elements(namspce & "Dt").Value
+                If p Is Nothing Then p = node.Elements(namspce & "BookgDt").Elements(namspce & "DtTm").Value
                 p = p.Substring(8, 2) & "." & p.Substring(5, 2) & "." & p.Substring(0, 4)
                 Dim kielx As String
                 Dim kieli As String

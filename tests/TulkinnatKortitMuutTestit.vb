@@ -75,6 +75,9 @@ Public Class TulkinnatKortitMuutTestit
     <InlineData("XML-tiliote", "camt.053", "camt.053", "tulkinnat/muut/camt053_ilman_txdtls.xml", "",
                 "5.3.2020|Asiakas Oy|12344|1910|????|125.50", "6.3.2020||PALVELUMAKSU|????|1910|2.50",
                 "9.3.2020|Paperikauppa|Toimistotarvikkeet|????|1910|40.00")>
+    <InlineData("XML-tiliote", "camt.053", "camt.053", "tulkinnat/muut/camt053_pvm_ja_aika.xml", "",
+                "5.3.2020|Asiakas Oy|12344|1910|????|125.50", "9.3.2020|MAKSUT||****|1910|60.00",
+                "9.3.2020|Paperikauppa|Toimistotarvikkeet|????|****|40.00", "9.3.2020|Kauppa Oy|Lasku 12|????|****|20.00")>
     <InlineData("TITO", "TITO", "TITO", "tulkinnat/muut/tito.txt", "",
                 "5.3.2020|ASIAKAS OY                         |12344|1910|????|125,50",
                 "9.3.2020|PAPERIKAUPPA                       |KORTTIOSTO                         |????|1910|40,00")>
