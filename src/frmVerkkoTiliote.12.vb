@@ -96,7 +96,7 @@ Partial Public Class frmVerkkotiliote
             ' Only lines led by the expected transaction number count, e.g. tnr 12 needs a line
             ' starting "12 ". tnr advances only when a row is added, so numbers must run on from 1
             ' without gaps, and a missing number stops every later match.
-            If Rivit(Rivi).Substring(0, tnr.ToString.Length + 1) = tnr.ToString & " " Then
+            If Rivit(Rivi).StartsWith(tnr.ToString & " ") Then
                 Dim VeroTosite As String = Rivit(Rivi - 2).Trim
                 ' The reference is two lines above when it starts with a number from 700 to 799,
                 ' otherwise three lines above.
@@ -219,7 +219,7 @@ Partial Public Class frmVerkkotiliote
                 ' at 6, e.g. "05.03. ".
                 Do Until Rivi >= UBound(Rivit) Or (RS.Substring(2, 1) = "." And RS.Substring(5, 1) = "." And RS.Substring(6, 1) = " ")
                     Rivi += 1
-                    RS = yhteiset.ilmanRivinvaihtoja(Rivit(Rivi)) & "      "
+                    RS = yhteiset.ilmanRivinvaihtoja(Rivit(Rivi)) & "       "
                 Loop
             Else
                 ' In this mode "05.03 " is accepted as well as "05.03.".
@@ -241,15 +241,15 @@ Partial Public Class frmVerkkotiliote
             Else
                 If Englishiqa Then
                     RSS = yhteiset.ilmanRivinvaihtoja(Rivit(kolmasrivi)) & "              "
-                    ' The block ends at a "0" line, a deposits total line, or the next transaction
-                    ' start. The 14-space padding keeps Substring(0, 14) in range.
-                    Do Until RSS = "0              " Or RSS = Chr(9) & "0              " Or RSS.Substring(0, 14) = "Panot yhteensä" Or RSS.Substring(0, 14) = "Total Deposits" Or (RSS.Substring(2, 1) = "." And RSS.Substring(5, 1) = "." And RSS.Substring(6, 1) = " ")
+                    ' The block ends at a "0" line, a deposits total line, the next transaction
+                    ' start, or the last line. The 14-space padding keeps Substring(0, 14) in range.
+                    Do Until kolmasrivi >= UBound(Rivit) Or RSS = "0              " Or RSS = Chr(9) & "0              " Or RSS.Substring(0, 14) = "Panot yhteensä" Or RSS.Substring(0, 14) = "Total Deposits" Or (RSS.Substring(2, 1) = "." And RSS.Substring(5, 1) = "." And RSS.Substring(6, 1) = " ")
                         kolmasrivi += 1
                         RSS = yhteiset.ilmanRivinvaihtoja(Rivit(kolmasrivi)) & "              "
                     Loop
                 Else
                     RSS = yhteiset.ilmanRivinvaihtoja(Rivit(kolmasrivi)) & "              "
-                    Do Until RSS = "0              " Or RSS = Chr(9) & "0              " Or RSS.Substring(0, 14) = "Panot yhteensä" Or RSS.Substring(0, 14) = "Total Deposits" Or (RSS.Substring(2, 1) = "." And (RSS.Substring(5, 1) = "." Or RSS.Substring(5, 1) = " "))
+                    Do Until kolmasrivi >= UBound(Rivit) Or RSS = "0              " Or RSS = Chr(9) & "0              " Or RSS.Substring(0, 14) = "Panot yhteensä" Or RSS.Substring(0, 14) = "Total Deposits" Or (RSS.Substring(2, 1) = "." And (RSS.Substring(5, 1) = "." Or RSS.Substring(5, 1) = " "))
                         kolmasrivi += 1
                         RSS = yhteiset.ilmanRivinvaihtoja(Rivit(kolmasrivi)) & "              "
                     Loop
@@ -409,12 +409,12 @@ Partial Public Class frmVerkkotiliote
 
                 ' In this mode only FI followed by digits moves the texts one line down; SE and
                 ' "REF:" are not checked.
-                If Tosite.StartsWith("FI") And fe_vainNumeroita(SisainenTrim(Tosite.Substring(2))) Then
+                If Tosite.StartsWith("FI") AndAlso fe_vainNumeroita(SisainenTrim(Tosite.Substring(2))) Then
                     If Not rivimaara = 3 Then
                         Tosite = ilmanRivinvaihtoja(Rivit(Rivi + 4))
                         Selite = ilmanRivinvaihtoja(Rivit(Rivi + 5))
                     Else
-                        Tosite = RS.Substring(18, Rivit(Rivi + 1).Length - 18 - Viite.Length - 1).Trim
+                        Tosite = RS.Substring(18, RS.Length - 18 - Viite.Length - 1).Trim
                         Selite = ""
                         Dim Pohdinta As Integer = fe_cposr(Tosite, " ")
                         Tosite = Tosite.Substring(0, Pohdinta).Trim

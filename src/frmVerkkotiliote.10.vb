@@ -100,9 +100,13 @@ Partial Public Class frmVerkkotiliote
 
                     If Tosite.Substring(Tosite.Length - 3, 1) = "." Then
                         ' Inserts the century from the first two characters of txtVuosi.
-                        ' "03.07.17" with txtVuosi "2017" becomes "03.07.2017". txtVuosi needs at
-                        ' least two characters here or Substring throws.
-                        Tosite = Tosite.Substring(0, 6) + txtVuosi.Text.Substring(0, 2) + Tosite.Substring(6, 2)
+                        ' "03.07.17" with txtVuosi "2017" becomes "03.07.2017". A blank or
+                        ' one-character txtVuosi falls back to the century "20".
+                        If Len(Trim(txtVuosi.Text)) < 2 Then
+                            Tosite = Tosite.Substring(0, 6) + "20" + Tosite.Substring(6, 2)
+                        Else
+                            Tosite = Tosite.Substring(0, 6) + txtVuosi.Text.Substring(0, 2) + Tosite.Substring(6, 2)
+                        End If
 
                         '------------------------------------------------------------------------
                         '-------------------    TiliNumerot        ------------------------------
@@ -149,7 +153,7 @@ Partial Public Class frmVerkkotiliote
                             Selite = Selite.Trim
                             ' A trailing "/" plus one character is removed, so "KAUPPA /1" becomes
                             ' "KAUPPA".
-                            If Selite.Substring(Selite.Length - 2, 1) = "/" Then Selite = Selite.Substring(0, Selite.Length - 2).Trim
+                            If Selite.Length > 1 AndAlso Selite.Substring(Selite.Length - 2, 1) = "/" Then Selite = Selite.Substring(0, Selite.Length - 2).Trim
                         End If
 
 
@@ -341,8 +345,10 @@ NextRivi:
         Dim Arvo As Long
 
         Dim Arr() As String
-        Dim Arr2() As String
-        Dim Arr3() As String
+        ' Empty until a line is copied, so with no line copied UBound gives -1 and the loops
+        ' below do nothing.
+        Dim Arr2() As String = {}
+        Dim Arr3() As String = {}
         Dim RiviSanat() As String
         Dim SeliteSanat() As String
         Dim Row As Integer
@@ -506,7 +512,7 @@ NextRivi:
                                 Selite = Selite & SeliteSanat(i2) & " "
                             Next
                             Selite = Selite.Trim
-                            If Selite.Substring(Selite.Length - 2, 1) = "/" Then Selite = Selite.Substring(0, Selite.Length - 2).Trim
+                            If Selite.Length > 1 AndAlso Selite.Substring(Selite.Length - 2, 1) = "/" Then Selite = Selite.Substring(0, Selite.Length - 2).Trim
                         End If
 
 

@@ -31,7 +31,7 @@ Partial Public Class frmVerkkotiliote
         ' A transaction starts on a line whose first six characters pass through vainNumerot
         ' unchanged, followed by a space. The first six characters become the date, so "150324
         ' ..." gives "15.03.24".
-        Do While (rivi.Substring(0, 6) <> vainNumerot(rivi.Substring(0, 6))) Or (rivi.Substring(6, 1) <> " ")
+        Do While (rivilaskuri < UBound(rivit)) And ((rivi.Substring(0, 6) <> vainNumerot(rivi.Substring(0, 6))) Or (rivi.Substring(6, 1) <> " "))
             rivilaskuri += 1
             rivi = ilmanRivinvaihtoja(rivit(rivilaskuri)) & "          "
         Loop
@@ -163,7 +163,7 @@ Partial Public Class frmVerkkotiliote
         rivilaskuri = 0
         rivi = ilmanRivinvaihtoja(rivit(rivilaskuri)) & "                                   "
         ' Unlike the method above, a "702 Laskujen maksupalvelu" line also starts a block.
-        Do While ((rivi.Substring(0, 6) <> vainNumerot(rivi.Substring(0, 6))) Or (rivi.Substring(6, 1) <> " ")) And Not rivi.Contains("702 Laskujen maksupalvelu")
+        Do While (rivilaskuri < UBound(rivit)) And ((rivi.Substring(0, 6) <> vainNumerot(rivi.Substring(0, 6))) Or (rivi.Substring(6, 1) <> " ")) And Not rivi.Contains("702 Laskujen maksupalvelu")
             rivilaskuri += 1
             rivi = ilmanRivinvaihtoja(rivit(rivilaskuri)) & "                                   "
         Loop
@@ -310,10 +310,10 @@ Partial Public Class frmVerkkotiliote
         Dim tarista_sivu As Boolean
 
         rivit = txtLahdeAineisto.Text.Split(Chr(10))
-        rivilaskuri = -1
+        rivilaskuri = 0
 
-        Do While (rivilaskuri < UBound(rivit))
-            RiviLaskuri2 = rivilaskuri + 1
+        Do While (rivilaskuri <= UBound(rivit))
+            RiviLaskuri2 = rivilaskuri
             TamaRivi = rivit(RiviLaskuri2) & "                            "
             ' A transaction line has dots at positions 2, 5, 13 and 16, as in "01.02.2024
             ' 01.02.2024". The 28 spaces added keep position 16 inside the string.
@@ -321,7 +321,8 @@ Partial Public Class frmVerkkotiliote
                 RiviLaskuri2 += 1
                 TamaRivi = rivit(RiviLaskuri2) & "                            "
             Loop
-            If RiviLaskuri2 = UBound(rivit) Then Exit Do
+            ' The scan stops on the last line without testing it, so that line is tested here.
+            If RiviLaskuri2 = UBound(rivit) And ((TamaRivi.Substring(2, 1) <> ".") Or (TamaRivi.Substring(5, 1) <> ".") Or (TamaRivi.Substring(13, 1) <> ".") Or (TamaRivi.Substring(16, 1) <> ".")) Then Exit Do
             rivilaskuri = RiviLaskuri2
             tamapvm = rivit(rivilaskuri).Substring(0, 10)
             ekasumma = rivit(rivilaskuri)

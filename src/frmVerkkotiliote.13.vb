@@ -89,7 +89,7 @@ Partial Public Class frmVerkkotiliote
                 ' is evaluated.
                 While intI < UBound(strUlosRivit) And (strTap.Substring(2, 1) <> "." Or strTap.Substring(5, 1) <> "." Or strTap.Substring(6, 1) <> " ")
                     intI = intI + 1
-                    strTap = ilmanRivinvaihtoja(strUlosRivit(intI)) & "      "
+                    strTap = ilmanRivinvaihtoja(strUlosRivit(intI)) & "       "
                 End While
 
             Else
@@ -123,10 +123,10 @@ Partial Public Class frmVerkkotiliote
 
                     strPvRivi = ilmanRivinvaihtoja(strUlosRivit(intJ)) & "              "
 
-                    ' The scan stops at the next start line or at a closing line: "0", a tab then
-                    ' "0", "Panot yhteensä" or "Total Deposits". The 14 padding spaces let
-                    ' Substring(0, 14) run on short lines.
-                    While strPvRivi <> "0              " And Not strPvRivi = vbTab & "0              " And strPvRivi.Substring(0, 14) <> "Panot yhteensä" And strPvRivi.Substring(0, 14) <> "Total Deposits" And (strPvRivi.Substring(2, 1) <> "." Or strPvRivi.Substring(5, 1) <> "." Or strPvRivi.Substring(6, 1) <> " ")
+                    ' The scan stops at the next start line, at a closing line ("0", a tab then
+                    ' "0", "Panot yhteensä" or "Total Deposits") or at the last element. The 14
+                    ' padding spaces let Substring(0, 14) run on short lines.
+                    While intJ < UBound(strUlosRivit) And strPvRivi <> "0              " And Not strPvRivi = vbTab & "0              " And strPvRivi.Substring(0, 14) <> "Panot yhteensä" And strPvRivi.Substring(0, 14) <> "Total Deposits" And (strPvRivi.Substring(2, 1) <> "." Or strPvRivi.Substring(5, 1) <> "." Or strPvRivi.Substring(6, 1) <> " ")
                         intJ = intJ + 1
                         strPvRivi = ilmanRivinvaihtoja(strUlosRivit(intJ)) & "              "
                     End While
@@ -135,7 +135,7 @@ Partial Public Class frmVerkkotiliote
 
                     strPvRivi = ilmanRivinvaihtoja(strUlosRivit(intJ)) & "              "
 
-                    While strPvRivi <> "0              " And Not strPvRivi = vbTab & "0              " And strPvRivi.Substring(0, 14) <> "Panot yhteensä" And strPvRivi.Substring(0, 14) <> "Total Deposits" And (strPvRivi.Substring(2, 1) <> "." Or strPvRivi.Substring(5, 1) <> "." And strPvRivi.Substring(5, 1) <> " ")
+                    While intJ < UBound(strUlosRivit) And strPvRivi <> "0              " And Not strPvRivi = vbTab & "0              " And strPvRivi.Substring(0, 14) <> "Panot yhteensä" And strPvRivi.Substring(0, 14) <> "Total Deposits" And (strPvRivi.Substring(2, 1) <> "." Or strPvRivi.Substring(5, 1) <> "." And strPvRivi.Substring(5, 1) <> " ")
                         intJ = intJ + 1
                         strPvRivi = ilmanRivinvaihtoja(strUlosRivit(intJ)) & "              "
                     End While
@@ -338,12 +338,12 @@ Partial Public Class frmVerkkotiliote
                     End If
 
                     ' Only "FI" followed by digits counts as an account number in this layout.
-                    If (strTarkenne.StartsWith("FI") And EuroYht.fe_vainNumeroita(SisainenTrim(strTarkenne.Substring(2)))) Then
+                    If (strTarkenne.StartsWith("FI") AndAlso EuroYht.fe_vainNumeroita(SisainenTrim(strTarkenne.Substring(2)))) Then
 
                         If intRivit <> 3 Then
                             strTarkenne = ilmanRivinvaihtoja(strUlosRivit(intI + 4))
                         Else
-                            strTarkenne = strTap.Substring(18, strUlosRivit(intI + 1).Length - 18 - strSelite.Length - 1).Trim
+                            strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSelite.Length - 1).Trim
                             intA5 = fe_cposr(strTarkenne, " ")
                             strTarkenne = strTarkenne.Substring(0, intA5).Trim
                         End If
@@ -370,9 +370,8 @@ Partial Public Class frmVerkkotiliote
     End Sub
 
     ''' <summary>
-    ''' Follows tulk_danske_pdf_tyyppi3 step by step. It differs in two places: the block scans also
-    ''' stop at the last element, and in the statement layout the detail comes from the line right
-    ''' after the start line.
+    ''' Follows tulk_danske_pdf_tyyppi3 step by step. It differs in one place: in the statement
+    ''' layout the detail comes from the line right after the start line.
     ''' </summary>
     Public Sub tulk_danske_pdf_tyyppi4()
 
@@ -443,7 +442,7 @@ Partial Public Class frmVerkkotiliote
 
                 While intI < UBound(strUlosRivit) And (strTap.Substring(2, 1) <> "." Or strTap.Substring(5, 1) <> "." Or strTap.Substring(6, 1) <> " ")
                     intI = intI + 1
-                    strTap = ilmanRivinvaihtoja(strUlosRivit(intI)) & "      "
+                    strTap = ilmanRivinvaihtoja(strUlosRivit(intI)) & "       "
                 End While
 
             Else
@@ -658,12 +657,12 @@ Partial Public Class frmVerkkotiliote
                         strTarkenne = strTarkenne.Substring(0, intA4).Trim
                     End If
 
-                    If (strTarkenne.StartsWith("FI") And EuroYht.fe_vainNumeroita(SisainenTrim(strTarkenne.Substring(2)))) Then
+                    If (strTarkenne.StartsWith("FI") AndAlso EuroYht.fe_vainNumeroita(SisainenTrim(strTarkenne.Substring(2)))) Then
 
                         If intRivit <> 3 Then
                             strTarkenne = ilmanRivinvaihtoja(strUlosRivit(intI + 4))
                         Else
-                            strTarkenne = strTap.Substring(18, strUlosRivit(intI + 1).Length - 18 - strSelite.Length - 1).Trim
+                            strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSelite.Length - 1).Trim
                             intA5 = fe_cposr(strTarkenne, " ")
                             strTarkenne = strTarkenne.Substring(0, intA5).Trim
                         End If

@@ -38,12 +38,12 @@ Partial Public Class frmVerkkotiliote
                 ' empty lines. A date line is recognised by dots at index 2 and 5.
                 seurrivi = rivit(ncut) & "          "
                 ' And binds tighter than Or, so the length test inside the parentheses only
-                ' qualifies the space test at index 10. And is not short-circuit, so rivit(ncut +
-                ' 1) is read on every pass and must exist.
+                ' qualifies the space test at index 10. AndAlso reads rivit(ncut + 1) only while
+                ' ncut is below the last index.
                 Do While Not seurrivi.Contains("Tuloste Business Onlinesta") _
                         And Not seurrivi.StartsWith("Danske Bank Oyj") _
-                        And Not rivit(ncut + 1).StartsWith("Rekisteröity") _
                         And ncut < UBound(rivit) _
+                        AndAlso Not rivit(ncut + 1).StartsWith("Rekisteröity") _
                         And (seurrivi.Substring(2, 1) <> "." Or seurrivi.Substring(5, 1) <> "." Or seurrivi.Substring(10, 1) <> " " _
                         And seurrivi.Trim.Length > 10)
                     ncut += 1
@@ -53,8 +53,8 @@ Partial Public Class frmVerkkotiliote
                 ' third from the end, as in "12,50"), nothing is parsed here and control goes
                 ' straight to CLN2.
                 If (seurrivi.Contains("Tuloste Business Onlinesta") Or
-                        (seurrivi.StartsWith("Danske Bank Oyj") And rivit(ncut + 1).StartsWith("Rekisteröity"))) _
-                        And (seurrivi.Trim.Substring(seurrivi.Trim.Length - 3, 1) = ",") Then
+                        (seurrivi.StartsWith("Danske Bank Oyj") AndAlso rivit(ncut + 1).StartsWith("Rekisteröity"))) _
+                        AndAlso (seurrivi.Trim.Substring(seurrivi.Trim.Length - 3, 1) = ",") Then
                     GoTo CLN2
                 End If
                 ' Block length runs from the date line to the line before the next date or footer.
@@ -69,7 +69,7 @@ CLN1:
             If varapvm.Length > 9 Then
                 If (varapvm.Substring(2, 1) = "." And varapvm.Substring(5, 1) = ".") Then
 
-                    uusipvm = rivit(jrno + 1) & "          "
+                    If jrno < UBound(rivit) Then uusipvm = rivit(jrno + 1) & "          " Else uusipvm = "          "
 
                     ' This reads as ylipvm Or (next line is not a date And no page footer
                     ' follows), so once ylipvm is True every date line is parsed as a full block
@@ -77,7 +77,7 @@ CLN1:
                     If ylipvm Or (uusipvm.Substring(2, 1) <> "." Or uusipvm.Substring(5, 1) <> ".") And
                             (Not uusipvm.Contains("Tuloste Business Onlinesta") And
                             Not uusipvm.StartsWith("Danske Bank Oyj") And
-                            Not rivit(jrno + 2).StartsWith("Rekisteröity")) Then
+                            Not (jrno + 2 <= UBound(rivit) AndAlso rivit(jrno + 2).StartsWith("Rekisteröity"))) Then
                         ' The first ten characters are the date. Any text after index 11 goes to
                         ' viesti2.
                         lastp = varapvm.Substring(0, 10) 'pvm
@@ -120,18 +120,19 @@ CLN1:
                         If viesti1 = "" Then viesti1 = rivit(pvmr2 + 1)
 
                         apustr = rivit(tsno) & "          "
-                        apustr2 = rivit(tsno + 1) & "          "
+                        If tsno < UBound(rivit) Then apustr2 = rivit(tsno + 1) & "          " Else apustr2 = "          "
                         apustr3 = rivit(tsno).Trim
 
                         ' When the date line is followed by another date line and does not end in
-                        ' an amount, the message comes from three lines below. If that line is
-                        ' itself a date line, it comes from two lines below.
+                        ' an amount, the message comes from three lines below, if the text reaches
+                        ' that far. If that line is itself a date line, it comes from two lines
+                        ' below.
                         If apustr.Substring(2, 1) = "." And apustr.Substring(5, 1) = "." _
                                 And apustr2.Substring(2, 1) = "." And apustr2.Substring(5, 1) = "." _
                                 And apustr3.Length > 3 Then
-                            If apustr3.Substring(apustr3.Length - 3, 1) <> "," Then
+                            If apustr3.Substring(apustr3.Length - 3, 1) <> "," And tsno + 3 <= UBound(rivit) Then
                                 If Not rivit(tsno + 3).Contains("Tuloste Business Onlinesta") And Not rivit(tsno + 3).StartsWith("Danske Bank Oyj") And
-                                        Not rivit(tsno + 4).StartsWith("Rekisteröity") Then
+                                        Not (tsno + 4 <= UBound(rivit) AndAlso rivit(tsno + 4).StartsWith("Rekisteröity")) Then
                                     viesti1 = rivit(tsno + 3)
                                     strtmp1 = viesti1 & "          "
                                     If strtmp1.Substring(2, 1) = "." And strtmp1.Substring(5, 1) = "." Then
@@ -170,7 +171,7 @@ CLN1:
                                 varapvm = rivit(jrno)
                                 taulu2 = varapvm.Split(" ")
                             End If
-                            varattu1 = taulu2(UBound(taulu2) - 1)
+                            If UBound(taulu2) >= 1 Then varattu1 = taulu2(UBound(taulu2) - 1) Else varattu1 = ""
                             viesti1 = ""
                             For jj = 1 To UBound(taulu2) - 2
                                 viesti1 = viesti1 & " " & taulu2(jj)
@@ -188,7 +189,7 @@ CLN1:
                                 varapvm = rivit(jrno)
                                 taulu2 = varapvm.Split(" ")
                             End If
-                            varattu1 = taulu2(UBound(taulu2) - 1)
+                            If UBound(taulu2) >= 1 Then varattu1 = taulu2(UBound(taulu2) - 1) Else varattu1 = ""
                         End If
 
                         If varattu1.Contains("-") Then
@@ -237,11 +238,11 @@ CLN2:
             ' A following date line that also ends in an amount is a one-line transaction. It is
             ' parsed at CLN1 with a block length of 1, and ylipvm is never set back to False in
             ' this method.
-            If (seurrivi.Trim.Substring(seurrivi.Trim.Length - 3, 1) = ",") And (seurrivi.Substring(2, 1) = ".") And (seurrivi.Substring(5, 1) = ".") Then
+            If seurrivi.Trim.Length > 2 AndAlso (seurrivi.Trim.Substring(seurrivi.Trim.Length - 3, 1) = ",") And (seurrivi.Substring(2, 1) = ".") And (seurrivi.Substring(5, 1) = ".") Then
                 jrno = ncut
                 viesti_sslpit = 1
                 ncut += 1
-                seurrivi = rivit(ncut) & "          "
+                If ncut <= UBound(rivit) Then seurrivi = rivit(ncut) & "          " Else seurrivi = "          "
                 ylipvm = True
                 GoTo CLN1
             Else

@@ -24,12 +24,34 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|VIITESIIRTO ASIAKAS OY||1910|????|1234,50", "9.3.2020|KORTTIOSTO PAPERIKAUPPA||????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_pdf.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|OSTOPÄIVÄ 08.03.|????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_pdf_tyhjarivi.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|OSTOPÄIVÄ 08.03.|????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_pdf_kolmirivinen.txt", "",
+                "5.3.2020|||1910|????|1234,50", "9.3.2020|FI12 3456 7890 1234 56||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_pdf_tiliotteeton.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/danske/danske_pdf_tyyppi2.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/danske/danske_pdf_tyyppi2_pitkaloppu.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|TILISIIRTO|????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/danske/danske_pdf_tyyppi2_yksi.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/danske/danske_pdf_tyyppi2_yksirivinen.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "6.3.2020|KIOSKI OY||????|1910|5,00", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/danske/danske_pdf_tyyppi2_kaksipaivaa.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "6.3.2020|KIOSKI OY||????|1910|5,00", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/danske/danske_pdf_tyyppi2_pvmrivit.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|||1910|????|,")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 3", "tulkinnat/danske/danske_pdf_tyyppi3.txt", "",
                 "5.3.2020|ASIAKAS OY||1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 3", "tulkinnat/danske/danske_pdf_tyyppi3_tyhjarivi.txt", "",
+                "5.3.2020|ASIAKAS OY||1910|????|1234,50", "7.3.2020|FI12 3456 7890 1234 56||????|1910|40,00", "9.3.2020|||????|1910|5,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 3", "tulkinnat/danske/danske_pdf_tyyppi3_tiliotteeton.txt", "",
+                "5.3.2020|ASIAKAS OY||1910|????|1234,50")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 4", "tulkinnat/danske/danske_pdf_tyyppi4.txt", "",
                 "5.3.2020|ASIAKAS OY||1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 4", "tulkinnat/danske/danske_pdf_tyyppi4_tyhjarivi.txt", "",
+                "5.3.2020|ASIAKAS OY||1910|????|1234,50", "7.3.2020|FI12 3456 7890 1234 56||????|1910|40,00", "9.3.2020|||????|1910|5,00")>
     <InlineData("Danske Bank", "Business Online", "tulosta taulukkoon csv", "tulkinnat/danske/danske_taulukkoon_csv.txt", "",
                 "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
     <InlineData("Danske Bank", "Henkilöasiakkaan verkkopankki", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_yksit_pdf.txt", "",

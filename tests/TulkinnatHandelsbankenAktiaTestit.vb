@@ -54,12 +54,16 @@ Public Class TulkinnatHandelsbankenAktiaTestit
                 "5.3.2020|VIITESIIRTO ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA|OSTOT|????|1910|40,00")>
     <InlineData("S-Pankki", "Yritysten verkkopankki", "LähiTapiola päivätyypin pdf-verkkotiliote maalaamalla", "tulkinnat/aktia/spankki_lahitapiola_yr_paivatyypin_pdf.txt", "",
                 "5.3.2020|00000000000000012344|ASIAKAS OY|1910|????|234,50", "6.3.2020|000000000000|PAPERIKAUPPA OY|????|1910|40,00")>
+    <InlineData("S-Pankki", "Yritysten verkkopankki", "LähiTapiola päivätyypin pdf-verkkotiliote maalaamalla", "tulkinnat/aktia/spankki_lahitapiola_yr_paivatyypin_pdf_tyhjarivi.txt", "",
+                "5.3.2020|00000000000000012344|ASIAKAS OY|1910|????|234,50", "6.3.2020|000000000000|PAPERIKAUPPA OY|????|1910|40,00")>
     <InlineData("S-Pankki", "Yritysten verkkopankki", "verkkotiliote pdf maalaamalla", "tulkinnat/aktia/spankki_yr_tiliote_pdf.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "6.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
     <InlineData("S-Pankki", "Verkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/aktia/spankki_hlo_tapmaal.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|234,50", "6.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
     <InlineData("S-Pankki", "Verkkopankki", "verkkotiliote pdf maalaamalla", "tulkinnat/aktia/spankki_hlo_tiliote_pdf.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS OY||1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("S-Pankki", "Verkkopankki", "verkkotiliote pdf maalaamalla", "tulkinnat/aktia/spankki_hlo_tiliote_pdf_perakkain.txt", "",
+                "5.3.2020|VIITESIIRTO ASIAKAS OY||1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA OY||????|1910|40,00", "7.3.2020|PALVELUMAKSU||????|1910|5,00")>
     <InlineData("S-Pankki", "Verkkopankki", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/aktia/spankki_hlo_tiliote_pdf_tyyppi2.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS OY|12344|1910|????|1234,50", "6.3.2020|KORTTIOSTO PAPERIKAUPPA||????|1910|40,00")>
     <InlineData("S-Pankki", "Verkkopankki", "VISA pdf-laskun tapahtumat maalaamalla", "tulkinnat/aktia/spankki_hlo_visa_pdf_tapmaal.txt", "",

@@ -25,6 +25,9 @@ Public Class TulkinnatOpTestit
                 "5.3.2020|106 VIITESIIRTO||1910|????|1234,50", "9.3.2020|106 MAKSUPALVELU||****|1910|100,00", "9.3.2020|PAPERIKAUPPA OY|00000000000000012357|????|****|100,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi D", "tulkinnat/op/yr_tiliote_pdf_tyyppiD.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi D", "tulkinnat/op/yr_tiliote_pdf_tyyppiD_tyhjanimi.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|J|Lasku 1234|????|1910|40,00")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi D", "tulkinnat/op/yr_tiliote_pdf_tyyppiD_yksirivi.txt", "chkTosnoJuokseva=False")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi D2", "tulkinnat/op/yr_tiliote_pdf_tyyppiD2.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi F", "tulkinnat/op/yr_tiliote_pdf_tyyppiF.txt", "",
@@ -41,12 +44,18 @@ Public Class TulkinnatOpTestit
                 "5.3.2020|VIITESIIRTO 00000000000000012345|12345|1910|????|1234,50", "6.3.2020|TILISIIRTO KAUPPA OY|Lasku 123|????|1910|45,20")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 5", "tulkinnat/op/yr_tiliote_pdf_tyyppi5.txt", "",
                 "5.3.2020|ASIAKAS OY|00000000000000012345|1910|????|1234,50", "6.3.2020|KAUPPA OY|Lasku 123|????|1910|45,20")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 5", "tulkinnat/op/yr_tiliote_pdf_tyyppi5_tyhjanimi.txt", "",
+                "5.3.2020|ASIAKAS OY|00000000000000012345|1910|????|1234,50", "6.3.2020|TILIMAKSU|Lasku 123|????|1910|45,20")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 5", "tulkinnat/op/yr_tiliote_pdf_tyyppi5.txt", "txtVuosi=",
+                "5.3.2020|ASIAKAS OY|00000000000000012345|1910|????|1234,50", "6.3.2020|KAUPPA OY|Lasku 123|????|1910|45,20")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 6", "tulkinnat/op/yr_tiliote_pdf_tyyppi6.txt", "",
                 "5.3.2020|ASIAKAS OY|12345|1910|????|1234,50", "6.3.2020|KAUPPA OY|Lasku 123|????|1910|45,20")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tiliote Kultalinkistä maalaamalla", "tulkinnat/op/yr_tiliote_kultalinkki.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS||1910|????|1234,50", "6.3.2020|TILISIIRTO KAUPPA||????|1910|45,20")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tiliote Kultalinkistä maalaamalla", "tulkinnat/op/yr_tiliote_kultalinkki_eitapahtumia.txt", "chkTosnoJuokseva=False")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tiliote Kultalinkistä maalaamalla, sis. maksupalvelu", "tulkinnat/op/yr_tiliote_kultalinkki_maksupalvelu.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS||1910|????|1234,50", "6.3.2020|TILISIIRTO KAUPPA||****|1910|100,00", "6.3.2020|KAUPPA OY|00000000000000054321|????|****|100,00")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tiliote Kultalinkistä maalaamalla, sis. maksupalvelu", "tulkinnat/op/yr_tiliote_kultalinkki_maksupalvelu_eitapahtumia.txt", "chkTosnoJuokseva=False")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tapahtumat Kultalinkistä, tab-eroteltu", "tulkinnat/op/kultalinkki_tab.txt", "",
                 "5.3.2020|ASIAKAS OY|00000000000000012345|1910|????|1234,50", "6.3.2020|KAUPPA OY||????|1910|45,20")>
     <InlineData("OP", "OP-verkkopalvelu", "tilitapahtumat maalaamalla", "tulkinnat/op/hlo_tapmaal.txt", "",
