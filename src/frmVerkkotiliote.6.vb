@@ -27,6 +27,7 @@ Partial Public Class frmVerkkotiliote
             paiva = fe_KorvaaMerkki(paiva, "  ", Chr(255))
             paiva = paiva.Replace(vbTab, Chr(255))
             rtiedot = paiva.Split(Chr(255))
+            If UBound(rtiedot) < 4 Then Continue For
             paiva = rtiedot(0)
             selite = rtiedot(1).Trim
             selite = selite.Replace("'", "")
@@ -83,7 +84,8 @@ Partial Public Class frmVerkkotiliote
             selite = ""
             maararivi = ""
             alku = 0
-            sna = saajaMaksaja.Substring(alku, 1)
+            ' PadRight gives an empty payee field one blank, which ends the loop at once.
+            sna = saajaMaksaja.PadRight(1).Substring(alku, 1)
             ' Leading digits of the payee field become the reference and the rest becomes the
             ' description. The loop stops one character before the end so the next Substring stays
             ' in range.
@@ -383,17 +385,18 @@ Partial Public Class frmVerkkotiliote
         Dim rivi_alku As String
         Dim rtiedot, erapuoliA, erapuoliB, erapuoliC As String()
         Dim tietolajiA, tietolajiB As String
-        ' The loop stops five rows before the end, so the reads at i + 1 to i + 3 stay in range.
-        Do While i < UBound(eratA) - 5
+        ' The last row tried as a start is the fourth from the end, so the reads at i + 1 to i + 3
+        ' stay in range.
+        Do While i < UBound(eratA) - 2
             rivi_alku = eratA(i)
             rivi_alku = rivi_alku.Replace("""", "")
             rtiedot = rivi_alku.Split(";")
 Sama_rivistö:
             ' A transaction starts at a row whose field 0 is a date and where fe_yleisVal of field
             ' 2 is not 0. Other rows are passed over until none is left within range.
-            If yhteiset.fe_isdate(rtiedot(0).Trim) = False Or fe_yleisVal(rtiedot(2)) = 0 Then
+            If yhteiset.fe_isdate(rtiedot(0).Trim) = False OrElse fe_yleisVal(rtiedot(2)) = 0 Then
                 i += 1
-                If i > UBound(eratA) - 5 Then Exit Sub
+                If i > UBound(eratA) - 3 Then Exit Sub
                 rivi_alku = eratA(i)
                 rivi_alku = rivi_alku.Replace("""", "")
                 rtiedot = rivi_alku.Split(";")

@@ -196,8 +196,8 @@ TilioteGosubTilioitteenJalkeen:
                         For k = 0 To Selit1.Length
                             If k >= Selit1.Length Then
                                 'teksti on kaikilta osiltaan numeroita
-                                Selit1 = Rivit(OsumienMaara + 1).Trim
-                                Selit = Rivit(OsumienMaara + 4).Trim
+                                If OsumienMaara + 1 <= UBound(Rivit) Then Selit1 = Rivit(OsumienMaara + 1).Trim
+                                If OsumienMaara + 4 <= UBound(Rivit) Then Selit = Rivit(OsumienMaara + 4).Trim
                                 Exit For
                             End If
                             ' Val of one character is above zero only for 1 to 9, so "0" has to be
@@ -399,7 +399,7 @@ TilioteGosubTilioitteenJalkeen:
                                     End If
                                 End If
                             End If
-                        ElseIf Rivit(siirr + 1).Substring(0, 6).Contains(".") Then
+                        ElseIf (Rivit(siirr + 1) & "      ").Substring(0, 6).Contains(".") Then
                             If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 15"
                             If UBound(rows) >= 2 Then
                                 Selit1 = rows(2)
@@ -409,7 +409,7 @@ TilioteGosubTilioitteenJalkeen:
                                     End If
                                 End If
                             End If
-                        ElseIf Val(Rivit(siirr + 1).Substring(0, 1)) > 0 Then
+                        ElseIf Val((Rivit(siirr + 1) & " ").Substring(0, 1)) > 0 Then
                             If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 16"
                             If UBound(rows) >= 2 Then
                                 Selit1 = rows(2)
@@ -421,8 +421,8 @@ TilioteGosubTilioitteenJalkeen:
                             End If
                         ElseIf Rivit(siirr + 1).ToLower.StartsWith("fi") Then
                             If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 17"
-                            Selit1 = rows(2)
-                            If EuroYht.fe_yleisVal(Selit1) > 0 Then
+                            If UBound(rows) >= 2 Then Selit1 = rows(2)
+                            If EuroYht.fe_yleisVal(Selit1) > 0 AndAlso UBound(rows) >= 3 Then
                                 Selit1 = rows(3)
                             End If
                             ' The single word "LUOTON" is widened to "LUOTON MAKSU".
@@ -441,7 +441,7 @@ TilioteGosubTilioitteenJalkeen:
 
                             ' An "fi" at the very start gives kohta = 1 and does not cut the line.
                             If kohta > 1 Then
-                                Merkki = Selit1.Substring(kohta + 1, 1)
+                                Merkki = (Selit1 & " ").Substring(kohta + 1, 1)
                                 If Merkki = "0" Or Val(Merkki) > 0 Then
                                     Selit1 = Selit1.Substring(0, kohta - 1)
                                     Selit1 = Selit1.Trim
@@ -514,7 +514,7 @@ TilioteGosubTilioitteenJalkeen:
                         For k As Integer = 0 To Selit1.Length
                             If k >= Selit1.Length Then
                                 'teksti on kaikilta osiltaan numeroita
-                                Selit = Rivit(OsumienMaara + 4).Trim
+                                If OsumienMaara + 4 <= UBound(Rivit) Then Selit = Rivit(OsumienMaara + 4).Trim
                                 Exit For
                             End If
                             If Selit1.Substring(k, 1) = "," Or Selit1.Substring(k, 1) = "-" Or Selit1.Substring(k, 1) = "+" Or Selit1.Substring(k, 1) = " " Or Asc(Selit1.Substring(k, 1)) = 160 Or Selit1.Substring(k, 1) = vbTab Or Selit1.Substring(k, 1) = "0" Or Val(Selit1.Substring(k, 1)) > 0 Then

@@ -94,10 +94,12 @@ Partial Public Class frmVerkkotiliote
                         j += 1
                     End If
                 End If
-' Also reached when the header search runs off the end; j then stays on the last line.
+' Also reached when the header search runs off the end; j then stays on the last line, which
+' has no line after it.
 unohtui3:
 
-                apu2 = apu1(j + 1).Trim.Split(" ")
+                apu2 = {""}
+                If j < UBound(apu1) Then apu2 = apu1(j + 1).Trim.Split(" ")
                 Pvm1 = otsikko(0)
 
                 ' A first token shorter than six characters is no date. Stepping back one cancels
@@ -199,8 +201,9 @@ aj13:
                         Dim rakki2 As Integer = 0
                         ' Leading digits, signs, commas, spaces, tabs and non-breaking spaces are
                         ' stripped from the description. If it holds nothing else, the description
-                        ' and message are taken from lines j+1 and j+4 instead.
-                        Do
+                        ' and message are taken from lines j+1 and j+4 instead. An empty description
+                        ' is left as it is.
+                        Do While rakki2 < Eselittee.Length
                             If (Eselittee.Substring(rakki2, 1) = "," Or Eselittee.Substring(rakki2, 1) = "-" Or Eselittee.Substring(rakki2, 1) = "+" Or Eselittee.Substring(rakki2, 1) = " ") Or Asc(Eselittee.Substring(rakki2, 1)) = 160 Or Eselittee.Substring(rakki2, 1) = vbTab Or Eselittee.Substring(rakki2, 1) = "0" Or Val(Eselittee.Substring(rakki2, 1)) > 0 Then
                                 rakki2 = rakki2 + 1
                                 If rakki2 >= Eselittee.Length Then
@@ -357,7 +360,7 @@ unohtui2:
                                 Exit For
                             End If
                             If apu2(mb).Contains("+") Or apu2(mb).Contains("-") Then
-                                If apu2(mb + 1).Contains(",") Then
+                                If mb < UBound(apu2) AndAlso apu2(mb + 1).Contains(",") Then
                                     oliloki6 = True
                                     Exit For
                                 End If
@@ -380,10 +383,10 @@ unohtui2:
 
                         If sita = "" Then ' Nyt katkaisivat edellä }. 17.8.2017
                             liite = j
-                            While liite < j + rsMaara - 1 And apu1(liite).Contains("Viesti:") = False
+                            While liite < j + rsMaara - 1 AndAlso liite <= UBound(apu1) AndAlso apu1(liite).Contains("Viesti:") = False
                                 liite += 1
                             End While
-                            If liite < j + rsMaara - 1 Then
+                            If liite < j + rsMaara - 1 AndAlso liite <= UBound(apu1) Then
                                 For mb = liite - j + 1 To rsMaara - 2
                                     sita = sita & apu1(j + mb) & " "
                                 Next
@@ -519,11 +522,11 @@ unohtui:
                         Eselittee = ""
 
                         ' If the line after the header is a single word, the nearest earlier line
-                        ' whose first character is a digit 1 to 9 is used instead; Val gives zero
-                        ' for letters and for 0.
+                        ' whose first character is a digit 1 to 9 is used instead, or the first line
+                        ' when there is none; Val gives zero for letters, blanks and 0.
                         If UBound(apu2) = 0 Then
                             Dim vesku As Integer = j - 1
-                            While Val(apu1(vesku).Substring(0, 1)) = 0
+                            While vesku > 0 AndAlso Val((apu1(vesku) & " ").Substring(0, 1)) = 0
                                 vesku -= 1
                             End While
                             apu2 = apu1(vesku).Split(" ")
@@ -558,7 +561,7 @@ unohtui:
 
                         If sita = "" Then ' Nyt katkaisivat edellä }. 17.8.2017
                             liite = j
-                            While liite < j + rsMaara - 1 And apu1(liite).Contains("Viesti:") = False
+                            While liite < j + rsMaara - 1 AndAlso apu1(liite).Contains("Viesti:") = False
                                 liite += 1
                             End While
                             If liite < j + rsMaara - 1 Then

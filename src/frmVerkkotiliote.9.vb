@@ -29,6 +29,8 @@ Partial Public Class frmVerkkotiliote
         aineisto = aineisto.Replace(vbLf, "")
         Dim listataulu() As String = aineisto.Split(vbCr)
         Dim i As Long
+        ' Empty until a line is kept, so a text with no kept line gives no rows.
+        osuudet = New String() {}
 
         If UBound(listataulu) > 0 Then
 
@@ -157,7 +159,8 @@ Partial Public Class frmVerkkotiliote
 
                             ' The amount starts at the last "+" or, failing that, "-". li = 0
                             ' means not found, and li - 1 converts it to a 0-based index. A line
-                            ' containing both signs uses "+".
+                            ' containing both signs uses "+", and one with neither has no amount.
+                            summa = ""
                             li = fe_cposr(prior, "+")
 
                             If li = 0 Then
@@ -173,7 +176,7 @@ Partial Public Class frmVerkkotiliote
                             End If
 
                             toinenmilli = ""
-                            toinenmilli = osuudet(LaskinTiliOte + 1)
+                            If LaskinTiliOte < UBound(osuudet) Then toinenmilli = osuudet(LaskinTiliOte + 1)
 
                             ' Drops the first 7 characters of a line starting with "viite".
                             If toinenmilli.ToLower().StartsWith("viite") Then
@@ -191,12 +194,13 @@ Partial Public Class frmVerkkotiliote
 
                             ' If vainNumerot changes the value, it is not a bare number, so the
                             ' message is taken two lines down instead. If that line is just
-                            ' "Viesti:", the message is taken from the line after it.
-                            If toinenmilli <> vainNumerot(toinenmilli) Then
+                            ' "Viesti:", the message is taken from the line after it. A line past
+                            ' the end is not taken.
+                            If toinenmilli <> vainNumerot(toinenmilli) AndAlso LaskinTiliOte + 2 <= UBound(osuudet) Then
                                 toinenmilli = osuudet(LaskinTiliOte + 2)
                             End If
 
-                            If toinenmilli.ToLower().Trim() = "viesti:" Then
+                            If toinenmilli.ToLower().Trim() = "viesti:" AndAlso LaskinTiliOte + 3 <= UBound(osuudet) Then
                                 toinenmilli = osuudet(LaskinTiliOte + 3)
                             End If
 
@@ -220,7 +224,7 @@ Partial Public Class frmVerkkotiliote
 
                                 pala0 = pala0.Trim()
 
-                                If pala0.Substring(pala0.Length - 2, 1) = "/" Then
+                                If pala0.Length > 1 AndAlso pala0.Substring(pala0.Length - 2, 1) = "/" Then
                                     pala0 = pala0.Substring(0, pala0.Length - 2).Trim()
                                 End If
 
@@ -253,7 +257,7 @@ Partial Public Class frmVerkkotiliote
 
                                 apuRivi = LaskinTiliOte
 
-                                Do While apuRivi < LaskinTiliOte + valinRivit - 1 And Not osuudet(apuRivi).Contains("Viesti:")
+                                Do While apuRivi < LaskinTiliOte + valinRivit - 1 AndAlso Not osuudet(apuRivi).Contains("Viesti:")
                                     apuRivi = apuRivi + 1
                                 Loop
 
@@ -414,7 +418,7 @@ pappa:
             ' A date header right after a block updates pvm before the next block is read.
             LaskinTiliOte = LaskinTiliOte + 1
 
-            If osuudet(LaskinTiliOte).StartsWith("KIRJAUSPÄIVÄ ") Then
+            If LaskinTiliOte <= UBound(osuudet) AndAlso osuudet(LaskinTiliOte).StartsWith("KIRJAUSPÄIVÄ ") Then
                 pvm = osuudet(LaskinTiliOte).Substring(13, 10)
             End If
 
@@ -528,7 +532,8 @@ pappa:
                             End If
 
                             ' The amount starts at the last "+" or, failing that, "-". li - 1 is
-                            ' the 0-based start.
+                            ' the 0-based start. A line with neither sign has no amount.
+                            summa = ""
                             li = fe_cposr(prior, "+")
 
                             If li = 0 Then
@@ -544,7 +549,7 @@ pappa:
                             End If
 
                             toinenmilli = ""
-                            toinenmilli = listataulu(LaskinTiliOte + 1)
+                            If LaskinTiliOte < UBound(listataulu) Then toinenmilli = listataulu(LaskinTiliOte + 1)
 
                             If toinenmilli.ToLower().StartsWith("viite") Then
                                 toinenmilli = SisainenTrim(toinenmilli.Substring(7))
@@ -557,11 +562,11 @@ pappa:
                                 End If
                             End If
 
-                            If toinenmilli <> vainNumerot(toinenmilli) Then
+                            If toinenmilli <> vainNumerot(toinenmilli) AndAlso LaskinTiliOte + 2 <= UBound(listataulu) Then
                                 toinenmilli = listataulu(LaskinTiliOte + 2)
                             End If
 
-                            If toinenmilli.ToLower().Trim() = "viesti:" Then
+                            If toinenmilli.ToLower().Trim() = "viesti:" AndAlso LaskinTiliOte + 3 <= UBound(listataulu) Then
                                 toinenmilli = listataulu(LaskinTiliOte + 3)
                             End If
 
@@ -585,7 +590,7 @@ pappa:
 
                                 pala0 = pala0.Trim()
 
-                                If pala0.Substring(pala0.Length - 2, 1) = "/" Then
+                                If pala0.Length > 1 AndAlso pala0.Substring(pala0.Length - 2, 1) = "/" Then
                                     pala0 = pala0.Substring(0, pala0.Length - 2).Trim()
                                 End If
 
@@ -615,7 +620,7 @@ pappa:
 
                                 apuRivi = LaskinTiliOte
 
-                                Do While apuRivi < LaskinTiliOte + valinRivit - 1 And Not listataulu(apuRivi).Contains("Viesti:")
+                                Do While apuRivi < LaskinTiliOte + valinRivit - 1 AndAlso Not listataulu(apuRivi).Contains("Viesti:")
                                     apuRivi = apuRivi + 1
                                 Loop
 

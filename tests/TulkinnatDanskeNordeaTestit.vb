@@ -32,6 +32,8 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY||1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "tulosta taulukkoon csv", "tulkinnat/danske/danske_taulukkoon_csv.txt", "",
                 "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "tulosta taulukkoon csv", "tulkinnat/danske/danske_taulukkoon_csv_tyhjamaksaja.txt", "",
+                "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "10.3.2020|||????|1910|5,00")>
     <InlineData("Danske Bank", "Henkilöasiakkaan verkkopankki", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_yksit_pdf.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
     <InlineData("Danske Bank", "Henkilöasiakkaan verkkopankki", "verkkotiliote pdf maalaamalla, Firefox 52.0", "tulkinnat/danske/danske_yksit_pdf_firefox52.txt", "",

@@ -8,6 +8,8 @@ Public Class TulkinnatHandelsbankenAktiaTestit
     <Theory>
     <InlineData("Handelsbanken", "Yritysverkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/hand/hand_yr_tapmaal.txt", "",
                 "9.3.2020|PAPERIKAUPPA||????|1910|40,00", "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
+    <InlineData("Handelsbanken", "Yritysverkkopankki", "tilitapahtumat maalaamalla", "tulkinnat/hand/hand_yr_tapmaal_saldo.txt", "",
+                "9.3.2020|PAPERIKAUPPA||????|1910|40,00", "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
     <InlineData("Handelsbanken", "Yritysverkkopankki", "tilitapahtumat maalaamalla, selaintyyppi 1", "tulkinnat/hand/hand_hlo_tapmaal.txt", "",
                 "9.3.2020|KORTTIOSTO|PAPERIKAUPPA|????|1910|40,00", "5.3.2020|VIITESIIRTO|ASIAKAS OY|1910|????|234,50")>
     <InlineData("Handelsbanken", "Yritysverkkopankki", "tilitapahtumat maalaamalla, selaintyyppi 2", "tulkinnat/hand/hand_hlo_tapmaal_selain_2.txt", "",

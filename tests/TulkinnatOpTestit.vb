@@ -21,6 +21,8 @@ Public Class TulkinnatOpTestit
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote csv, muoto 2", "tulkinnat/op/yr_tiliote_csv_muoto2.txt", "",
                 "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote csv, muoto 2", "tulkinnat/op/yr_tiliote_csv_muoto2_tyhjarivi.txt", "",
+                "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote csv sis. maksupalvelu", "tulkinnat/op/yr_tiliote_csv_maksupalvelu.txt", "",
                 "5.3.2020|106 VIITESIIRTO||1910|????|1234,50", "9.3.2020|106 MAKSUPALVELU||****|1910|100,00", "9.3.2020|PAPERIKAUPPA OY|00000000000000012357|????|****|100,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi D", "tulkinnat/op/yr_tiliote_pdf_tyyppiD.txt", "",
@@ -29,20 +31,43 @@ Public Class TulkinnatOpTestit
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi F", "tulkinnat/op/yr_tiliote_pdf_tyyppiF.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi F", "tulkinnat/op/yr_tiliote_pdf_tyyppiF_lyhytrivi.txt", "",
+                "5.3.2020|ABC|12344|1910|????|1234,50", "7.3.2020|VERKKOKAUPPA.FI||????|1910|12,00", "9.3.2020|||????|1910|40,00")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi F", "tulkinnat/op/yr_tiliote_pdf_tyyppiF_tyhjarivi.txt", "",
+                "9.3.2020|||????|1910|40,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi K", "tulkinnat/op/yr_tiliote_pdf_tyyppiK.txt", "",
                 "5.3.2020|PAPERIKAUPPA OY||????|1910|40,00", "9.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi K", "tulkinnat/op/yr_tiliote_pdf_tyyppiK_miinus.txt", "",
+                "5.3.2020|PAPERIKAUPPA OY||????|1910|40,00", "9.3.2020|OSUUSPANKKI Kuukausimaksu -||????|1910|15,00")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi K", "tulkinnat/op/yr_tiliote_pdf_tyyppiK_loppu.txt", "",
+                "9.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "12.3.2020|OSUUSPANKKI||????|1910|15,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 0", "tulkinnat/op/yr_tiliote_pdf_tyyppi0.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 0", "tulkinnat/op/yr_tiliote_pdf_tyyppi0_ei_tapahtumia.txt", "chkTosnoJuokseva=False")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 0", "tulkinnat/op/yr_tiliote_pdf_tyyppi0_loppu.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|,", "9.3.2020|J||????|1910|40,00")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 0", "tulkinnat/op/yr_tiliote_pdf_tyyppi0_viesti.txt", "",
+                "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla", "tulkinnat/op/yr_tiliote_pdf.txt", "",
                 "5.3.2020|ASIAKAS OY|12345|1910|????|1234,50", "6.3.2020|KAUPPA OY|Lasku 123|????|1910|45,20")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla", "tulkinnat/op/yr_tiliote_pdf_tyhjarivi.txt", "",
+                "6.3.2020||Lasku 123|????|1910|45,20", "7.3.2020|OSUUSPANKKI||????|1910|5,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/op/yr_tiliote_pdf_tyyppi2.txt", "",
                 "5.3.2020|ASIAKAS OY|00000000000000012345|1910|????|1234,50", "6.3.2020|KAUPPA OY|Lasku 123|????|1910|45,20")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/op/yr_tiliote_pdf_tyyppi2_loppu.txt", "",
+                "5.3.2020|VIITESIIRTO|00000000000000012345|1910|????|1234,50", "6.3.2020|KAUPPA OY||????|1910|45,20")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/op/yr_tiliote_pdf_tyyppi2_viesti.txt", "",
+                "6.3.2020|KAUPPA OY|Lasku 123|????|1910|45,20")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 4", "tulkinnat/op/yr_tiliote_pdf_tyyppi4.txt", "",
                 "5.3.2020|VIITESIIRTO 00000000000000012345|12345|1910|????|1234,50", "6.3.2020|TILISIIRTO KAUPPA OY|Lasku 123|????|1910|45,20")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 4", "tulkinnat/op/yr_tiliote_pdf_tyyppi4_numeroselite.txt", "",
+                "5.3.2020|VIITESIIRTO 00000000000000012345|12345|1910|????|1234,50", "6.3.2020|KAUPPA OY||????|1910|45,20")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 5", "tulkinnat/op/yr_tiliote_pdf_tyyppi5.txt", "",
                 "5.3.2020|ASIAKAS OY|00000000000000012345|1910|????|1234,50", "6.3.2020|KAUPPA OY|Lasku 123|????|1910|45,20")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 6", "tulkinnat/op/yr_tiliote_pdf_tyyppi6.txt", "",
                 "5.3.2020|ASIAKAS OY|12345|1910|????|1234,50", "6.3.2020|KAUPPA OY|Lasku 123|????|1910|45,20")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 6", "tulkinnat/op/yr_tiliote_pdf_tyyppi6_tilisana.txt", "",
+                "5.3.2020||12345|1910|????|1234,50", "6.3.2020|KAUPPA OY||????|1910|45,20")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tiliote Kultalinkistä maalaamalla", "tulkinnat/op/yr_tiliote_kultalinkki.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS||1910|????|1234,50", "6.3.2020|TILISIIRTO KAUPPA||????|1910|45,20")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "tiliote Kultalinkistä maalaamalla, sis. maksupalvelu", "tulkinnat/op/yr_tiliote_kultalinkki_maksupalvelu.txt", "",
