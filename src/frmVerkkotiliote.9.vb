@@ -343,9 +343,9 @@ Partial Public Class frmVerkkotiliote
                                         ' 120,00 EUROA" gives "120,00".
                                         summa = osuudet(fx).Substring(Len("RAHAMÄÄRÄ: "), Len(osuudet(fx)) - Len("RAHAMÄÄRÄ: ") - Len(" EUROA"))
                                     Else
-                                        ' No further amount before the block end, so the bundle is
-                                        ' finished.
-                                        If fx = LaskinTiliOte + valinRivit - 1 Then
+                                        ' No further amount before the block end or the last line, so
+                                        ' the bundle is finished.
+                                        If fx = LaskinTiliOte + valinRivit - 1 OrElse fx = UBound(osuudet) Then
                                             GoTo pappa
                                         End If
                                     End If
@@ -697,7 +697,7 @@ pappa:
                                         ' EUROA" suffix, leaving only the figure.
                                         summa = listataulu(fx).Substring(Len("RAHAMÄÄRÄ: "), Len(listataulu(fx)) - Len("RAHAMÄÄRÄ: ") - Len(" EUROA"))
                                     Else
-                                        If fx = LaskinTiliOte + valinRivit - 1 Then
+                                        If fx = LaskinTiliOte + valinRivit - 1 OrElse fx = UBound(listataulu) Then
                                             GoTo pappa
                                         End If
                                     End If

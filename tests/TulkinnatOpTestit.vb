@@ -48,6 +48,8 @@ Public Class TulkinnatOpTestit
                 "5.3.2020|ASIAKAS OY|12344|1910|????|,", "9.3.2020|J||????|1910|40,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 0", "tulkinnat/op/yr_tiliote_pdf_tyyppi0_viesti.txt", "",
                 "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|????|1910|40,00")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 0", "tulkinnat/op/yr_tiliote_pdf_tyyppi0_nippu.txt", "",
+                "9.3.2020|TILISIIRTO|SAAJA: PAPERIKAUPPA OY|****|1910|150,00", "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|****|????|100,00", "9.3.2020|SIIVOUS OY|Lasku 99|****|????|50,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla", "tulkinnat/op/yr_tiliote_pdf.txt", "",
                 "5.3.2020|ASIAKAS OY|12345|1910|????|1234,50", "6.3.2020|KAUPPA OY|Lasku 123|????|1910|45,20")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla", "tulkinnat/op/yr_tiliote_pdf_tyhjarivi.txt", "",
@@ -58,6 +60,8 @@ Public Class TulkinnatOpTestit
                 "5.3.2020|VIITESIIRTO|00000000000000012345|1910|????|1234,50", "6.3.2020|KAUPPA OY||????|1910|45,20")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/op/yr_tiliote_pdf_tyyppi2_viesti.txt", "",
                 "6.3.2020|KAUPPA OY|Lasku 123|????|1910|45,20")>
+    <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/op/yr_tiliote_pdf_tyyppi2_nippu.txt", "",
+                "9.3.2020|TILISIIRTO|SAAJA: PAPERIKAUPPA OY|****|1910|150,00", "9.3.2020|PAPERIKAUPPA OY|Lasku 1234|****|????|100,00", "9.3.2020|SIIVOUS OY|Lasku 99|****|????|50,00")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 4", "tulkinnat/op/yr_tiliote_pdf_tyyppi4.txt", "",
                 "5.3.2020|VIITESIIRTO 00000000000000012345|12345|1910|????|1234,50", "6.3.2020|TILISIIRTO KAUPPA OY|Lasku 123|????|1910|45,20")>
     <InlineData("OP", "Yrityksen OP-verkkopalvelu", "verkkotiliote pdf maalaamalla, tyyppi 4", "tulkinnat/op/yr_tiliote_pdf_tyyppi4_numeroselite.txt", "",
