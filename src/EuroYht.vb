@@ -9,26 +9,26 @@ Module EuroYht
  Dim g, h, c, j, q As Integer
 
     Private Declare Function ShellExecute Lib "shell32.dll" Alias _
-     "ShellExecuteA" (ByVal hwnd As Long, _
+     "ShellExecuteA" (ByVal hwnd As IntPtr, _
      ByVal lpOperation As String, ByVal lpFile As String, _
      ByVal lpParameters As String, ByVal lpDirectory As String, _
-     ByVal nShowCmd As Long) As Long
+     ByVal nShowCmd As Integer) As IntPtr
 
-    Private Declare Function GetDesktopWindow Lib "user32" () As Long
+    Private Declare Function GetDesktopWindow Lib "user32" () As IntPtr
 
     'Muuttuja exeName ei jättämisessä mukana
 
     Public Function StartExe(ByVal exeName As String, _
                                    ByVal DocName As String) As Long
 
-        Dim hwnd As Long
+        Dim hwnd As IntPtr
 
         hwnd = GetDesktopWindow()
 
         ' exeName is ignored. DocName is opened with its associated program and 1 shows the window
         ' normally. ShellExecute returns a value over 32 on success.
         StartExe = ShellExecute(hwnd, "Open", _
-        DocName, "", "c:\mik4\winkp\softa", 1)
+        DocName, "", "c:\mik4\winkp\softa", 1).ToInt64()
 
     End Function
 

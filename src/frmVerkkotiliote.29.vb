@@ -30,8 +30,8 @@ Partial Public Class frmVerkkotiliote
 
         ' Steps back six lines so that the date line of transaction 1 is still scanned when it
         ' lies up to six lines above its amount line. If the first match is within six lines of
-        ' the top, scanning starts from where it stopped.
-        If rr > 6 Then rr -= 6
+        ' the top, scanning starts from the top.
+        If rr > 6 Then rr -= 6 Else rr = 0
 
         ' The loop ends three lines before the last, so rr+1 to rr+3 are always valid indexes.
         ' Input of fewer than four lines adds no rows.
@@ -164,7 +164,7 @@ Partial Public Class frmVerkkotiliote
         End While
 
 
-        If rr > 6 Then rr -= 6
+        If rr > 6 Then rr -= 6 Else rr = 0
 
         While (rr < UBound(otskentat) - 2)
             ots = otskentat(rr) + Strings.Space(2)
@@ -360,10 +360,9 @@ Partial Public Class frmVerkkotiliote
 
             ' Assign the files to an array.
             MyFiles = e.Data.GetData(DataFormats.FileDrop)
-            ' When several files are dropped, their names are joined with no separator into one
-            ' name.
+            ' When several files are dropped, only the first one is read.
             For i = 0 To MyFiles.Length - 1
-                lblTiedostonimi.Text = lblTiedostonimi.Text & MyFiles(i)
+                If i = 0 Then lblTiedostonimi.Text = MyFiles(i)
             Next
         End If
         If Not chkMuunnaAakkoset.Checked Then

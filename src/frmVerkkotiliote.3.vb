@@ -171,7 +171,9 @@ Partial Public Class frmVerkkotiliote
 
         cboVerkkopankkimuoto.SelectedIndex = Val(EuroYht.fe_LueIni2(gSoftanPolku & "verkkote.oma", "", "cboVerkkopankkimuoto"))
 
-        cboKopiointitapa.SelectedIndex = Val(EuroYht.fe_LueIni2(gSoftanPolku & "verkkote.oma", "", "cboKopiointitapa"))
+        ' The copy-method list is filled only when the format choice above changes it, so it can
+        ' be empty here; then nothing is chosen.
+        If cboKopiointitapa.Items.Count > 0 Then cboKopiointitapa.SelectedIndex = Val(EuroYht.fe_LueIni2(gSoftanPolku & "verkkote.oma", "", "cboKopiointitapa"))
 
 
         txtLahdeAineisto.Text = ""

@@ -140,6 +140,9 @@ a:
             mTartteeTallentaaVastatilit = False
         Catch Exx As Exception
             MessageBox.Show(Err.Description)
+            ' The table was cleared above, so no file is named for it any more: a later save asks
+            ' for a name instead of writing the empty table over the old file.
+            lblVastatilitiedosto.Text = "(avatun tiedoston nimi)"
         End Try
 
 
@@ -147,8 +150,8 @@ a:
 
     Private Sub cmdUusi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUusi.Click
         If MsgBox("Tyhjennetäänkö vastatilitaulukko?", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
-            ' The table is cleared before the dialog; cancelling leaves it empty while the label
-            ' still names the old file.
+            ' The table is cleared before the dialog; cancelling leaves it empty with no file
+            ' named, so the old file is not overwritten later.
             dtVastatilit.Clear()
 
             Dim ofd As New SaveFileDialog()
@@ -161,6 +164,8 @@ a:
                 dsVastatilit.WriteXml(ofd.FileName, XmlWriteMode.IgnoreSchema)
                 lblVastatilitiedosto.Text = ofd.FileName
                 mTartteeTallentaaVastatilit = False
+            Else
+                lblVastatilitiedosto.Text = "(avatun tiedoston nimi)"
             End If
         End If
 
@@ -314,7 +319,8 @@ TulkintaLoppu:
 
     ''' <summary>
     ''' Parses pasted text where each record starts at a "dd.mm." line. Description, message and
-    ''' amount lines sit at fixed offsets from it, so a record needs enough following lines.
+    ''' amount lines sit at fixed offsets from it; a record without enough following lines ends
+    ''' the parse.
     ''' </summary>
     Sub tulk_nordea_cn_html_tiliote_maalaamalla_muoto_2()
         Dim bb, b, c() As String, ctm As Integer, ctt, cm, ct, saaja As String, tali, maksaja, aka As String, ims, ima As Integer
@@ -322,7 +328,8 @@ TulkintaLoppu:
         bb = txtLahdeAineisto.Text
         c = bb.Split(ControlChars.Lf)
         ims = 0
-        Do While ims < UBound(c)
+        ' Lines +2, +4 and +6 are always read, so a record needs six more lines.
+        Do While ims < UBound(c) - 5
             b = c(ims)
             b = b.Replace(ControlChars.Cr, "")
             b = b.Trim
@@ -330,7 +337,7 @@ TulkintaLoppu:
             ' supplies the year.
             If b.Length = 6 Then
                 If b.Substring(2, 1) = "." And b.Substring(5, 1) = "." Then
-                    ct = c(ims) & txtVuosi.Text
+                    ct = b & txtVuosi.Text
                     tali = c(ims + 2)
                     ' Drops the slash and the character after it.
                     If tali.StartsWith("/") Then tali = tali.Substring(2)
@@ -343,11 +350,16 @@ TulkintaLoppu:
                     ' lines are scanned up to the last line.
                     If ctt.EndsWith("-") Or ctt.EndsWith("+") Then
                         ctm = 6
+                    ElseIf ims + 8 > UBound(c) Then
+                        ' The text ends before the amount.
+                        Exit Sub
                     Else
                         ctt = c(ims + 8)
                         ctt = ctt.Replace(ControlChars.Cr, "").Trim
                         If ctt.EndsWith("-") Or ctt.EndsWith("+") Then
                             ctm = 8
+                        ElseIf ims + 9 > UBound(c) Then
+                            Exit Sub
                         Else
                             ima = 9
                             ctt = c(ims + ima)
@@ -413,13 +425,13 @@ tarkista2:
         bb = txtLahdeAineisto.Text
         c = bb.Split(ControlChars.Lf)
         ims = 0
-        Do While ims < UBound(c)
+        Do While ims < UBound(c) - 6
             b = c(ims)
             b = b.Replace(ControlChars.Cr, "")
             b = b.Trim
             If b.Length = 6 Then
                 If b.Substring(2, 1) = "." And b.Substring(5, 1) = "." Then
-                    ct = c(ims) & txtVuosi.Text
+                    ct = b & txtVuosi.Text
                     ' Same scheme as the first variant with offsets 3, 5 and 7/9/11. If none of
                     ' these ends in a sign, line +2 is used as the amount.
                     tali = c(ims + 3)
@@ -431,11 +443,15 @@ tarkista2:
                     ctt = ctt.Replace(ControlChars.Cr, "").Trim
                     If ctt.EndsWith("-") Or ctt.EndsWith("+") Then
                         ctm = 7
+                    ElseIf ims + 9 > UBound(c) Then
+                        Exit Sub
                     Else
                         ctt = c(ims + 9)
                         ctt = ctt.Replace(ControlChars.Cr, "").Trim
                         If ctt.EndsWith("-") Or ctt.EndsWith("+") Then
                             ctm = 9
+                        ElseIf ims + 11 > UBound(c) Then
+                            Exit Sub
                         Else
                             ctt = c(ims + 11)
                             ctt = ctt.Replace(ControlChars.Cr, "").Trim
@@ -467,7 +483,7 @@ a:
 tarkista2:
                 Dim d = c(ims).Replace(ControlChars.Cr, "").Trim & "      "
                 ' The first character of the second line is dropped before the date test.
-                Dim e = c(ims + 1).Substring(1).Replace(ControlChars.Cr, "").Trim & "      "
+                Dim e = c(ims + 1).PadRight(1).Substring(1).Replace(ControlChars.Cr, "").Trim & "      "
                 If ims < UBound(c) - 1 And (d.Length <> 12 Or
                                         d.Substring(2, 1) <> "." Or
                                         d.Substring(5, 1) <> "." Or
@@ -488,13 +504,13 @@ tarkista2:
         bb = txtLahdeAineisto.Text
         c = bb.Split(ControlChars.Lf)
         ims = 0
-        Do While ims < UBound(c)
+        Do While ims < UBound(c) - 13
             b = c(ims)
             b = b.Replace(ControlChars.Cr, "")
             b = b.Trim
             If b.Length = 6 Then
                 If b.Substring(2, 1) = "." And b.Substring(5, 1) = "." Then
-                    ct = c(ims) & txtVuosi.Text
+                    ct = b & txtVuosi.Text
                     ' Offsets are 4, then 6 (or 7 when line +6 is blank), then 14/17/18. Line +2
                     ' is used when none ends in a sign.
                     tali = c(ims + 4)
@@ -507,11 +523,15 @@ tarkista2:
                     ctt = ctt.Replace(ControlChars.Cr, "").Trim
                     If ctt.EndsWith("-") Or ctt.EndsWith("+") Then
                         ctm = 14
+                    ElseIf ims + 17 > UBound(c) Then
+                        Exit Sub
                     Else
                         ctt = c(ims + 17)
                         ctt = ctt.Replace(ControlChars.Cr, "").Trim
                         If ctt.EndsWith("-") Or ctt.EndsWith("+") Then
                             ctm = 17
+                        ElseIf ims + 18 > UBound(c) Then
+                            Exit Sub
                         Else
                             ctt = c(ims + 18)
                             ctt = ctt.Replace(ControlChars.Cr, "").Trim

@@ -194,7 +194,7 @@ Partial Public Class frmVerkkotiliote
             For L As Integer = 0 To UBound(rivit) ' Lukee tiedoston loppuun.
                 Dim rivi As String = rivit(L)
                 Dim kentat() As String = rivi.Split(vbTab)
-                If UBound(kentat) >= 7 Then
+                If UBound(kentat) >= 9 Then
                     Dim TOSNO As String = kentat(0)
                     Dim PVM As String = kentat(1)
                     Dim LAJI As String = kentat(2)

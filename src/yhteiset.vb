@@ -62,14 +62,14 @@ Module yhteiset
 
 
     ''' <summary>
-    ''' Reads fixed positions in "Mon dd, yyyy". The comma is removed from the day part, and an
-    ''' unknown month gives "xx".
+    ''' Reads "Mon dd, yyyy" or "Mon d, yyyy": the year follows the comma, the comma is removed
+    ''' from the day part, and an unknown month gives "xx".
     ''' </summary>
     Public Function fe_augtopvm(pvm) As String
         'Aug 17, 2017
         Dim kuukausi, paiva, vuosi As String
 
-        vuosi = pvm.substring(8, 4)
+        vuosi = pvm.substring(InStr(pvm, ",") + 1, 4)
         paiva = pvm.substring(4, 2)
         paiva = fe_KorvaaMerkki(paiva, ",", "")
 

@@ -46,10 +46,32 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "6.3.2020|SÄHKÖ OY||????|1910|45,60")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_nbsp.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_kesken.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_ilman_summaa.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_ilman_summaa_pitka.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2, selain IE", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_selain_IE.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2, selain IE", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_selain_IE_nbsp.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2, selain IE", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_selain_IE_kesken.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2, selain IE", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_selain_IE_ilman_summaa.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2, selain IE", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_selain_IE_ilman_summaa_pitka.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2, selain Firefox", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_selain_firefox.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|Ostopäivä 08.03.2020|????|1910|12,00")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2, selain Firefox", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_selain_firefox_nbsp_kesken.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2, selain Firefox", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_selain_firefox_ilman_summaa.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
+    <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "html-verkkotiliote maalaamalla, muoto 2, selain Firefox", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_muoto_2_selain_firefox_ilman_summaa_pitka.txt", "",
+                "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "tekstimuotoinen verkkotiliote", "tulkinnat/nordea/nordea_cn_tiliote_txt.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|OSTOPÄIVÄ 08.03.2020|????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "pdf-muotoinen verkkotiliote maalaamalla", "tulkinnat/nordea/nordea_yr_pdf_tiliote_maalaamalla.txt", "",

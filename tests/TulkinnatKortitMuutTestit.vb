@@ -50,7 +50,11 @@ Public Class TulkinnatKortitMuutTestit
                 "5.3.2020|Lasku 1001|12345|1910|????|100,00", "12.3.2020|Paperikauppa Oy|Lähtevä maksu|????|1910|45,90")>
     <InlineData("Holvi", "Holvi käyttötili", "Tiliote pdf maalaamalla, tyyppi 3", "tulkinnat/kortit/holvi_pdf_3.txt", "",
                 "5.3.2020|Asiakas Oy|12345|1910|????|100,00", "12.3.2020|Paperikauppa Oy|Lasku 55|????|1910|45,90")>
+    <InlineData("Holvi", "Holvi käyttötili", "Tiliote pdf maalaamalla, tyyppi 3", "tulkinnat/kortit/holvi_pdf_3_alussa.txt", "",
+                "5.3.2020|Asiakas Oy|12345|1910|????|100,00", "12.3.2020|Paperikauppa Oy|Lasku 55|????|1910|45,90")>
     <InlineData("Holvi", "Holvi käyttötili", "Account Statement, tyyppi 2", "tulkinnat/kortit/holvi_pdf_4.txt", "",
+                "5.3.2020|Asiakas Oy|12345|1910|????|100,00", "12.3.2020|Paperikauppa Oy|Invoice 55|????|1910|45,90")>
+    <InlineData("Holvi", "Holvi käyttötili", "Account Statement, tyyppi 2", "tulkinnat/kortit/holvi_pdf_4_alussa.txt", "",
                 "5.3.2020|Asiakas Oy|12345|1910|????|100,00", "12.3.2020|Paperikauppa Oy|Invoice 55|????|1910|45,90")>
     <InlineData("palkka.fi", "palkka.fi", "palkkojen tiliöintitosite csv", "tulkinnat/kortit/palkka_fi_csv.txt", "",
                 "31.3.2020|Palkat|1.3.2020-31.3.2020 Palkat maaliskuu 12|5000|****|2500,00",

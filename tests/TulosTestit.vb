@@ -94,4 +94,20 @@ Public Class TulosTestit
         Assert.Equal({viesti}, dialogit)
     End Sub
 
+    ''' <summary>Reading a saved result skips a line of fewer than ten fields.</summary>
+    <Fact>
+    Public Sub LueTulkinta_LyhytRivi()
+        Dim polku = IO.Path.Combine(IO.Path.GetTempPath(), "lyhyt.tul")
+        IO.File.WriteAllText(polku, String.Join(vbTab, "100", "5.3.2020", "", "", "", "ASIAKAS OY", "12344", "1910", "????", "125,50", "") & vbCrLf &
+                                    String.Join(vbTab, "101", "6.3.2020", "", "", "", "KAUPPA AB", "", "????", "1910") & vbCrLf)
+        Dim luettu As String() = Nothing
+        Dim dialogit = Aja(Sub()
+                               Alusta(Nakyma)
+                               Nakyma.cmdLueTulkinta.PerformClick()
+                               luettu = Rivit(Nakyma)
+                           End Sub, Tiedosto(polku))
+        Assert.Single(dialogit)
+        Assert.Equal({"5.3.2020|ASIAKAS OY|12344|1910|????|125,50"}, luettu)
+    End Sub
+
 End Class

@@ -74,4 +74,21 @@ Public Class TuontiTestit
         Assert.Equal("ennallaan", Nakyma.txtLahdeAineisto.Text)
     End Sub
 
+    ''' <summary>Of several files dropped at once, the first is read.</summary>
+    <Fact>
+    Public Sub PudotaKaksiTiedostoa()
+        Dim ensimmainen = IO.Path.Combine(IO.Path.GetTempPath(), "pudotettu1.txt")
+        Dim toinen = IO.Path.Combine(IO.Path.GetTempPath(), "pudotettu2.txt")
+        IO.File.WriteAllText(ensimmainen, "05.03.2020 ASIAKAS OY 12,50" & vbCrLf)
+        IO.File.WriteAllText(toinen, "06.03.2020 KAUPPA AB 3,00" & vbCrLf)
+        Dim pudotus As New DragEventArgs(New DataObject(DataFormats.FileDrop, {ensimmainen, toinen}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
+        Dim dialogit = Aja(Sub()
+                               Alusta(Nakyma)
+                               GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Nakyma.txtLahdeAineisto, {pudotus})
+                           End Sub)
+        Assert.Empty(dialogit)
+        Assert.Equal("05.03.2020 ASIAKAS OY 12,50" & vbCrLf, Nakyma.txtLahdeAineisto.Text)
+        Assert.Equal(ensimmainen, Nakyma.lblTiedostonimi.Text)
+    End Sub
+
 End Class

@@ -76,4 +76,34 @@ Public Class ValinnatTestit
         Assert.Contains("txtTili = ", IO.File.ReadAllText(oma))
     End Sub
 
+    ''' <summary>
+    ''' The view opens with a state saved when the bank was chosen but the format was not, while
+    ''' a copy method still was: the copy-method list is then empty and nothing is chosen in it,
+    ''' and the rest of the opening, such as reading the saved rules file, still happens.
+    ''' </summary>
+    <Fact>
+    Public Sub TilaIlmanMuotoaAukeaa()
+        Dim oma = ""
+        Dim saannot = IO.Path.Combine(IO.Path.GetTempPath(), "tila.vas")
+        IO.File.WriteAllText(saannot, "<dsVastatilit><dtVastatilit><SelitteenOsa>VUOKRA</SelitteenOsa><Vastatili>3100</Vastatili></dtVastatilit></dsVastatilit>")
+        Dim palautettu = ""
+        Dim luetut As String() = Nothing
+        Try
+            Dim dialogit = Aja(Sub()
+                                   Nakyma.Close()
+                                   oma = gSoftanPolku & "verkkote.oma"
+                                   IO.File.WriteAllLines(oma, {"txtTili = 1999", "lblVastatilitiedosto = " & saannot,
+                                                               "cboKopiointitapa = 0", "cboVerkkopankkimuoto = -1", "cboPankki = 3"})
+                                   KaynnistaTyovaihe()
+                                   palautettu = Tila(Nakyma)
+                                   luetut = CType(Nakyma.grdVastatilit.DataSource, DataView).Table.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)) & "=" & CStr(r(1))).ToArray
+                               End Sub)
+            Assert.Empty(dialogit)
+        Finally
+            If oma <> "" Then IO.File.Delete(oma)
+        End Try
+        Assert.Equal("1999|Nordea|||False", palautettu)
+        Assert.Equal({"VUOKRA=3100"}, luetut)
+    End Sub
+
 End Class

@@ -117,4 +117,54 @@ Public Class VastatiliTestit
         Assert.Equal({"SÄHKÖ=4400"}, Luettu(toinen))
     End Sub
 
+    ''' <summary>
+    ''' A recent file that can no longer be read leaves the table empty and no file named, so the
+    ''' next switch asks for a name and the file that was open keeps its rules.
+    ''' </summary>
+    <Fact>
+    Public Sub AvaaViimeisimmista_LukukelvotonTiedosto()
+        Dim poistettu = Tiedosto("viimeisin3.vas", "VUOKRA=3100")
+        Dim seuraava = Tiedosto("viimeisin4.vas", "VESI=4500")
+        Dim avoin = Tiedosto("viimeisin5.vas", "SÄHKÖ=4400")
+        Aja(Sub()
+                Alusta(Nakyma)
+                Nakyma.cmdVastatilitAvaa.PerformClick()
+            End Sub, Ohjelma.Tiedosto(poistettu))
+        Aja(Sub() Nakyma.cmdVastatilitAvaa.PerformClick(), Ohjelma.Tiedosto(seuraava))
+        Aja(Sub() Nakyma.cmdVastatilitAvaa.PerformClick(), Ohjelma.Tiedosto(avoin))
+        IO.File.Delete(poistettu)
+        Dim valitse = Sub(polku As String)
+                          Dim lista = Nakyma.grdViimeisimmatVastatilitiedostot
+                          lista.CurrentCell = lista.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = polku).Cells(0)
+                          Nakyma.cmdAvaaViimeisimmista.PerformClick()
+                      End Sub
+        Assert.Single(Aja(Sub() valitse(poistettu)))
+        ' Mono's grid adds empty rows to the recent list while the error is shown; they are let go
+        ' so that the list is as the program keeps it.
+        Aja(Sub()
+                For Each r In CType(Nakyma.grdViimeisimmatVastatilitiedostot.DataSource, DataView).Table.Rows.Cast(Of DataRow).Where(Function(x) IsDBNull(x(0))).ToList
+                    r.Delete()
+                Next
+            End Sub)
+        Aja(Sub() valitse(seuraava))
+        Assert.Equal({"VESI=4500"}, Taulu())
+        Assert.Equal(seuraava, Nakyma.lblVastatilitiedosto.Text)
+        Assert.Equal({"SÄHKÖ=4400"}, Luettu(avoin))
+    End Sub
+
+    ''' <summary>Cancelling the save of a cleared table leaves no file named, so the next switch keeps the old file's rules.</summary>
+    <Fact>
+    Public Sub Uusi_TallennusPeruttu()
+        Dim polku = Tiedosto("uusi_peruttu.vas", "VUOKRA=3100")
+        Aja(Sub()
+                Alusta(Nakyma)
+                Saannot(Nakyma, "VUOKRA=3100")
+                Nakyma.lblVastatilitiedosto.Text = polku
+                Nakyma.cmdUusi.PerformClick()
+            End Sub, Tulos(DialogResult.Yes))
+        Assert.Empty(Taulu())
+        Aja(Sub() Nakyma.cmdVastatilitAvaa.PerformClick())
+        Assert.Equal({"VUOKRA=3100"}, Luettu(polku))
+    End Sub
+
 End Class
