@@ -68,8 +68,8 @@ Partial Public Class frmVerkkotiliote
 
             Try
                 ' Clearing first keeps rows of the previous file from merging with the new ones.
-                ' If ReadXml throws, the label and the unsaved-changes flag keep their earlier
-                ' values.
+                ' If ReadXml throws, the unsaved-changes flag keeps its earlier value and no file
+                ' is named for the cleared table.
                 dsVastatilit.Clear()
                 dsVastatilit.ReadXml(tiedostonvalitsin.FileName)
                 lblVastatilitiedosto.Text = tiedostonvalitsin.FileName
@@ -94,6 +94,8 @@ Partial Public Class frmVerkkotiliote
                 End If
             Catch Err As Exception
                 MessageBox.Show(Information.Err.Description)
+                ' A later save asks for a name instead of writing the empty table over the old file.
+                lblVastatilitiedosto.Text = "(avatun tiedoston nimi)"
             End Try
         End If
 

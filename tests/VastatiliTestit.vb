@@ -152,6 +152,23 @@ Public Class VastatiliTestit
         Assert.Equal({"SÄHKÖ=4400"}, Luettu(avoin))
     End Sub
 
+    ''' <summary>A file that can't be read leaves the table empty and no file named, so the next open keeps the old file's rules.</summary>
+    <Fact>
+    Public Sub Avaa_LukukelvotonTiedosto()
+        Dim avoin = Tiedosto("avaa_avoin.vas", "VUOKRA=3100")
+        Dim rikki = IO.Path.Combine(Hakemisto, "rikki.vas")
+        IO.File.WriteAllText(rikki, "ei sääntöjä")
+        Aja(Sub()
+                Alusta(Nakyma)
+                Saannot(Nakyma, "VUOKRA=3100")
+                Nakyma.lblVastatilitiedosto.Text = avoin
+                Nakyma.cmdVastatilitAvaa.PerformClick()
+            End Sub, Ohjelma.Tiedosto(rikki))
+        Assert.Empty(Taulu())
+        Aja(Sub() Nakyma.cmdVastatilitAvaa.PerformClick())
+        Assert.Equal({"VUOKRA=3100"}, Luettu(avoin))
+    End Sub
+
     ''' <summary>Cancelling the save of a cleared table leaves no file named, so the next switch keeps the old file's rules.</summary>
     <Fact>
     Public Sub Uusi_TallennusPeruttu()
