@@ -110,15 +110,15 @@ Partial Public Class frmVerkkotiliote
                 ' row with dots at positions 2 and 5 plus either a space at position 10 or at most
                 ' 10 trimmed characters. A page header row or the last row also ends the search.
                 ' And binds tighter than Or, so the length test only qualifies the position-10
-                ' test.
-                While Not teksti.Contains("Tuloste Business Onlinesta") And Not teksti.StartsWith("Danske Bank Oyj") And Not rivit(koko + 1).StartsWith("Rekisteröity") And koko < UBound(rivit) And (Not teksti.Substring(2, 1) = "." Or Not teksti.Substring(5, 1) = "." Or Not teksti.Substring(10, 1) = " " And teksti.Trim.Length > 10)
+                ' test. Row koko + 1 is read only while koko is short of the last row.
+                While Not teksti.Contains("Tuloste Business Onlinesta") And Not teksti.StartsWith("Danske Bank Oyj") And koko < UBound(rivit) AndAlso Not rivit(koko + 1).StartsWith("Rekisteröity") And (Not teksti.Substring(2, 1) = "." Or Not teksti.Substring(5, 1) = "." Or Not teksti.Substring(10, 1) = " " And teksti.Trim.Length > 10)
                     koko = koko + 1
                     teksti = rivit(koko) & "          "
                 End While
 
                 ' A header row ending in an amount bypasses Tulkinta and goes straight to the
                 ' checks.
-                If (teksti.Contains("Tuloste Business Onlinesta") Or teksti.StartsWith("Danske Bank Oyj") And rivit(koko + 1).StartsWith("Rekisteröity")) And teksti.Trim.Substring(teksti.Trim.Length - 3, 1) = "," Then
+                If (teksti.Contains("Tuloste Business Onlinesta") Or teksti.StartsWith("Danske Bank Oyj") AndAlso rivit(koko + 1).StartsWith("Rekisteröity")) And teksti.Trim.Substring(teksti.Trim.Length - 3, 1) = "," Then
                     GoTo Tarkistus
                 Else
                     ' tositenro is the number of rows the entry spans: from row i up to, but not
@@ -140,7 +140,7 @@ Tulkinta:
                     Dim seuraava As String = rivit(i + 1) & "          "
                     ' korjaus forces this branch. Otherwise it is taken when the next row is
                     ' neither a date row nor a page header.
-                    If korjaus Or (Not seuraava.Substring(2, 1) = "." Or Not seuraava.Substring(5, 1) = ".") And Not seuraava.Contains("Tuloste Business Onlinesta") And Not seuraava.StartsWith("Danske Bank Oyj") And Not rivit(i + 2).StartsWith("Rekisteröity") Then
+                    If korjaus Or (Not seuraava.Substring(2, 1) = "." Or Not seuraava.Substring(5, 1) = ".") And Not seuraava.Contains("Tuloste Business Onlinesta") And Not seuraava.StartsWith("Danske Bank Oyj") And (i + 2 > UBound(rivit) OrElse Not rivit(i + 2).StartsWith("Rekisteröity")) Then
                         'uso 2022: Jos aiempi aineistonrivi oli pelkkä päivämäärä, siirrytään läpivientiin
                         selite = rivi.Substring(0, 10)
                         lisaselite2 = ""
@@ -201,7 +201,7 @@ Tulkinta:
                         ' row, the row two on is used instead.
                         If paivaTeksti.Substring(2, 1) = "." And paivaTeksti.Substring(5, 1) = "." And toinenRivi.Substring(2, 1) = "." And toinenRivi.Substring(5, 1) = "." And trimmattu.Length > 3 Then
                             If Not trimmattu.Substring(trimmattu.Length - 3, 1) = "," Then
-                                If Not rivit(paivarivi + 3).Contains("Tuloste Business Onlinesta") And Not rivit(paivarivi + 3).StartsWith("Danske Bank Oyj") And Not rivit(paivarivi + 4).StartsWith("Rekisteröity") Then
+                                If paivarivi + 4 <= UBound(rivit) AndAlso Not rivit(paivarivi + 3).Contains("Tuloste Business Onlinesta") And Not rivit(paivarivi + 3).StartsWith("Danske Bank Oyj") And Not rivit(paivarivi + 4).StartsWith("Rekisteröity") Then
                                     'jos seuraava rivi ei ole maksurivi ja samalla positiivinen sum
                                     lisaselite = rivit(paivarivi + 3)
                                     Dim tarkistettava As String = lisaselite & "          "
@@ -272,6 +272,7 @@ Tulkinta:
                                 lisaaselitteita = rivi.Split(" ")
                             End If
                             summa = lisaaselitteita(UBound(lisaaselitteita) - 1)
+                            lisaselite2 = ""
                         End If
 
                         If summa.Contains("-") Then
@@ -324,8 +325,8 @@ Tarkistus:
 
             ' The next entry start is a date row that already ends in an amount (comma third from
             ' the end, as in "-9,25"). That single row is read at once as a one-row entry. korjaus
-            ' is never set back to False, so every later entry is read in this mode too.
-            If teksti.Trim.Substring(teksti.Trim.Length - 3, 1) = "," And teksti.Substring(2, 1) = "." And teksti.Substring(5, 1) = "." Then
+            ' is set back to False when the scan moves on to an ordinary entry.
+            If teksti.Trim.Length > 3 AndAlso teksti.Trim.Substring(teksti.Trim.Length - 3, 1) = "," And teksti.Substring(2, 1) = "." And teksti.Substring(5, 1) = "." Then
                 'jos kyseessä ei pyritäkään tuomaan (pelkkää) maksuviitesumma, vaan että se olisi saaja-viite etc,
                 'pitää rivi hylätä ja jatkaa seuraavan rivin alkuun
                 i = koko
@@ -336,6 +337,7 @@ Tarkistus:
                 GoTo Tulkinta
             Else
                 i = i + 1
+                korjaus = False
             End If
         Loop
 

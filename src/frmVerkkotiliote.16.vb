@@ -42,11 +42,12 @@ Partial Public Class frmVerkkotiliote
                 ' footer. Padding with ten spaces lets Substring at 2, 5 and 10 run on short
                 ' lines. And binds tighter than Or, so a line with dots at 2 and 5 still counts as
                 ' text when it is longer than ten characters and character 10 is not a space. A
-                ' date glued to other text therefore does not start a new transaction.
+                ' date glued to other text therefore does not start a new transaction. Line i2 + 1
+                ' is read only while i2 is short of the last line.
                 Do While Not rivi2.Contains("Tuloste Business Onlinesta") And
                     Not rivi2.StartsWith("Danske Bank Oyj") And
+                    i2 < UBound(rivit) AndAlso
                     Not rivit(i2 + 1).StartsWith("Rekisteröity") And
-                    i2 < UBound(rivit) And
                     (rivi2.Substring(2, 1) <> "." Or rivi2.Substring(5, 1) <> "." Or
                      rivi2.Substring(10, 1) <> " " And rivi2.Trim.Length > 10)
                     i2 = i2 + 1
@@ -55,7 +56,7 @@ Partial Public Class frmVerkkotiliote
 
                 ' Stopping on a page header or footer that ends in an amount with two decimals
                 ' adds no row for line i. Seuraava then decides where to continue.
-                If (rivi2.Contains("Tuloste Business Onlinesta") Or (rivi2.StartsWith("Danske Bank Oyj") And rivit(i2 + 1).StartsWith("Rekisteröity"))) And
+                If (rivi2.Contains("Tuloste Business Onlinesta") Or (rivi2.StartsWith("Danske Bank Oyj") AndAlso rivit(i2 + 1).StartsWith("Rekisteröity"))) And
                     rivi2.Trim.Substring(rivi2.Trim.Length - 3, 1) = "," Then
                     GoTo Seuraava
                 End If
@@ -77,7 +78,7 @@ Kasittele:
                     If Lisa2 Or Not (rivi4.Substring(2, 1) = "." And rivi4.Substring(5, 1) = ".") And
                            (Not rivi4.Contains("Tuloste Business Onlinesta") And
                             Not rivi4.StartsWith("Danske Bank Oyj") And
-                            Not rivit(i + 2).StartsWith("Rekisteröity")) Then
+                            (i + 2 > UBound(rivit) OrElse Not rivit(i + 2).StartsWith("Rekisteröity"))) Then
                         Erapvm = rivi3.Substring(0, 10)
                         Selite = ""
                         If Not Lisa2 Then
@@ -208,6 +209,7 @@ Kasittele:
                             End If
 
                             Summa = rivit2(UBound(rivit2) - 1)
+                            Selite = ""
                         End If
 
                         If Summa.Contains("-") Then
@@ -269,9 +271,8 @@ Seuraava:
 
             ' When the line the scan stopped on is a date line ending in an amount with two
             ' decimals, it is handled as a one-line transaction by jumping back with tapahtumalkm
-            ' = 1. Lisa2 is never cleared in this method, so every later transaction also takes
-            ' the continuation paths.
-            If rivi2.Trim.Substring(rivi2.Trim.Length - 3, 1) = "," And
+            ' = 1. Lisa2 is cleared when the scan moves on to an ordinary transaction.
+            If rivi2.Trim.Length > 3 AndAlso rivi2.Trim.Substring(rivi2.Trim.Length - 3, 1) = "," And
                 rivi2.Substring(2, 1) = "." And rivi2.Substring(5, 1) = "." Then
 
                 i = i2
@@ -283,6 +284,7 @@ Seuraava:
             Else
 
                 i = i + 1
+                Lisa2 = False
             End If
 
         Loop
@@ -471,18 +473,16 @@ Kasittele:
                     If Lisa2 Or Not (rivi1.Substring(2, 1) = "." And rivi1.Substring(5, 1) = ".") And
                                        (Not rivi1.Contains("Danske-tili - Tiliotenumero") And
                                         Not rivi1.StartsWith("Danske Bank Oyj") And
-                                        Not rivit(i + 2).StartsWith("Rekisteröity")) Then
+                                        (i + 2 > UBound(rivit) OrElse Not rivit(i + 2).StartsWith("Rekisteröity"))) Then
 
                         ' Six characters give only day and month, so the year comes from txtVuosi.
                         ' The description starts after both dates, at position 14.
                         Erapvm = rivi3.Substring(0, 6) + txtVuosi.Text
 
                         Selite = ""
-                        If Not Lisa2 Then
-
-                            If rivi3.Length > 14 Then Selite = rivi3.Substring(14).Trim
-
-                        End If
+                        ' A one-line transaction (Lisa2) carries its description and amount on the
+                        ' date line too.
+                        If rivi3.Length > 14 Then Selite = rivi3.Substring(14).Trim
 
                         rivi4 = SisainenTrim(Selite)
                         ' Walks left from l - 2 over digits and dots, so Maara gets the integer
@@ -490,7 +490,7 @@ Kasittele:
                         ' removed. Val is nonzero only for 1 to 9, hence the separate "0" test.
                         l = fe_cposr(rivi4, ",")
                         Dim l2 As Integer = l - 2
-                        Do While l2 > 0 And (Val(rivi4.Substring(l2, 1)) <> 0 Or rivi4.Substring(l2, 1) = "0" Or
+                        Do While l2 > 0 AndAlso (Val(rivi4.Substring(l2, 1)) <> 0 Or rivi4.Substring(l2, 1) = "0" Or
                             rivi4.Substring(l2, 1) = ".")
                             l2 = l2 - 1
                         Loop
@@ -501,7 +501,7 @@ Kasittele:
                         ' Trailing digits, separators, spaces and signs are cut from Selite,
                         ' leaving only its text.
                         k2 = Selite.Length - 1
-                        Do While k2 > 0 And (Val(Selite.Substring(k2, 1)) <> 0 Or Selite.Substring(k2, 1) = "0" Or
+                        Do While k2 > 0 AndAlso (Val(Selite.Substring(k2, 1)) <> 0 Or Selite.Substring(k2, 1) = "0" Or
                             Selite.Substring(k2, 1) = "." Or Selite.Substring(k2, 1) = "," Or Selite.Substring(k2, 1) = " " Or
                             Selite.Substring(k2, 1) = "+" Or Selite.Substring(k2, 1) = "-")
                             k2 = k2 - 1
@@ -608,7 +608,7 @@ Seuraava:
 
             End If
 
-            If rivin_vika2.Trim.Substring(rivin_vika2.Trim.Length - 3, 1) = "," And
+            If rivin_vika2.Trim.Length > 3 AndAlso rivin_vika2.Trim.Substring(rivin_vika2.Trim.Length - 3, 1) = "," And
                 rivin_vika2.Substring(2, 1) = "." And rivin_vika2.Substring(5, 1) = "." Then
 
                 i = i2
@@ -620,6 +620,7 @@ Seuraava:
             Else
 
                 i = i + 1
+                Lisa2 = False
             End If
 
         End While

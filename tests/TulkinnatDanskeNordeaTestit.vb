@@ -20,8 +20,28 @@ Public Class TulkinnatDanskeNordeaTestit
                 "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00", "5.3.2020|ASIAKAS OY||1910|????|1234,50")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K", "tulkinnat/danske/danske_pdf_tyyppiK.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K", "tulkinnat/danske/danske_pdf_tyyppiK_yksirivinen.txt", "",
+                "5.3.2020|VIITESIIRTO ASIAKAS OY||1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K", "tulkinnat/danske/danske_pdf_tyyppiK_rivinvaihto.txt", "",
+                "5.3.2020|VIITESIIRTO ASIAKAS OY||1910|????|1234,50", "9.3.2020|KORTTIOSTO PAPERIKAUPPA||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K", "tulkinnat/danske/danske_pdf_tyyppiK_loppu.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K", "tulkinnat/danske/danske_pdf_tyyppiK_nelirivinen.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K", "tulkinnat/danske/danske_pdf_tyyppiK_paivarivit.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K2", "tulkinnat/danske/danske_pdf_tyyppiK2.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS OY||1910|????|1234,50", "9.3.2020|KORTTIOSTO PAPERIKAUPPA||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K2", "tulkinnat/danske/danske_pdf_tyyppiK2_yksirivinen.txt", "",
+                "5.3.2020|VIITESIIRTO ASIAKAS OY||1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K2", "tulkinnat/danske/danske_pdf_tyyppiK2_rivinvaihto.txt", "",
+                "5.3.2020|VIITESIIRTO ASIAKAS OY||1910|????|1234,50", "9.3.2020|KORTTIOSTO PAPERIKAUPPA||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K2", "tulkinnat/danske/danske_pdf_tyyppiK2_loppu.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K2", "tulkinnat/danske/danske_pdf_tyyppiK2_nelirivinen.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K2", "tulkinnat/danske/danske_pdf_tyyppiK2_paivarivit.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_pdf.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|OSTOPÄIVÄ 08.03.|????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/danske/danske_pdf_tyyppi2.txt", "",
@@ -34,6 +54,12 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
     <InlineData("Danske Bank", "Henkilöasiakkaan verkkopankki", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_yksit_pdf.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
+    <InlineData("Danske Bank", "Henkilöasiakkaan verkkopankki", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_yksit_pdf_rivinvaihto.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|VUOKRANANTAJA OY|TILISIIRTO|????|1910|100,00")>
+    <InlineData("Danske Bank", "Henkilöasiakkaan verkkopankki", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_yksit_pdf_loppu.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
+    <InlineData("Danske Bank", "Henkilöasiakkaan verkkopankki", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_yksit_pdf_ilman_etumerkkia.txt", "",
+                "5.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00", "6.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|KAUPPA OY|KORTTIOSTO|????|1910|12,00")>
     <InlineData("Danske Bank", "Henkilöasiakkaan verkkopankki", "verkkotiliote pdf maalaamalla, Firefox 52.0", "tulkinnat/danske/danske_yksit_pdf_firefox52.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
     <InlineData("Nordea", "Yrityksen Classic-verkkopankki", "tilitapahtumat maalaamalla, tyyppi 2", "tulkinnat/nordea/nordea_classic_tapmaal_tyyppi2.txt", "",
