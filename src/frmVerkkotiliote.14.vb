@@ -24,8 +24,9 @@ Partial Public Class frmVerkkotiliote
         Dim varattu1, varattu2 As String
         Dim jrno As Long
 
-        ' Splitting on line feed alone leaves any carriage return at the end of each line.
-        rivit = txtLahdeAineisto.Text.Split(Chr(10))
+        ' A final line break is dropped first, so the last line is never an empty one. Splitting
+        ' on line feed alone leaves any carriage return at the end of each other line.
+        rivit = txtLahdeAineisto.Text.TrimEnd(Chr(13), Chr(10)).Split(Chr(10))
         jrno = 0
         seurrivi = "         "
         ylipvm = False
@@ -38,13 +39,13 @@ Partial Public Class frmVerkkotiliote
                 ' empty lines. A date line is recognised by dots at index 2 and 5.
                 seurrivi = rivit(ncut) & "          "
                 ' And binds tighter than Or, so the length test inside the parentheses only
-                ' qualifies the space test at index 10. AndAlso reads rivit(ncut + 1) only while
-                ' ncut is below the last index.
+                ' qualifies the space test at index 10. AndAlso reads rivit(ncut + 1) and the
+                ' characters of seurrivi only while ncut is below the last index.
                 Do While Not seurrivi.Contains("Tuloste Business Onlinesta") _
                         And Not seurrivi.StartsWith("Danske Bank Oyj") _
                         And ncut < UBound(rivit) _
                         AndAlso Not rivit(ncut + 1).StartsWith("Rekisteröity") _
-                        And (seurrivi.Substring(2, 1) <> "." Or seurrivi.Substring(5, 1) <> "." Or seurrivi.Substring(10, 1) <> " " _
+                        AndAlso (seurrivi.Substring(2, 1) <> "." Or seurrivi.Substring(5, 1) <> "." Or seurrivi.Substring(10, 1) <> " " _
                         And seurrivi.Trim.Length > 10)
                     ncut += 1
                     seurrivi = rivit(ncut) & "          "

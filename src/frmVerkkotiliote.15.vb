@@ -26,7 +26,8 @@ Partial Public Class frmVerkkotiliote
         Dim koko As Int32
 
         '¡ = (alt+161)
-        rivit = lahde.Split(vbLf)
+        ' A final line break is dropped first, so the last row is never an empty one.
+        rivit = lahde.TrimEnd(Chr(13), Chr(10)).Split(vbLf)
 
         i = 0
         ' The loop stops one short of the last row because row i+1 is also read.
@@ -110,8 +111,9 @@ Partial Public Class frmVerkkotiliote
                 ' row with dots at positions 2 and 5 plus either a space at position 10 or at most
                 ' 10 trimmed characters. A page header row or the last row also ends the search.
                 ' And binds tighter than Or, so the length test only qualifies the position-10
-                ' test. Row koko + 1 is read only while koko is short of the last row.
-                While Not teksti.Contains("Tuloste Business Onlinesta") And Not teksti.StartsWith("Danske Bank Oyj") And koko < UBound(rivit) AndAlso Not rivit(koko + 1).StartsWith("Rekisteröity") And (Not teksti.Substring(2, 1) = "." Or Not teksti.Substring(5, 1) = "." Or Not teksti.Substring(10, 1) = " " And teksti.Trim.Length > 10)
+                ' test. Row koko + 1 and the characters of teksti are read only while koko is short
+                ' of the last row.
+                While Not teksti.Contains("Tuloste Business Onlinesta") And Not teksti.StartsWith("Danske Bank Oyj") And koko < UBound(rivit) AndAlso Not rivit(koko + 1).StartsWith("Rekisteröity") AndAlso (Not teksti.Substring(2, 1) = "." Or Not teksti.Substring(5, 1) = "." Or Not teksti.Substring(10, 1) = " " And teksti.Trim.Length > 10)
                     koko = koko + 1
                     teksti = rivit(koko) & "          "
                 End While
@@ -201,7 +203,7 @@ Tulkinta:
                         ' row, the row two on is used instead.
                         If paivaTeksti.Substring(2, 1) = "." And paivaTeksti.Substring(5, 1) = "." And toinenRivi.Substring(2, 1) = "." And toinenRivi.Substring(5, 1) = "." And trimmattu.Length > 3 Then
                             If Not trimmattu.Substring(trimmattu.Length - 3, 1) = "," Then
-                                If paivarivi + 4 <= UBound(rivit) AndAlso Not rivit(paivarivi + 3).Contains("Tuloste Business Onlinesta") And Not rivit(paivarivi + 3).StartsWith("Danske Bank Oyj") And Not rivit(paivarivi + 4).StartsWith("Rekisteröity") Then
+                                If paivarivi + 4 <= UBound(rivit) AndAlso Not rivit(paivarivi + 3).Contains("Tuloste Business Onlinesta") AndAlso Not rivit(paivarivi + 3).StartsWith("Danske Bank Oyj") AndAlso Not rivit(paivarivi + 4).StartsWith("Rekisteröity") Then
                                     'jos seuraava rivi ei ole maksurivi ja samalla positiivinen sum
                                     lisaselite = rivit(paivarivi + 3)
                                     Dim tarkistettava As String = lisaselite & "          "

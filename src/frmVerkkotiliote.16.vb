@@ -9,7 +9,8 @@ Partial Public Class frmVerkkotiliote
         ' looks for.
         rivi = rivi.Replace("Tuloste Districtist", "Tuloste Business Onlinesta ")
 
-        Dim rivit() As String = rivi.Split(vbLf)
+        ' A final line break is dropped first, so the last line is never an empty one.
+        Dim rivit() As String = rivi.TrimEnd(Chr(13), Chr(10)).Split(vbLf)
         rivi = ""
         Dim i As Long = 0
         Dim i2 As Integer
@@ -43,11 +44,11 @@ Partial Public Class frmVerkkotiliote
                 ' lines. And binds tighter than Or, so a line with dots at 2 and 5 still counts as
                 ' text when it is longer than ten characters and character 10 is not a space. A
                 ' date glued to other text therefore does not start a new transaction. Line i2 + 1
-                ' is read only while i2 is short of the last line.
+                ' and the characters of rivi2 are read only while i2 is short of the last line.
                 Do While Not rivi2.Contains("Tuloste Business Onlinesta") And
                     Not rivi2.StartsWith("Danske Bank Oyj") And
                     i2 < UBound(rivit) AndAlso
-                    Not rivit(i2 + 1).StartsWith("Rekisteröity") And
+                    Not rivit(i2 + 1).StartsWith("Rekisteröity") AndAlso
                     (rivi2.Substring(2, 1) <> "." Or rivi2.Substring(5, 1) <> "." Or
                      rivi2.Substring(10, 1) <> " " And rivi2.Trim.Length > 10)
                     i2 = i2 + 1

@@ -416,7 +416,7 @@ Partial Public Class frmVerkkotiliote
                     End If
                 End If
 
-                If (lahde.EndsWith("+") Or lahde.EndsWith("-")) AndAlso fe_vainNumeroita(lahde.Substring(Len(lahde) - 2, 1)) Then  ' rivinloppuun ilmoitettu yhteissumma
+                If (lahde.EndsWith("+") Or lahde.EndsWith("-")) AndAlso Len(lahde) > 1 AndAlso fe_vainNumeroita(lahde.Substring(Len(lahde) - 2, 1)) Then  ' rivinloppuun ilmoitettu yhteissumma
                     AInes = lahde.Split(Chr(32))
                     Arvo = AInes(UBound(AInes))
                     lahde = ""
@@ -431,7 +431,7 @@ Partial Public Class frmVerkkotiliote
 
                     Loop
 
-                    If (apu4.EndsWith("+") Or apu4.EndsWith("-")) AndAlso fe_vainNumeroita(apu4.Substring(Len(apu4) - 2, 1)) Then  ' rivinloppuun ilmoitettu yhteissumma
+                    If (apu4.EndsWith("+") Or apu4.EndsWith("-")) AndAlso Len(apu4) > 1 AndAlso fe_vainNumeroita(apu4.Substring(Len(apu4) - 2, 1)) Then  ' rivinloppuun ilmoitettu yhteissumma
                         ' Here the amount is the last tab field, while the space-separated copy
                         ' splits on spaces.
                         AInes = apu4.Split(Chr(9))

@@ -38,6 +38,8 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K", "tulkinnat/danske/danske_pdf_tyyppiK_paivarivit.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K", "tulkinnat/danske/danske_pdf_tyyppiK_loppurivinvaihto.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K2", "tulkinnat/danske/danske_pdf_tyyppiK2.txt", "",
                 "5.3.2020|VIITESIIRTO ASIAKAS OY||1910|????|1234,50", "9.3.2020|KORTTIOSTO PAPERIKAUPPA||????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K2", "tulkinnat/danske/danske_pdf_tyyppiK2_yksirivinen.txt", "",
@@ -50,6 +52,8 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K2", "tulkinnat/danske/danske_pdf_tyyppiK2_paivarivit.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi K2", "tulkinnat/danske/danske_pdf_tyyppiK2_loppurivinvaihto.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|KORTTIOSTO|????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_pdf.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|OSTOPÄIVÄ 08.03.|????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla", "tulkinnat/danske/danske_pdf_tyhjarivi.txt", "",
@@ -70,6 +74,8 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "6.3.2020|KIOSKI OY||????|1910|5,00", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/danske/danske_pdf_tyyppi2_pvmrivit.txt", "",
                 "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|||1910|????|,")>
+    <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 2", "tulkinnat/danske/danske_pdf_tyyppi2_loppurivinvaihto.txt", "",
+                "5.3.2020|ASIAKAS OY|VIITESIIRTO|1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY|TILISIIRTO|????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 3", "tulkinnat/danske/danske_pdf_tyyppi3.txt", "",
                 "5.3.2020|ASIAKAS OY||1910|????|1234,50", "9.3.2020|PAPERIKAUPPA OY||????|1910|40,00")>
     <InlineData("Danske Bank", "Business Online", "verkkotiliote pdf maalaamalla, tyyppi 3", "tulkinnat/danske/danske_pdf_tyyppi3_tyhjarivi.txt", "",
@@ -181,6 +187,8 @@ Public Class TulkinnatDanskeNordeaTestit
                 "5.3.2020|ASIAKAS OY||1910|????|1234,50", "9.3.2020|KAUPPA AB||????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "html-verkkotiliote maalaamalla, selain Firefox", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_firefox_kesken.txt", "",
                 "5.3.2020|ASIAKAS OY|00000000000000012344|1910|????|1234,50", "9.3.2020|KAUPPA AB||1910|????|")>
+    <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "html-verkkotiliote maalaamalla, selain Firefox", "tulkinnat/nordea/nordea_cn_html_tiliote_maalaamalla_firefox_viiva.txt", "",
+                "5.3.2020|ASIAKAS OY|-|1910|????|", "9.3.2020|KAUPPA AB||????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "tekstimuotoinen verkkotiliote", "tulkinnat/nordea/nordea_cn_tiliote_txt.txt", "",
                 "5.3.2020|ASIAKAS OY|12344|1910|????|1234,50", "9.3.2020|KAUPPA AB|OSTOPÄIVÄ 08.03.2020|????|1910|12,00")>
     <InlineData("Nordea", "Yrityksen verkkopankki (Corporate Netbank)", "tapahtumat csv", "tulkinnat/nordea/nordea_csv.txt", "",
