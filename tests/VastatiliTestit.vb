@@ -30,6 +30,13 @@ Public Class VastatiliTestit
         Return t.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)) & "=" & CStr(r(1))).ToArray
     End Function
 
+    ''' <summary>Chooses polku in the recent list and opens it, as a user does.</summary>
+    Private Shared Sub ValitseViimeisimmista(polku As String)
+        Dim lista = Nakyma.grdViimeisimmatVastatilitiedostot
+        lista.CurrentCell = lista.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = polku).Cells(0)
+        Nakyma.cmdAvaaViimeisimmista.PerformClick()
+    End Sub
+
     <Fact>
     Public Sub Uusi()
         Dim polku = IO.Path.Combine(Hakemisto, "uusi.vas")
@@ -106,11 +113,7 @@ Public Class VastatiliTestit
                 Nakyma.cmdVastatilitAvaa.PerformClick()
             End Sub, Ohjelma.Tiedosto(ensimmainen))
         Aja(Sub() Nakyma.cmdVastatilitAvaa.PerformClick(), Ohjelma.Tiedosto(toinen))
-        Dim dialogit = Aja(Sub()
-                               Dim lista = Nakyma.grdViimeisimmatVastatilitiedostot
-                               lista.CurrentCell = lista.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = ensimmainen).Cells(0)
-                               Nakyma.cmdAvaaViimeisimmista.PerformClick()
-                           End Sub)
+        Dim dialogit = Aja(Sub() ValitseViimeisimmista(ensimmainen))
         Assert.Empty(dialogit)
         Assert.Equal({"VUOKRA=3100"}, Taulu())
         Assert.Equal(ensimmainen, Nakyma.lblVastatilitiedosto.Text)
@@ -133,12 +136,7 @@ Public Class VastatiliTestit
         Aja(Sub() Nakyma.cmdVastatilitAvaa.PerformClick(), Ohjelma.Tiedosto(seuraava))
         Aja(Sub() Nakyma.cmdVastatilitAvaa.PerformClick(), Ohjelma.Tiedosto(avoin))
         IO.File.Delete(poistettu)
-        Dim valitse = Sub(polku As String)
-                          Dim lista = Nakyma.grdViimeisimmatVastatilitiedostot
-                          lista.CurrentCell = lista.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = polku).Cells(0)
-                          Nakyma.cmdAvaaViimeisimmista.PerformClick()
-                      End Sub
-        Assert.Single(Aja(Sub() valitse(poistettu)))
+        Assert.Single(Aja(Sub() ValitseViimeisimmista(poistettu)))
         ' Mono's grid adds empty rows to the recent list while the error is shown; they are let go
         ' so that the list is as the program keeps it.
         Aja(Sub()
@@ -146,7 +144,7 @@ Public Class VastatiliTestit
                     r.Delete()
                 Next
             End Sub)
-        Aja(Sub() valitse(seuraava))
+        Aja(Sub() ValitseViimeisimmista(seuraava))
         Assert.Equal({"VESI=4500"}, Taulu())
         Assert.Equal(seuraava, Nakyma.lblVastatilitiedosto.Text)
         Assert.Equal({"SÄHKÖ=4400"}, Luettu(avoin))
