@@ -137,10 +137,10 @@ Partial Public Class frmVerkkotiliote
             Dim rivi = erat(i)
             If rivi.Length > 5 Then
                 rtiedot = rivi.Split(";")
-                Dim allOk = rtiedot(0).Substring(1, 2)
+                Dim paivanAlku = rtiedot(0).Substring(1, 2)
                 ' The two characters after the opening quote must be the start of a date.
                 ' Otherwise Val gives 0 and the row is skipped.
-                If Val(allOk) = 0 Then Continue For 'ei siirretä otsakerivejä ja muita sekalaisia kirjoja
+                If Val(paivanAlku) = 0 Then Continue For 'ei siirretä otsakerivejä ja muita sekalaisia kirjoja
                 paiva = rtiedot(0).Substring(1, rtiedot(0).Length - 2)
                 selite = rtiedot(1).Substring(1, rtiedot(1).Length - 2)
                 rahamaara = rtiedot(2).Substring(1, rtiedot(2).Length - 2)
@@ -213,7 +213,7 @@ Partial Public Class frmVerkkotiliote
         Dim paiva As String, kt1, kt2 As String
         Dim rtiedot As String()
         Dim selite As String, rahamaara As String, saajaMaksaja As String
-        Dim sarvoInt, paivanarvo, vuodenarvo As String
+        Dim vv, kk, pv As String
         Dim rarvot As String()
         For i = UBound(erat) To 0 Step -1
             Dim rivi = erat(i)
@@ -225,11 +225,11 @@ Partial Public Class frmVerkkotiliote
             If UBound(rtiedot) <= 5 Then Continue For
             If rtiedot(1).Contains("2") = False Then Continue For
             rarvot = rtiedot(1).Split(".")
-            sarvoInt = rarvot(0)
-            paivanarvo = rarvot(1)
-            vuodenarvo = rarvot(2)
+            vv = rarvot(0)
+            kk = rarvot(1)
+            pv = rarvot(2)
             ' The date parts are reversed, so 2015.03.01 becomes 01.03.2015.
-            paiva = vuodenarvo & "." & paivanarvo & "." & sarvoInt
+            paiva = pv & "." & kk & "." & vv
             selite = rtiedot(0)
             saajaMaksaja = rtiedot(3)
             rahamaara = rtiedot(4)
@@ -302,8 +302,8 @@ Partial Public Class frmVerkkotiliote
             rivi = rivi.Replace(vbCr, "")
             If rivi.Length > 5 Then
                 rtiedot = rivi.Split(";")
-                Dim allOk = rtiedot(0).Substring(1, 2)
-                If Val(allOk) = 0 Then Continue For 'ei siirretä otsakerivejä ja muita sekalaisia kirjoja
+                Dim paivanAlku = rtiedot(0).Substring(1, 2)
+                If Val(paivanAlku) = 0 Then Continue For 'ei siirretä otsakerivejä ja muita sekalaisia kirjoja
                 paiva = rtiedot(0).Substring(1, rtiedot(0).Length - 2)
                 selite = rtiedot(1).Substring(1, rtiedot(1).Length - 2)
                 ' This skips the opening quote and one more leading character.
@@ -491,7 +491,7 @@ Yksittainen_Tosite:
                 nippu = "yksittäinen"
                 rahamaara = rtiedot(2)
                 selite = rtiedot(5)
-                maararivi = sisainenTrim(rtiedot(7))
+                maararivi = SisainenTrim(rtiedot(7))
                 If rahamaara.Contains("-") Then
                     kt1 = "????"
                     kt2 = "****"

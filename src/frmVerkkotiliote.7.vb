@@ -7,14 +7,14 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Public Sub tulk_op_yr_tiliote_pdf_tyyppi4()
 
-        Dim OsumienMaara As Long
+        Dim rivilaskuri As Long
         Dim Rivit() As String
         Dim Teksti() As String
         Dim Summa As String = ""
         Dim d0 As String = ""
         Dim d1 As String = ""
         Dim d2 As String = ""
-        Dim AliViiva As Integer
+        Dim rivimaara As Integer
         Dim s1 As String = ""
         Dim s2 As String
         Dim s As String
@@ -29,19 +29,19 @@ Partial Public Class frmVerkkotiliote
 
         Vsi = txtLahdeAineisto.Text
         Rivit = Vsi.Split(Chr(13))
-        OsumienMaara = 0
+        rivilaskuri = 0
 
-        Do While OsumienMaara < UBound(Rivit)
-            j = OsumienMaara + 2
+        Do While rivilaskuri < UBound(Rivit)
+            j = rivilaskuri + 2
             If j >= UBound(Rivit) Then
-                AliViiva = UBound(Rivit) - OsumienMaara + 1
+                rivimaara = UBound(Rivit) - rivilaskuri + 1
             Else
                 ' The padding lets both 3-character substrings be taken from short or empty lines.
                 s1 = Rivit(j) & "      "
                 s2 = s1.Substring(0, 3)
                 s = s1.Substring(s2.Length, 3)
                 ' This finds the next line with a dot in its first six characters. The number of
-                ' lines from the current line to that one becomes AliViiva, the size of this
+                ' lines from the current line to that one becomes rivimaara, the size of this
                 ' transaction's block.
                 Do While j < UBound(Rivit) And Not s2.Contains(".") And Not s.Contains(".") And
                     s.Trim.Length <= 7
@@ -50,46 +50,46 @@ Partial Public Class frmVerkkotiliote
                     s2 = s1.Substring(0, 3)
                     s = s1.Substring(s2.Length, 3)
                 Loop
-                AliViiva = j - OsumienMaara
+                rivimaara = j - rivilaskuri
                 ' When the search hits the last line, that line still belongs to the block, so it
                 ' is counted.
-                If j = UBound(Rivit) Then AliViiva = AliViiva + 1
+                If j = UBound(Rivit) Then rivimaara = rivimaara + 1
             End If
 
-            Selit1 = Rivit(OsumienMaara).Trim
+            Selit1 = Rivit(rivilaskuri).Trim
             Teksti = Selit1.Split(" ")
             s1 = Selit1 & "        "
             ' A transaction line has a dot in its first 8 characters and a comma for the amount,
             ' and it does not end in "Saldo".
             If s1.Substring(0, 8).Contains(".") And Selit1.Contains(",") And Not Selit1.Trim.EndsWith("Saldo") Then
-                rows = Rivit(OsumienMaara).Trim.Split(" ")
+                rows = Rivit(rivilaskuri).Trim.Split(" ")
 
 
                 ' Skipping stops at a line whose first token passes fe_isdate, at a one-token
                 ' line, or at the end.
-                Do While OsumienMaara < UBound(Rivit) And UBound(rows) > 0 And Not fe_isdate(rows(0))
-                    OsumienMaara = OsumienMaara + 1
-                    rows = Rivit(OsumienMaara).Trim.Split(" ")
+                Do While rivilaskuri < UBound(Rivit) And UBound(rows) > 0 And Not fe_isdate(rows(0))
+                    rivilaskuri = rivilaskuri + 1
+                    rows = Rivit(rivilaskuri).Trim.Split(" ")
                 Loop
                 ' A line that is only "tiliote" starts a page header. Everything up to and
                 ' including the "Saajan pankin BIC" line is skipped.
-                If Rivit(OsumienMaara).Trim.ToLower = "tiliote" Then
-                    Do Until Rivit(OsumienMaara).Contains("Saajan pankin BIC")
-                        OsumienMaara = OsumienMaara + 1
-                        If OsumienMaara >= UBound(Rivit) Then GoTo TilioteGosubTilioitteenJalkeen
+                If Rivit(rivilaskuri).Trim.ToLower = "tiliote" Then
+                    Do Until Rivit(rivilaskuri).Contains("Saajan pankin BIC")
+                        rivilaskuri = rivilaskuri + 1
+                        If rivilaskuri >= UBound(Rivit) Then GoTo TilioteGosubTilioitteenJalkeen
                     Loop
-                    'riviä Rivit(OsumienMaara) ei käsitellä
-                    OsumienMaara = OsumienMaara + 1
-                ElseIf Rivit(OsumienMaara).ToLower.Contains("tiliote") Then
-                    Do Until Rivit(OsumienMaara).Contains("Päivä Määrä Selite")
-                        OsumienMaara = OsumienMaara + 1
-                        If OsumienMaara >= UBound(Rivit) Then GoTo TilioteGosubTilioitteenJalkeen
+                    'riviä Rivit(rivilaskuri) ei käsitellä
+                    rivilaskuri = rivilaskuri + 1
+                ElseIf Rivit(rivilaskuri).ToLower.Contains("tiliote") Then
+                    Do Until Rivit(rivilaskuri).Contains("Päivä Määrä Selite")
+                        rivilaskuri = rivilaskuri + 1
+                        If rivilaskuri >= UBound(Rivit) Then GoTo TilioteGosubTilioitteenJalkeen
                     Loop
-                    'riviä Rivit(OsumienMaara) ei käsitellä
-                    OsumienMaara = OsumienMaara + 1
+                    'riviä Rivit(rivilaskuri) ei käsitellä
+                    rivilaskuri = rivilaskuri + 1
                 End If
 TilioteGosubTilioitteenJalkeen:
-                rows = Rivit(OsumienMaara).Trim.Split(" ")
+                rows = Rivit(rivilaskuri).Trim.Split(" ")
                 ' The date comes from the line that passed the test above, not from the line
                 ' reached by the skips.
                 d0 = Teksti(0)
@@ -97,7 +97,7 @@ TilioteGosubTilioitteenJalkeen:
                 If d0.Length < 6 Then
                     ' The loop adds 1 at the end, so this makes the next pass start on the line
                     ' the skips reached.
-                    OsumienMaara = OsumienMaara - 1
+                    rivilaskuri = rivilaskuri - 1
                 Else
                     ' The fifth character from the end must be a dot, as in a date with a
                     ' four-digit year such as "15.03.2023".
@@ -119,8 +119,8 @@ TilioteGosubTilioitteenJalkeen:
                             End If
                         Else
                             ' Kuukausimaksun tapauksessa on viides rivi "Suora 3232525"
-                            If AliViiva = 5 Then
-                                Selit = Rivit(OsumienMaara + 3)
+                            If rivimaara = 5 Then
+                                Selit = Rivit(rivilaskuri + 3)
                             End If
                         End If
 
@@ -141,7 +141,7 @@ TilioteGosubTilioitteenJalkeen:
                         ' A two-line block with no description falls back to the third token of
                         ' the date line, cut to 30 characters.
                         If Selit1 = "" Then
-                            If AliViiva = 2 Then
+                            If rivimaara = 2 Then
                                 If UBound(Teksti) >= 2 Then
                                     Selit1 = Selit1 & Teksti(2) & " "
                                     Selit1 = Selit1.Trim
@@ -152,17 +152,17 @@ TilioteGosubTilioitteenJalkeen:
 
                         End If
                         If Selit = "" Then
-                            For k = OsumienMaara To UBound(Rivit)
+                            For k = rivilaskuri To UBound(Rivit)
                                 ' Lines of the block before its last line are searched for
                                 ' "Viesti:". The lines after it, up to the second-last line of the
                                 ' block, become the reference, cut to 30 characters. With no such
                                 ' line, Selit stays empty.
-                                If k < OsumienMaara + AliViiva - 1 And Not Rivit(k).Contains("Viesti:") Then
+                                If k < rivilaskuri + rivimaara - 1 And Not Rivit(k).Contains("Viesti:") Then
                                     Continue For
                                 End If
-                                If k < OsumienMaara + AliViiva - 1 Then
-                                    For kk As Integer = k - OsumienMaara + 1 To AliViiva - 2
-                                        Selit = Selit & Rivit(OsumienMaara + kk) & " "
+                                If k < rivilaskuri + rivimaara - 1 Then
+                                    For kk As Integer = k - rivilaskuri + 1 To rivimaara - 2
+                                        Selit = Selit & Rivit(rivilaskuri + kk) & " "
                                     Next
                                     Selit = Selit.Trim
                                     If Selit.Length > 30 Then Selit = Selit.Substring(0, 30)
@@ -187,7 +187,7 @@ TilioteGosubTilioitteenJalkeen:
                         ' or credit, so these lines must stay in this order.
                         Summa = fe_KorvaaMerkki(Summa, "-", "")
                         Summa = fe_KorvaaMerkki(Summa, "+", "")
-                        Summa = Summana(CStr(Summa))
+                        Summa = Summana(Summa)
                         Summa = fe_KorvaaMerkki(Summa, Chr(160), "")
                         s1 = ""
                         ' The loop runs to Selit1.Length, one step past the last index. Reaching
@@ -196,8 +196,8 @@ TilioteGosubTilioitteenJalkeen:
                         For k = 0 To Selit1.Length
                             If k >= Selit1.Length Then
                                 'teksti on kaikilta osiltaan numeroita
-                                If OsumienMaara + 1 <= UBound(Rivit) Then Selit1 = Rivit(OsumienMaara + 1).Trim
-                                If OsumienMaara + 4 <= UBound(Rivit) Then Selit = Rivit(OsumienMaara + 4).Trim
+                                If rivilaskuri + 1 <= UBound(Rivit) Then Selit1 = Rivit(rivilaskuri + 1).Trim
+                                If rivilaskuri + 4 <= UBound(Rivit) Then Selit = Rivit(rivilaskuri + 4).Trim
                                 Exit For
                             End If
                             ' Val of one character is above zero only for 1 to 9, so "0" has to be
@@ -214,12 +214,12 @@ TilioteGosubTilioitteenJalkeen:
 
                         ' A last word containing "UTV" is dropped. A one-word description is kept
                         ' as it is.
-                        Rows = Selit1.Split(" ")
-                        If UBound(Rows) > 0 Then
-                            If Rows(UBound(Rows)).Contains("UTV") Then
+                        rows = Selit1.Split(" ")
+                        If UBound(rows) > 0 Then
+                            If rows(UBound(rows)).Contains("UTV") Then
                                 Selit1 = ""
-                                For k = 0 To UBound(Rows) - 1
-                                    Selit1 = Selit1 & Rows(k) & " "
+                                For k = 0 To UBound(rows) - 1
+                                    Selit1 = Selit1 & rows(k) & " "
                                 Next
                                 Selit1 = Selit1.Trim
                             End If
@@ -230,7 +230,7 @@ TilioteGosubTilioitteenJalkeen:
                     End If
                 End If
             End If
-            OsumienMaara = OsumienMaara + 1
+            rivilaskuri = rivilaskuri + 1
         Loop
     End Sub 'tulk_op_yr_tiliote_pdf_tyyppi4
 
@@ -238,15 +238,15 @@ TilioteGosubTilioitteenJalkeen:
     ''' Does the same walk for statements whose dates have a two-digit year.
     ''' </summary>
     Public Sub tulk_op_yr_tiliote_pdf_tyyppiF()
-        Dim OsumienMaara As Long
-        Dim tarkTiliNo As String
+        Dim rivilaskuri As Long
+        Dim tarkPvm As String
         Dim Rivit() As String
         Dim Teksti() As String
         Dim Summa As String
         Dim d0 As String = ""
         Dim d1 As String = ""
         Dim d2 As String = ""
-        Dim AliViiva As Integer
+        Dim rivimaara As Integer
         Dim s1 As String = ""
         Dim s2 As String
         Dim s As String
@@ -257,7 +257,7 @@ TilioteGosubTilioitteenJalkeen:
 
         Dim i As Integer
         Dim j As Integer
-        Dim MeneVasta As Boolean
+        Dim naytaPaikka As Boolean
         Dim Vsi As String
 
         Vsi = txtLahdeAineisto.Text
@@ -266,15 +266,15 @@ TilioteGosubTilioitteenJalkeen:
         Vsi = Vsi.Replace(vbLf, vbCr)
         Vsi = Vsi.Replace(vbCr & vbCr, vbCr)
         Rivit = Vsi.Split(Chr(13))
-        OsumienMaara = 0
+        rivilaskuri = 0
 
 
-        Do While OsumienMaara < UBound(Rivit)
+        Do While rivilaskuri < UBound(Rivit)
             ' The search for the next dated line starts one line ahead here, against two in
             ' tyyppi4.
-            j = OsumienMaara + 1
+            j = rivilaskuri + 1
             If j >= UBound(Rivit) Then
-                AliViiva = UBound(Rivit) - OsumienMaara + 1
+                rivimaara = UBound(Rivit) - rivilaskuri + 1
             Else
                 s1 = Rivit(j) & "      "
                 s2 = s1.Substring(0, 3)
@@ -288,87 +288,87 @@ TilioteGosubTilioitteenJalkeen:
                 Loop
             End If
 
-            Selit1 = Rivit(OsumienMaara).Trim
+            Selit1 = Rivit(rivilaskuri).Trim
             Teksti = Selit1.Split(" ")
             ' siirr keeps the index of the date line, because the skips below can move
-            ' OsumienMaara. The description checks read the line after siirr.
-            siirr = OsumienMaara
+            ' rivilaskuri. The description checks read the line after siirr.
+            siirr = rivilaskuri
             s1 = Selit1 & "        "
             If s1.Substring(0, 8).Contains(".") And Selit1.Contains(",") And Not Selit1.Trim.EndsWith("Saldo") Then
-                AliViiva = j - OsumienMaara
-                If j = UBound(Rivit) Then AliViiva = AliViiva + 1
-                MeneVasta = False
+                rivimaara = j - rivilaskuri
+                If j = UBound(Rivit) Then rivimaara = rivimaara + 1
+                naytaPaikka = False
                 If Not mEtsitaanSopivaaTulkintaohjetta Then
-                    MeneVasta = False
+                    naytaPaikka = False
                 End If
-                If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 1"
+                If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 1"
 
 
-                rows = Rivit(OsumienMaara).Trim.Split(" ")
+                rows = Rivit(rivilaskuri).Trim.Split(" ")
                 If rows(0).Length >= 6 Then
                     ' The date token has a two-digit year, so "20" goes in before its last two
                     ' characters for the date check. For example "15.03.23" becomes "15.03.2023".
-                    tarkTiliNo = rows(0).Substring(0, rows(0).Length - 2) & "20" & rows(0).Substring(rows(0).Length - 2, 2)
+                    tarkPvm = rows(0).Substring(0, rows(0).Length - 2) & "20" & rows(0).Substring(rows(0).Length - 2, 2)
                 Else
-                    tarkTiliNo = "999.999.99999"
+                    tarkPvm = "999.999.99999"
                 End If
 
-                Do While OsumienMaara < UBound(Rivit) And UBound(rows) > 0 And Not fe_isdate(tarkTiliNo)
-                    OsumienMaara = OsumienMaara + 1
-                    rows = Rivit(OsumienMaara).Trim.Split(" ")
+                Do While rivilaskuri < UBound(Rivit) And UBound(rows) > 0 And Not fe_isdate(tarkPvm)
+                    rivilaskuri = rivilaskuri + 1
+                    rows = Rivit(rivilaskuri).Trim.Split(" ")
                     If rows(0).Length >= 6 Then
-                        tarkTiliNo = rows(0).Substring(0, rows(0).Length - 2) & "20" & rows(0).Substring(rows(0).Length - 2, 2)
+                        tarkPvm = rows(0).Substring(0, rows(0).Length - 2) & "20" & rows(0).Substring(rows(0).Length - 2, 2)
                     Else
-                        tarkTiliNo = "999.999.99999"
+                        tarkPvm = "999.999.99999"
                     End If
                 Loop
-                If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 2"
+                If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 2"
 
 
-                If Rivit(OsumienMaara).Trim.ToLower = "tiliote" Then
-                    Do Until Rivit(OsumienMaara).Contains("Saajan pankin BIC")
-                        OsumienMaara = OsumienMaara + 1
-                        If OsumienMaara >= UBound(Rivit) Then GoTo TilioteGosubTilioitteenJalkeen
+                If Rivit(rivilaskuri).Trim.ToLower = "tiliote" Then
+                    Do Until Rivit(rivilaskuri).Contains("Saajan pankin BIC")
+                        rivilaskuri = rivilaskuri + 1
+                        If rivilaskuri >= UBound(Rivit) Then GoTo TilioteGosubTilioitteenJalkeen
                     Loop
-                    'riviä Rivit(OsumienMaara) ei käsitellä
-                    OsumienMaara = OsumienMaara + 1
-                ElseIf Rivit(OsumienMaara).ToLower.Contains("tiliote") Then
-                    Do Until Rivit(OsumienMaara).Contains("Päivä Määrä Selite")
-                        OsumienMaara = OsumienMaara + 1
-                        If OsumienMaara >= UBound(Rivit) Then GoTo TilioteGosubTilioitteenJalkeen
+                    'riviä Rivit(rivilaskuri) ei käsitellä
+                    rivilaskuri = rivilaskuri + 1
+                ElseIf Rivit(rivilaskuri).ToLower.Contains("tiliote") Then
+                    Do Until Rivit(rivilaskuri).Contains("Päivä Määrä Selite")
+                        rivilaskuri = rivilaskuri + 1
+                        If rivilaskuri >= UBound(Rivit) Then GoTo TilioteGosubTilioitteenJalkeen
                     Loop
-                    'riviä Rivit(OsumienMaara) ei käsitellä
-                    OsumienMaara = OsumienMaara + 1
+                    'riviä Rivit(rivilaskuri) ei käsitellä
+                    rivilaskuri = rivilaskuri + 1
                 End If
-                If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 3"
+                If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 3"
 TilioteGosubTilioitteenJalkeen:
-                If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 4"
-                rows = Rivit(OsumienMaara).Trim.Split(" ")
+                If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 4"
+                rows = Rivit(rivilaskuri).Trim.Split(" ")
                 d0 = Teksti(0)
-                If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 5"
+                If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 5"
 
                 If d0.Length < 6 Then
-                    If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 6"
-                    OsumienMaara = OsumienMaara - 1
-                    If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 7"
+                    If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 6"
+                    rivilaskuri = rivilaskuri - 1
+                    If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 7"
                 Else
-                    If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 8"
+                    If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 8"
                     ' The third character from the end must be a dot, as in a date with a
                     ' two-digit year.
                     If d0.Substring(d0.Length - 3, 1) = "." Then
-                        If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 9"
+                        If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 9"
                         Summa = ""
                         j = 0
-                        If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 10"
+                        If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 10"
 
                         Do While Not Summa.Contains(",") And j < UBound(Teksti)
                             j = j + 1
                             Summa = Summa & Teksti(j)
                         Loop
-                        If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 11"
+                        If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 11"
 
                         Selit = ""
-                        If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 12"
+                        If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 12"
 
                         If UBound(Teksti) >= j + 2 Then
                             ' kuukausimaksukohdan seuraavat sarakkeet: "5,54 Suora 14571821"
@@ -377,20 +377,20 @@ TilioteGosubTilioitteenJalkeen:
                             End If
                         Else
                             ' Kuukausimaksun tapauksessa on viides rivi "Suora 3232525"
-                            If AliViiva = 4 Or AliViiva = 5 Then
-                                Selit = Rivit(OsumienMaara + 3)
+                            If rivimaara = 4 Or rivimaara = 5 Then
+                                Selit = Rivit(rivilaskuri + 3)
                             End If
                         End If
 
 
-                        If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 13"
+                        If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 13"
 
                         Selit1 = "" 'Selitys
                         ' For a one-line block, or when the next line starts like a date or a
                         ' number, the description is the third token. If EuroYht.fe_yleisVal reads
                         ' that token as positive, the fourth token is used instead.
-                        If AliViiva = 1 Then
-                            If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 14"
+                        If rivimaara = 1 Then
+                            If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 14"
                             If UBound(rows) >= 2 Then
                                 Selit1 = rows(2)
                                 If EuroYht.fe_yleisVal(Selit1) > 0 Then
@@ -400,7 +400,7 @@ TilioteGosubTilioitteenJalkeen:
                                 End If
                             End If
                         ElseIf (Rivit(siirr + 1) & "      ").Substring(0, 6).Contains(".") Then
-                            If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 15"
+                            If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 15"
                             If UBound(rows) >= 2 Then
                                 Selit1 = rows(2)
                                 If EuroYht.fe_yleisVal(Selit1) > 0 Then
@@ -410,7 +410,7 @@ TilioteGosubTilioitteenJalkeen:
                                 End If
                             End If
                         ElseIf Val((Rivit(siirr + 1) & " ").Substring(0, 1)) > 0 Then
-                            If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 16"
+                            If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 16"
                             If UBound(rows) >= 2 Then
                                 Selit1 = rows(2)
                                 If EuroYht.fe_yleisVal(Selit1) > 0 Then
@@ -420,7 +420,7 @@ TilioteGosubTilioitteenJalkeen:
                                 End If
                             End If
                         ElseIf Rivit(siirr + 1).ToLower.StartsWith("fi") Then
-                            If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 17"
+                            If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 17"
                             If UBound(rows) >= 2 Then Selit1 = rows(2)
                             If EuroYht.fe_yleisVal(Selit1) > 0 AndAlso UBound(rows) >= 3 Then
                                 Selit1 = rows(3)
@@ -430,7 +430,7 @@ TilioteGosubTilioitteenJalkeen:
                                 Selit1 = "LUOTON MAKSU"
                             End If
                         Else
-                            If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 18"
+                            If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 18"
                             Selit1 = Rivit(siirr + 1)
                             Dim kohta As Integer
                             Dim Merkki As String
@@ -455,16 +455,16 @@ TilioteGosubTilioitteenJalkeen:
                             End If
 
                         End If
-                        If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 19"
+                        If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 19"
 
 
                         If Selit1 = "" Then
-                            If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 20"
+                            If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 20"
                             ' One- and two-line blocks with no description fall back to the third
                             ' token of the date line, cut to 30 characters.
-                            If AliViiva = 2 Or AliViiva = 1 Then
+                            If rivimaara = 2 Or rivimaara = 1 Then
                                 If UBound(Teksti) >= 2 Then
-                                    If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 21"
+                                    If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 21"
                                     Selit1 = Selit1 & Teksti(2) & " "
                                     Selit1 = Selit1.Trim
                                     If Selit1.Length > 30 Then Selit1 = Selit1.Substring(0, 30)
@@ -472,18 +472,18 @@ TilioteGosubTilioitteenJalkeen:
                                 End If
                             End If
                         End If
-                        If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 22"
+                        If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 22"
 
                         If Selit = "" Then
-                            If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 23"
-                            For i = OsumienMaara To UBound(Rivit)
-                                If i < OsumienMaara + AliViiva - 1 And Not Rivit(i).Contains("Viesti:") Then
+                            If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 23"
+                            For i = rivilaskuri To UBound(Rivit)
+                                If i < rivilaskuri + rivimaara - 1 And Not Rivit(i).Contains("Viesti:") Then
                                     Continue For
                                 End If
-                                If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 24"
-                                If i < OsumienMaara + AliViiva - 1 Then
-                                    For kk As Integer = i - OsumienMaara + 1 To AliViiva - 2
-                                        Selit = Selit & Rivit(OsumienMaara + kk) & " "
+                                If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 24"
+                                If i < rivilaskuri + rivimaara - 1 Then
+                                    For kk As Integer = i - rivilaskuri + 1 To rivimaara - 2
+                                        Selit = Selit & Rivit(rivilaskuri + kk) & " "
                                     Next
                                     Selit = Selit.Trim
                                     If Selit.Length > 30 Then Selit = Selit.Substring(0, 30)
@@ -491,7 +491,7 @@ TilioteGosubTilioitteenJalkeen:
                                 Exit For
                             Next
                         End If
-                        If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 25"
+                        If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 25"
 
 
                         If Summa.Contains("-") Then
@@ -501,11 +501,11 @@ TilioteGosubTilioitteenJalkeen:
                             d1 = txtTili.Text
                             d2 = "????"
                         End If
-                        If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 26"
+                        If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 26"
 
                         Summa = fe_KorvaaMerkki(Summa, "-", "")
                         Summa = fe_KorvaaMerkki(Summa, "+", "")
-                        Summa = Summana(CStr(Summa))
+                        Summa = Summana(Summa)
                         Summa = fe_KorvaaMerkki(Summa, Chr(160), "")
                         s1 = ""
                         ' Here an all-numeric description only replaces Selit. Any other character
@@ -514,12 +514,12 @@ TilioteGosubTilioitteenJalkeen:
                         For k As Integer = 0 To Selit1.Length
                             If k >= Selit1.Length Then
                                 'teksti on kaikilta osiltaan numeroita
-                                If OsumienMaara + 4 <= UBound(Rivit) Then Selit = Rivit(OsumienMaara + 4).Trim
+                                If rivilaskuri + 4 <= UBound(Rivit) Then Selit = Rivit(rivilaskuri + 4).Trim
                                 Exit For
                             End If
                             If Selit1.Substring(k, 1) = "," Or Selit1.Substring(k, 1) = "-" Or Selit1.Substring(k, 1) = "+" Or Selit1.Substring(k, 1) = " " Or Asc(Selit1.Substring(k, 1)) = 160 Or Selit1.Substring(k, 1) = vbTab Or Selit1.Substring(k, 1) = "0" Or Val(Selit1.Substring(k, 1)) > 0 Then
                             Else
-                                If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 27"
+                                If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 27"
                                 GoTo RiviLisataan
                             End If
                         Next
@@ -534,15 +534,15 @@ TilioteGosubTilioitteenJalkeen:
                                 Selit1 = Selit1.Trim
                             End If
                         End If
-                        If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 28"
+                        If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 28"
 RiviLisataan:
-                        If MeneVasta Then Me.Text = "tr = " & AliViiva & " / Paikka 29"
+                        If naytaPaikka Then Me.Text = "tr = " & rivimaara & " / Paikka 29"
 
                         grd.Rows.Add(txtTosno.Text, d0, txtLaji.Text, txtKustP.Text, txtLsno.Text, Selit1, Selit, d1, d2, Summa)
                     End If
                 End If
             End If
-            OsumienMaara = OsumienMaara + 1
+            rivilaskuri = rivilaskuri + 1
 
         Loop
     End Sub

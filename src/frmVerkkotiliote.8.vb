@@ -20,13 +20,13 @@ Partial Public Class frmVerkkotiliote
         ' testata uuden yrityksen kohdalla, kun ei ole sellaista verkkopankin käyttöönotettua. 
         ' Tätän tuodaan appinetillä tyyppi6
 
-        Dim Iteml, TLNO, Otsikko11, vsumma, sita, Jatko1, jat2, pvm, otsma, HAkija, sel1, sel2, seli, tunn, ITilio, Eselittee As String
+        Dim Iteml, TLNO, Otsikko11, vsumma, viite, Jatko1, jat2, pvm, otsma, HAkija, sel1, sel2, seli, tunn, ITilio, Eselittee As String
         Dim aineistoo As String = txtLahdeAineisto.Text
-        Dim iTiliNro, selittee, Jatkuu1, Osuus1, Hakija1, Pvm1, Hakemisto1, Selvittaja As String
+        Dim summa, selittee, Jatkuu1, Osuus1, Hakija1, Pvm1, Hakemisto1, Selvittaja As String
         Dim shetu, desh1, desh2, desh3 As String
         Dim Merkki2() As Char
         Dim apu1(), apu2() As String
-        Dim liite As Integer, Asiakas As String
+        Dim hakurivi As Integer, Asiakas As String
 
         Merkki2 = New Char() {Chr(13)}
         Dim i, j As Long
@@ -115,23 +115,23 @@ unohtui3:
 
                         Dim mb As Integer = 0
 
-                        iTiliNro = ""
+                        summa = ""
                         ' Amount tokens are joined until one holds the decimal comma, so a
                         ' thousands group split by a space is rebuilt: -1 and 234,56 give
                         ' -1234,56. mb ends on the token with the comma.
-                        While iTiliNro.Contains(",") = False And mb < UBound(otsikko)
+                        While summa.Contains(",") = False And mb < UBound(otsikko)
                             mb += 1
-                            iTiliNro = iTiliNro + otsikko(mb)
+                            summa = summa + otsikko(mb)
                         End While
 
-                        sita = ""
+                        viite = ""
                         If UBound(otsikko) >= mb + 2 Then
                             ' The token two places after the amount becomes the reference only
                             ' when vainNumerot leaves it unchanged. With a shorter header, a
                             ' five-line record takes its fourth line instead.
-                            If otsikko(mb + 2) = vainNumerot(otsikko(mb + 2)) Then sita = ilmanEtunollia(vainNumerot(otsikko(mb + 2)))
+                            If otsikko(mb + 2) = vainNumerot(otsikko(mb + 2)) Then viite = ilmanEtunollia(vainNumerot(otsikko(mb + 2)))
                         Else
-                            If rsMaara = 5 Then sita = apu1(j + 3)
+                            If rsMaara = 5 Then viite = apu1(j + 3)
                         End If
                         Eselittee = "" ' 5.11.2019
                         ' Description words are gathered until an IBAN-style word, FI followed by
@@ -161,20 +161,20 @@ unohtui3:
 
                         ' Without a reference, the lines after the Viesti: line up to the record's
                         ' second-last line form the message, cut to 30 characters. With no Viesti:
-                        ' line in the record sita stays empty.
-                        If sita = "" Then ' Nyt katkaisivat edellä }. 17.8.2017
-                            liite = j
-                            If liite > UBound(apu1) Then GoTo aj13
-                            While liite < j + rsMaara - 1 And apu1(liite).Contains("Viesti:") = False
-                                liite += 1
-                                If liite > UBound(apu1) Then GoTo aj13
+                        ' line in the record viite stays empty.
+                        If viite = "" Then ' Nyt katkaisivat edellä }. 17.8.2017
+                            hakurivi = j
+                            If hakurivi > UBound(apu1) Then GoTo aj13
+                            While hakurivi < j + rsMaara - 1 And apu1(hakurivi).Contains("Viesti:") = False
+                                hakurivi += 1
+                                If hakurivi > UBound(apu1) Then GoTo aj13
                             End While
-                            If liite < j + rsMaara - 1 Then
-                                For mb = liite - j + 1 To rsMaara - 2
-                                    sita = sita & apu1(j + mb) & " "
+                            If hakurivi < j + rsMaara - 1 Then
+                                For mb = hakurivi - j + 1 To rsMaara - 2
+                                    viite = viite & apu1(j + mb) & " "
                                 Next
-                                sita = sita.Trim
-                                If sita.Length > 30 Then sita = sita.Substring(0, 30)
+                                viite = viite.Trim
+                                If viite.Length > 30 Then viite = viite.Substring(0, 30)
                             End If
 aj13:
                         End If
@@ -183,53 +183,53 @@ aj13:
                         ' then goes in the ninth column and the eighth gets the ???? placeholder;
                         ' incoming money swaps them. The sign is removed only after this test, so
                         ' the order matters.
-                        If iTiliNro.Contains("-") Then
+                        If summa.Contains("-") Then
                             ITilio = txtTili.Text '   Eli se tilimme
-                            Tunn = "????"
+                            tunn = "????"
                         Else
-                            Tunn = txtTili.Text
+                            tunn = txtTili.Text
                             ITilio = "????" ' Eli se toinen puoli.
                         End If
 
-                        iTiliNro = yhteiset.fe_KorvaaMerkki(iTiliNro, "-", "")
-                        iTiliNro = yhteiset.fe_KorvaaMerkki(iTiliNro, "+", "")
-                        iTiliNro = Summana(iTiliNro)
+                        summa = yhteiset.fe_KorvaaMerkki(summa, "-", "")
+                        summa = yhteiset.fe_KorvaaMerkki(summa, "+", "")
+                        summa = Summana(summa)
                         ' Non-breaking spaces, character 160, are removed from the amount.
-                        iTiliNro = yhteiset.fe_KorvaaMerkki(iTiliNro, Chr(160), "")
+                        summa = yhteiset.fe_KorvaaMerkki(summa, Chr(160), "")
 
                         Dim naalaa3 As String = ""
-                        Dim rakki2 As Integer = 0
+                        Dim merkkiNro As Integer = 0
                         ' Leading digits, signs, commas, spaces, tabs and non-breaking spaces are
                         ' stripped from the description. If it holds nothing else, the description
                         ' and message are taken from lines j+1 and j+4 instead. An empty description
                         ' is left as it is.
-                        Do While rakki2 < Eselittee.Length
-                            If (Eselittee.Substring(rakki2, 1) = "," Or Eselittee.Substring(rakki2, 1) = "-" Or Eselittee.Substring(rakki2, 1) = "+" Or Eselittee.Substring(rakki2, 1) = " ") Or Asc(Eselittee.Substring(rakki2, 1)) = 160 Or Eselittee.Substring(rakki2, 1) = vbTab Or Eselittee.Substring(rakki2, 1) = "0" Or Val(Eselittee.Substring(rakki2, 1)) > 0 Then
-                                rakki2 = rakki2 + 1
-                                If rakki2 >= Eselittee.Length Then
+                        Do While merkkiNro < Eselittee.Length
+                            If (Eselittee.Substring(merkkiNro, 1) = "," Or Eselittee.Substring(merkkiNro, 1) = "-" Or Eselittee.Substring(merkkiNro, 1) = "+" Or Eselittee.Substring(merkkiNro, 1) = " ") Or Asc(Eselittee.Substring(merkkiNro, 1)) = 160 Or Eselittee.Substring(merkkiNro, 1) = vbTab Or Eselittee.Substring(merkkiNro, 1) = "0" Or Val(Eselittee.Substring(merkkiNro, 1)) > 0 Then
+                                merkkiNro = merkkiNro + 1
+                                If merkkiNro >= Eselittee.Length Then
                                     Eselittee = apu1(j + 1).Trim
-                                    sita = apu1(j + 4).Trim
+                                    viite = apu1(j + 4).Trim
                                     Exit Do
                                 End If
                             Else
-                                Eselittee = Eselittee.Substring(rakki2)
+                                Eselittee = Eselittee.Substring(merkkiNro)
                                 Exit Do
                             End If
                         Loop
-                        Dim apuSellooppi2() As String = Eselittee.Split(" ")
+                        Dim sanat() As String = Eselittee.Split(" ")
                         ' A trailing word containing UTV is dropped from a description of two or
                         ' more words.
-                        If UBound(apuSellooppi2) > 0 Then
-                            If apuSellooppi2(UBound(apuSellooppi2)).Contains("UTV") Then
+                        If UBound(sanat) > 0 Then
+                            If sanat(UBound(sanat)).Contains("UTV") Then
                                 Eselittee = ""
-                                For sanaNro As Integer = 0 To UBound(apuSellooppi2) - 1
-                                    Eselittee = Eselittee & apuSellooppi2(sanaNro) & " "
+                                For sanaNro As Integer = 0 To UBound(sanat) - 1
+                                    Eselittee = Eselittee & sanat(sanaNro) & " "
                                 Next
                                 Eselittee = Eselittee.Trim
                             End If
                         End If
 
-                        grd.Rows.Add(txtTosno.Text, Pvm1, txtLaji.Text, txtKustP.Text, txtLsno.Text, Eselittee, sita, Tunn, ITilio, iTiliNro)
+                        grd.Rows.Add(txtTosno.Text, Pvm1, txtLaji.Text, txtKustP.Text, txtLsno.Text, Eselittee, viite, tunn, ITilio, summa)
                     End If
                 End If
             End If
@@ -251,15 +251,15 @@ aj13:
         ' testata uuden yrityksen kohdalla, kun ei ole sellaista verkkopankin käyttöönotettua. 
         ' Tätän tuodaan appinetillä tyyppi6
 
-        Dim Iteml, TLNO, Otsikko11, vsumma, sita, Jatko1, jat2, pvm, otsma, HAkija, sel1, sel2, seli, tunn, ITilio, Eselittee As String
+        Dim Iteml, TLNO, Otsikko11, vsumma, viite, Jatko1, jat2, pvm, otsma, HAkija, sel1, sel2, seli, tunn, ITilio, Eselittee As String
         Dim aineistoo As String = txtLahdeAineisto.Text
-        Dim iTiliNro, selittee, Jatkuu1, Osuus1, Hakija1, Pvm1, Hakemisto1, Selvittaja As String
+        Dim summa, selittee, Jatkuu1, Osuus1, Hakija1, Pvm1, Hakemisto1, Selvittaja As String
         Dim shetu, desh1, desh2, desh3 As String
         Dim Merkki2() As Char
         Dim apu1(), apu2() As String
-        Dim liite As Integer, Asiakas As String
+        Dim hakurivi As Integer, Asiakas As String
         Dim oli1 As Integer
-        Dim oliloki6 As Boolean
+        Dim seuraavaOtsikko As Boolean
 
         Merkki2 = New Char() {Chr(13)}
         Dim i, j As Long
@@ -324,17 +324,17 @@ unohtui2:
                     If Pvm1.Substring(Pvm1.Length - 3, 1) = "." Then
 
                         Dim mb As Integer = 0
-                        iTiliNro = ""
-                        While iTiliNro.Contains(",") = False And mb < UBound(otsikko)
+                        summa = ""
+                        While summa.Contains(",") = False And mb < UBound(otsikko)
                             mb += 1
-                            iTiliNro = iTiliNro + otsikko(mb)
+                            summa = summa + otsikko(mb)
                         End While
 
-                        sita = ""
+                        viite = ""
                         If UBound(otsikko) >= mb + 2 Then
-                            If otsikko(mb + 2) = vainNumerot(otsikko(mb + 2)) Then sita = ilmanEtunollia(vainNumerot(otsikko(mb + 2)))
+                            If otsikko(mb + 2) = vainNumerot(otsikko(mb + 2)) Then viite = ilmanEtunollia(vainNumerot(otsikko(mb + 2)))
                         Else
-                            If rsMaara = 5 Then sita = apu1(j + 3)
+                            If rsMaara = 5 Then viite = apu1(j + 3)
 
                         End If
                         Eselittee = ""
@@ -343,10 +343,10 @@ unohtui2:
                         Eselittee = apu1(j - 1)
                         Dim loyty0 As Integer = InStr(UCase(Eselittee), " FI")
                         If loyty0 > 0 Then Eselittee = Eselittee.Substring(0, loyty0 - 1)
-                        ' oliloki6 notes that the description line already holds the next
+                        ' seuraavaOtsikko notes that the description line already holds the next
                         ' transaction's signed amount. After the row is added, j steps back one so
                         ' that line is read again as a header.
-                        oliloki6 = False
+                        seuraavaOtsikko = False
                         For mb = 1 To UBound(apu2)
                             If apu2(mb).Length > 2 Then
                                 If apu2(mb).Substring(0, 2) = "FI" And (apu2(mb).Substring(2, 1) = "0" Or Val(apu2(mb).Substring(2, 1)) <> 0) Then
@@ -356,12 +356,12 @@ unohtui2:
                             ' A word with a sign and a comma, or a sign word followed by a word
                             ' with a comma, is an amount, so the description ends there.
                             If (apu2(mb).Contains("+") Or apu2(mb).Contains("-")) And apu2(mb).Contains(",") Then
-                                oliloki6 = True
+                                seuraavaOtsikko = True
                                 Exit For
                             End If
                             If apu2(mb).Contains("+") Or apu2(mb).Contains("-") Then
                                 If mb < UBound(apu2) AndAlso apu2(mb + 1).Contains(",") Then
-                                    oliloki6 = True
+                                    seuraavaOtsikko = True
                                     Exit For
                                 End If
                             End If
@@ -381,36 +381,36 @@ unohtui2:
                         ' whole line j.
                         If UCase(Eselittee).StartsWith("ALKUPERÄINEN MAKSAJA") Then Eselittee = apu1(j)
 
-                        If sita = "" Then ' Nyt katkaisivat edellä }. 17.8.2017
-                            liite = j
-                            While liite < j + rsMaara - 1 AndAlso liite <= UBound(apu1) AndAlso apu1(liite).Contains("Viesti:") = False
-                                liite += 1
+                        If viite = "" Then ' Nyt katkaisivat edellä }. 17.8.2017
+                            hakurivi = j
+                            While hakurivi < j + rsMaara - 1 AndAlso hakurivi <= UBound(apu1) AndAlso apu1(hakurivi).Contains("Viesti:") = False
+                                hakurivi += 1
                             End While
-                            If liite < j + rsMaara - 1 AndAlso liite <= UBound(apu1) Then
-                                For mb = liite - j + 1 To rsMaara - 2
-                                    sita = sita & apu1(j + mb) & " "
+                            If hakurivi < j + rsMaara - 1 AndAlso hakurivi <= UBound(apu1) Then
+                                For mb = hakurivi - j + 1 To rsMaara - 2
+                                    viite = viite & apu1(j + mb) & " "
                                 Next
-                                sita = sita.Trim
-                                If sita.Length > 30 Then sita = sita.Substring(0, 30)
+                                viite = viite.Trim
+                                If viite.Length > 30 Then viite = viite.Substring(0, 30)
                             End If
                         End If
 
 
-                        If iTiliNro.Contains("-") Then
+                        If summa.Contains("-") Then
                             ITilio = txtTili.Text '   Eli se tilimme
-                            Tunn = "????"
+                            tunn = "????"
                         Else
-                            Tunn = txtTili.Text
+                            tunn = txtTili.Text
                             ITilio = "????" ' Eli se toinen puoli.
                         End If
 
-                        iTiliNro = yhteiset.fe_KorvaaMerkki(iTiliNro, "-", "")
-                        iTiliNro = yhteiset.fe_KorvaaMerkki(iTiliNro, "+", "")
-                        iTiliNro = Summana(iTiliNro)
+                        summa = yhteiset.fe_KorvaaMerkki(summa, "-", "")
+                        summa = yhteiset.fe_KorvaaMerkki(summa, "+", "")
+                        summa = Summana(summa)
 
 
-                        grd.Rows.Add(txtTosno.Text, Pvm1, txtLaji.Text, txtKustP.Text, txtLsno.Text, Eselittee, sita, Tunn, ITilio, iTiliNro)
-                        If oliloki6 Then j = j - 1
+                        grd.Rows.Add(txtTosno.Text, Pvm1, txtLaji.Text, txtKustP.Text, txtLsno.Text, Eselittee, viite, tunn, ITilio, summa)
+                        If seuraavaOtsikko Then j = j - 1
 
                     End If
                 End If
@@ -428,18 +428,18 @@ unohtui2:
     ''' </summary>
     Public Sub tulk_op_yr_tiliote_pdf()
         ' Viimeinen tarkistusversio 13.3.2023
-        Dim Iteml, TLNO, Otsikko11, vsumma, sita, Jatko1, jat2, pvm, otsma, HAkija, sel1, sel2, seli, tunn, ITilio, Eselittee As String
+        Dim Iteml, TLNO, Otsikko11, vsumma, viite, Jatko1, jat2, pvm, otsma, HAkija, sel1, sel2, seli, tunn, ITilio, Eselittee As String
         Dim aineistoo As String = txtLahdeAineisto.Text
 
         ' Line feeds are dropped before splitting on carriage returns, so no line starts with a
         ' leftover line feed and the first-character tests below see the text itself.
         aineistoo = aineistoo.Replace(vbLf, "")
 
-        Dim iTiliNro, selittee, Jatkuu1, Osuus1, Hakija1, Pvm1, Hakemisto1, Selvittaja As String
+        Dim summa, selittee, Jatkuu1, Osuus1, Hakija1, Pvm1, Hakemisto1, Selvittaja As String
         Dim shetu, desh1, desh2, desh3 As String
         Dim Merkki2() As Char
         Dim apu1(), apu2(), apu3() As String
-        Dim liite As Integer, Asiakas As String
+        Dim hakurivi As Integer, Asiakas As String
 
         Merkki2 = New Char() {Chr(13)}
         Dim i, j As Long
@@ -506,17 +506,17 @@ unohtui:
 
                         Dim mb As Integer = 0
 
-                        iTiliNro = ""
-                        While iTiliNro.Contains(",") = False And mb < UBound(otsikko)
+                        summa = ""
+                        While summa.Contains(",") = False And mb < UBound(otsikko)
                             mb += 1
-                            iTiliNro = iTiliNro + otsikko(mb)
+                            summa = summa + otsikko(mb)
                         End While
 
-                        sita = ""
+                        viite = ""
                         If UBound(otsikko) >= mb + 2 Then
-                            If otsikko(mb + 2) = vainNumerot(otsikko(mb + 2)) Then sita = ilmanEtunollia(vainNumerot(otsikko(mb + 2)))
+                            If otsikko(mb + 2) = vainNumerot(otsikko(mb + 2)) Then viite = ilmanEtunollia(vainNumerot(otsikko(mb + 2)))
                         Else
-                            If rsMaara = 5 Then sita = apu1(j + 3)
+                            If rsMaara = 5 Then viite = apu1(j + 3)
                         End If
 
                         Eselittee = ""
@@ -525,11 +525,11 @@ unohtui:
                         ' whose first character is a digit 1 to 9 is used instead, or the first line
                         ' when there is none; Val gives zero for letters, blanks and 0.
                         If UBound(apu2) = 0 Then
-                            Dim vesku As Integer = j - 1
-                            While vesku > 0 AndAlso Val((apu1(vesku) & " ").Substring(0, 1)) = 0
-                                vesku -= 1
+                            Dim edRivi As Integer = j - 1
+                            While edRivi > 0 AndAlso Val((apu1(edRivi) & " ").Substring(0, 1)) = 0
+                                edRivi -= 1
                             End While
-                            apu2 = apu1(vesku).Split(" ")
+                            apu2 = apu1(edRivi).Split(" ")
                         End If
 
                         ' Starts from the second word, leaving the first out, and stops at the
@@ -559,35 +559,35 @@ unohtui:
 
                         ' Liian helpolla menee, kun tuota ei ole ollenkaan. 
 
-                        If sita = "" Then ' Nyt katkaisivat edellä }. 17.8.2017
-                            liite = j
-                            While liite < j + rsMaara - 1 AndAlso apu1(liite).Contains("Viesti:") = False
-                                liite += 1
+                        If viite = "" Then ' Nyt katkaisivat edellä }. 17.8.2017
+                            hakurivi = j
+                            While hakurivi < j + rsMaara - 1 AndAlso apu1(hakurivi).Contains("Viesti:") = False
+                                hakurivi += 1
                             End While
-                            If liite < j + rsMaara - 1 Then
-                                For mb = liite - j + 1 To rsMaara - 2
-                                    sita = sita & apu1(j + mb) & " "
+                            If hakurivi < j + rsMaara - 1 Then
+                                For mb = hakurivi - j + 1 To rsMaara - 2
+                                    viite = viite & apu1(j + mb) & " "
                                 Next
-                                sita = sita.Trim
-                                If sita.Length > 30 Then sita = sita.Substring(0, 30)
+                                viite = viite.Trim
+                                If viite.Length > 30 Then viite = viite.Substring(0, 30)
                             End If
                         End If
 
 
-                        If iTiliNro.Contains("-") Then
+                        If summa.Contains("-") Then
                             ITilio = txtTili.Text '   Eli se tilimme
-                            Tunn = "????"
+                            tunn = "????"
                         Else
-                            Tunn = txtTili.Text
+                            tunn = txtTili.Text
                             ITilio = "????" ' Eli se toinen puoli.
                         End If
 
-                        iTiliNro = yhteiset.fe_KorvaaMerkki(iTiliNro, "-", "")
-                        iTiliNro = yhteiset.fe_KorvaaMerkki(iTiliNro, "+", "")
-                        iTiliNro = Summana(iTiliNro)
+                        summa = yhteiset.fe_KorvaaMerkki(summa, "-", "")
+                        summa = yhteiset.fe_KorvaaMerkki(summa, "+", "")
+                        summa = Summana(summa)
 
 
-                        grd.Rows.Add(txtTosno.Text, Pvm1, txtLaji.Text, txtKustP.Text, txtLsno.Text, Eselittee, sita, Tunn, ITilio, iTiliNro)
+                        grd.Rows.Add(txtTosno.Text, Pvm1, txtLaji.Text, txtKustP.Text, txtLsno.Text, Eselittee, viite, tunn, ITilio, summa)
 
                     End If
 
@@ -609,13 +609,13 @@ unohtui:
     Public Sub tulk_op_hlo_tiliote_pdf_tyyppi3()
         ' Meni kuuden kokouksen jälkeen eri tapaan.
         ' Tästä ei saa uutta versiota
-        Dim Iteml, TLNO, Otsikko11, vsumma, sita, Jatko1, jat2, pvm, otsma, HAkija, sel1, sel2, seli, tunn, ITilio, Eselittee As String
+        Dim Iteml, TLNO, Otsikko11, SaajaMaksaja, sita, Jatko1, jat2, pvm, otsma, HAkija, sel1, sel2, seli, tunn, ITilio, Eselittee As String
         Dim aineistoo As String = txtLahdeAineisto.Text
-        Dim Selite, iTiliNro, SaajaMaksaja, Jatkuu1, Osuus1, Hakija1, Pvm1, Hakemisto1 As String
+        Dim Selite, iTiliNro, summa, Jatkuu1, Osuus1, Hakija1, Pvm1, Hakemisto1 As String
         Dim shetu, desh1, desh2, desh3 As String
         Dim Merkki2() As Char
         Dim apu1(), apu2() As String
-        Dim liite As Integer
+        Dim hakurivi As Integer
 
         Merkki2 = New Char() {Chr(10)}
         Dim i, j As Long
@@ -631,25 +631,25 @@ unohtui:
         While j < UBound(apu1)
             ' Tarkasta, että ei ole ylimääräisiä rivinvaihtoja rivin tiivissä. 
 
-            liite = j
-            sel2 = apu1(liite) & Space(28)
+            hakurivi = j
+            sel2 = apu1(hakurivi) & Space(28)
 
             ' Skips to the next line that is a date. Reaching the last line without one ends the
             ' import.
-            While liite < UBound(apu1) And yhteiset.fe_isdate(sel2.Trim) = False
-                liite += 1
-                sel2 = apu1(liite) & Space(28)
+            While hakurivi < UBound(apu1) And yhteiset.fe_isdate(sel2.Trim) = False
+                hakurivi += 1
+                sel2 = apu1(hakurivi) & Space(28)
             End While
 
-            If liite = UBound(apu1) Then Exit Sub
-            j = liite
+            If hakurivi = UBound(apu1) Then Exit Sub
+            j = hakurivi
 
 
-            ' Fixed offsets from the date line: j+1 holds the signed amount, kept in SaajaMaksaja,
+            ' Fixed offsets from the date line: j+1 holds the signed amount, kept in summa,
             ' j+2 the description and j+5 the text placed in the description column.
             pvm = apu1(j)
-            SaajaMaksaja = apu1(j + 1)
-            vsumma = apu1(j + 5)
+            summa = apu1(j + 1)
+            SaajaMaksaja = apu1(j + 5)
             Selite = apu1(j + 2)
             ' Each prefix length includes the space after it: TILISIIRTO is 10 letters plus one,
             ' VIITESIIRTO 11 plus one, MAKSUPALVELU and PALVELUMAKSU 12 plus one.
@@ -657,27 +657,27 @@ unohtui:
             If Selite.StartsWith("VIITESIIRTO") Then Selite = ilmanEtunollia(Selite.Substring(12))
             If Selite.StartsWith("MAKSUPALVELU") Then Selite = ilmanEtunollia(Selite.Substring(13))
             If Selite.StartsWith("PALVELUMAKSU") Then Selite = ilmanEtunollia(Selite.Substring(13))
-            If SaajaMaksaja.Contains("-") Then
+            If summa.Contains("-") Then
                 ITilio = txtTili.Text '   Eli se tilimme
                 tunn = "????"
             Else
                 tunn = txtTili.Text
                 ITilio = "????" ' Eli se toinen puoli.
             End If
-            SaajaMaksaja = yhteiset.fe_KorvaaMerkki(SaajaMaksaja, "-", "")
-            SaajaMaksaja = yhteiset.fe_KorvaaMerkki(SaajaMaksaja, "+", "")
+            summa = yhteiset.fe_KorvaaMerkki(summa, "-", "")
+            summa = yhteiset.fe_KorvaaMerkki(summa, "+", "")
             ' The sign is removed after the direction test, and the amount is written with two
             ' decimals.
-            SaajaMaksaja = Format(fe_yleisVal(SaajaMaksaja), "0.00")
+            summa = Format(fe_yleisVal(summa), "0.00")
             ' A date at j+5 means the block had five lines and that date starts the next one, so j
             ' moves by 5; otherwise the block had six lines.
-            If yhteiset.fe_isdate(vsumma) Then
-                vsumma = apu1(j + 2)
+            If yhteiset.fe_isdate(SaajaMaksaja) Then
+                SaajaMaksaja = apu1(j + 2)
                 j += 5 ' ja tarkistukset
             Else
                 j = j + 6
             End If
-            grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, vsumma, Selite, tunn, ITilio, SaajaMaksaja)
+            grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, SaajaMaksaja, Selite, tunn, ITilio, summa)
 
         End While
 

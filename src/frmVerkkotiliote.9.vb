@@ -16,7 +16,7 @@ Partial Public Class frmVerkkotiliote
         Dim li As Integer
         Dim saaja, selite2 As String
         Dim ot, avaus As Boolean
-        Dim prior, toinenmilli, milli3, pvmtx, summa2, milli4 As String
+        Dim prior, viesti, milli3, pvmtx, summa2, milli4 As String
         Dim tmilli As Integer
         Dim tja, tilinumero As String
         Dim ss As Integer
@@ -175,20 +175,20 @@ Partial Public Class frmVerkkotiliote
                                 MsgBox("summa = " & summa)
                             End If
 
-                            toinenmilli = ""
-                            If LaskinTiliOte < UBound(osuudet) Then toinenmilli = osuudet(LaskinTiliOte + 1)
+                            viesti = ""
+                            If LaskinTiliOte < UBound(osuudet) Then viesti = osuudet(LaskinTiliOte + 1)
 
                             ' Drops the first 7 characters of a line starting with "viite".
-                            If toinenmilli.ToLower().StartsWith("viite") Then
-                                toinenmilli = SisainenTrim(toinenmilli.Substring(7))
+                            If viesti.ToLower().StartsWith("viite") Then
+                                viesti = SisainenTrim(viesti.Substring(7))
                             End If
 
                             ' tässä se etenee liikaa
-                            If toinenmilli.Length > 16 Then
+                            If viesti.Length > 16 Then
                                 ' A reference label starting at index 9 is cut together with the
                                 ' first 16 characters.
-                                If toinenmilli.Substring(9).ToLower().StartsWith("viite") Then
-                                    toinenmilli = SisainenTrim(toinenmilli.Substring(16))
+                                If viesti.Substring(9).ToLower().StartsWith("viite") Then
+                                    viesti = SisainenTrim(viesti.Substring(16))
                                 End If
                             End If
 
@@ -196,16 +196,16 @@ Partial Public Class frmVerkkotiliote
                             ' message is taken two lines down instead. If that line is just
                             ' "Viesti:", the message is taken from the line after it. A line past
                             ' the end is not taken.
-                            If toinenmilli <> vainNumerot(toinenmilli) AndAlso LaskinTiliOte + 2 <= UBound(osuudet) Then
-                                toinenmilli = osuudet(LaskinTiliOte + 2)
+                            If viesti <> vainNumerot(viesti) AndAlso LaskinTiliOte + 2 <= UBound(osuudet) Then
+                                viesti = osuudet(LaskinTiliOte + 2)
                             End If
 
-                            If toinenmilli.ToLower().Trim() = "viesti:" AndAlso LaskinTiliOte + 3 <= UBound(osuudet) Then
-                                toinenmilli = osuudet(LaskinTiliOte + 3)
+                            If viesti.ToLower().Trim() = "viesti:" AndAlso LaskinTiliOte + 3 <= UBound(osuudet) Then
+                                viesti = osuudet(LaskinTiliOte + 3)
                             End If
 
                             If ot Then
-                                MsgBox("selite2 = " & toinenmilli)
+                                MsgBox("selite2 = " & viesti)
                             End If
 
                             Dim pala0 As String
@@ -253,7 +253,7 @@ Partial Public Class frmVerkkotiliote
                             ' With no message found yet, the lines after a "Viesti:" line in this
                             ' block are joined, stopping before the block's last line. The result
                             ' is capped at 30 characters.
-                            If toinenmilli = "" Then
+                            If viesti = "" Then
 
                                 apuRivi = LaskinTiliOte
 
@@ -264,13 +264,13 @@ Partial Public Class frmVerkkotiliote
                                 If apuRivi < LaskinTiliOte + valinRivit - 1 Then
 
                                     For ss = apuRivi - LaskinTiliOte + 1 To valinRivit - 2
-                                        toinenmilli = toinenmilli & osuudet(LaskinTiliOte + ss) & " "
+                                        viesti = viesti & osuudet(LaskinTiliOte + ss) & " "
                                     Next
 
-                                    toinenmilli = toinenmilli.Trim()
+                                    viesti = viesti.Trim()
 
-                                    If toinenmilli.Length > 30 Then
-                                        toinenmilli = toinenmilli.Substring(0, 30)
+                                    If viesti.Length > 30 Then
+                                        viesti = viesti.Substring(0, 30)
                                     End If
 
                                 End If
@@ -278,7 +278,7 @@ Partial Public Class frmVerkkotiliote
                             End If
 
                             If ot Then
-                                MsgBox("huoliteltu selite2 = " & toinenmilli)
+                                MsgBox("huoliteltu selite2 = " & viesti)
                             End If
 
                             ' The sign decides the side: a "-" amount puts txtTili in the
@@ -315,7 +315,7 @@ Partial Public Class frmVerkkotiliote
 
                             ' Column order: voucher, date, type, cost centre, invoice number,
                             ' description, message, then the two account columns, then the amount.
-                            grd.Rows.Add(txtTosno.Text(), pvm, txtLaji.Text(), txtKustP.Text(), txtLsno.Text(), pala0, toinenmilli, tja, tilinumero, summa)
+                            grd.Rows.Add(txtTosno.Text(), pvm, txtLaji.Text(), txtKustP.Text(), txtLsno.Text(), pala0, viesti, tja, tilinumero, summa)
 
                             ' laskunippupäivitykset
 
@@ -369,7 +369,7 @@ Partial Public Class frmVerkkotiliote
                                     Loop
 
                                     If osuudet(fx).StartsWith("Viesti:") Then
-                                        toinenmilli = osuudet(fx + 1)
+                                        viesti = osuudet(fx + 1)
                                     End If
 
                                     ' For the same sign, the bundled rows put "****" in the
@@ -388,7 +388,7 @@ Partial Public Class frmVerkkotiliote
 
                                     summa = Summana(summa)
 
-                                    grd.Rows.Add(txtTosno.Text(), pvm, txtLaji.Text(), txtKustP.Text(), txtLsno.Text(), pala0, toinenmilli, tja, tilinumero, summa)
+                                    grd.Rows.Add(txtTosno.Text(), pvm, txtLaji.Text(), txtKustP.Text(), txtLsno.Text(), pala0, viesti, tja, tilinumero, summa)
 
                                 Loop
 
@@ -437,7 +437,7 @@ pappa:
         Dim li As Integer
         Dim saaja, selite2 As String
         Dim ot, avaus As Boolean
-        Dim prior, toinenmilli, milli3, summa2, milli4 As String
+        Dim prior, viesti, milli3, summa2, milli4 As String
         Dim tmilli As Integer
         Dim tja, tilinumero As String
         Dim ss As Integer
@@ -548,30 +548,30 @@ pappa:
                                 MsgBox("summa = " & summa)
                             End If
 
-                            toinenmilli = ""
-                            If LaskinTiliOte < UBound(listataulu) Then toinenmilli = listataulu(LaskinTiliOte + 1)
+                            viesti = ""
+                            If LaskinTiliOte < UBound(listataulu) Then viesti = listataulu(LaskinTiliOte + 1)
 
-                            If toinenmilli.ToLower().StartsWith("viite") Then
-                                toinenmilli = SisainenTrim(toinenmilli.Substring(7))
+                            If viesti.ToLower().StartsWith("viite") Then
+                                viesti = SisainenTrim(viesti.Substring(7))
                             End If
 
                             ' tässä se etenee liikaa
-                            If toinenmilli.Length > 16 Then
-                                If toinenmilli.Substring(9).ToLower().StartsWith("viite") Then
-                                    toinenmilli = SisainenTrim(toinenmilli.Substring(16))
+                            If viesti.Length > 16 Then
+                                If viesti.Substring(9).ToLower().StartsWith("viite") Then
+                                    viesti = SisainenTrim(viesti.Substring(16))
                                 End If
                             End If
 
-                            If toinenmilli <> vainNumerot(toinenmilli) AndAlso LaskinTiliOte + 2 <= UBound(listataulu) Then
-                                toinenmilli = listataulu(LaskinTiliOte + 2)
+                            If viesti <> vainNumerot(viesti) AndAlso LaskinTiliOte + 2 <= UBound(listataulu) Then
+                                viesti = listataulu(LaskinTiliOte + 2)
                             End If
 
-                            If toinenmilli.ToLower().Trim() = "viesti:" AndAlso LaskinTiliOte + 3 <= UBound(listataulu) Then
-                                toinenmilli = listataulu(LaskinTiliOte + 3)
+                            If viesti.ToLower().Trim() = "viesti:" AndAlso LaskinTiliOte + 3 <= UBound(listataulu) Then
+                                viesti = listataulu(LaskinTiliOte + 3)
                             End If
 
                             If tmp1 Then
-                                MsgBox("selite2 = " & toinenmilli)
+                                MsgBox("selite2 = " & viesti)
                             End If
 
                             Dim pala0 As String
@@ -616,7 +616,7 @@ pappa:
 
                             ' The Viesti: fallback joins the lines after the label within the
                             ' block and caps the result at 30 characters.
-                            If toinenmilli = "" Then
+                            If viesti = "" Then
 
                                 apuRivi = LaskinTiliOte
 
@@ -627,13 +627,13 @@ pappa:
                                 If apuRivi < LaskinTiliOte + valinRivit - 1 Then
 
                                     For ss = apuRivi - LaskinTiliOte + 1 To valinRivit - 2
-                                        toinenmilli = toinenmilli & listataulu(LaskinTiliOte + ss) & " "
+                                        viesti = viesti & listataulu(LaskinTiliOte + ss) & " "
                                     Next
 
-                                    toinenmilli = toinenmilli.Trim()
+                                    viesti = viesti.Trim()
 
-                                    If toinenmilli.Length > 30 Then
-                                        toinenmilli = toinenmilli.Substring(0, 30)
+                                    If viesti.Length > 30 Then
+                                        viesti = viesti.Substring(0, 30)
                                     End If
 
                                 End If
@@ -641,7 +641,7 @@ pappa:
                             End If
 
                             If tmp1 Then
-                                MsgBox("huoliteltu selite2 = " & toinenmilli)
+                                MsgBox("huoliteltu selite2 = " & viesti)
                             End If
 
                             ' The sign places txtTili in one account column. The other column gets
@@ -672,7 +672,7 @@ pappa:
                                 MsgBox("huoliteltu summa = " & summa)
                             End If
 
-                            grd.Rows.Add(txtTosno.Text(), pvm, txtLaji.Text(), txtKustP.Text(), txtLsno.Text(), pala0, toinenmilli, tja, tilinumero, summa)
+                            grd.Rows.Add(txtTosno.Text(), pvm, txtLaji.Text(), txtKustP.Text(), txtLsno.Text(), pala0, viesti, tja, tilinumero, summa)
 
                             ' laskunippupäivitykset
 
@@ -719,7 +719,7 @@ pappa:
                                     Loop
 
                                     If listataulu(fx).StartsWith("Viesti:") Then
-                                        toinenmilli = listataulu(fx + 1)
+                                        viesti = listataulu(fx + 1)
                                     End If
 
                                     If summa.Contains("-") Then
@@ -736,7 +736,7 @@ pappa:
 
                                     summa = Summana(summa)
 
-                                    grd.Rows.Add(txtTosno.Text(), pvm, txtLaji.Text(), txtKustP.Text(), txtLsno.Text(), pala0, toinenmilli, tja, tilinumero, summa)
+                                    grd.Rows.Add(txtTosno.Text(), pvm, txtLaji.Text(), txtKustP.Text(), txtLsno.Text(), pala0, viesti, tja, tilinumero, summa)
 
                                 Loop
 
