@@ -8,7 +8,7 @@ Partial Public Class frmVerkkotiliote
         Dim Rivit() As String = LahdeAineisto.Split(Chr(10))
         Dim Rivi As Long
         Dim iKredit, iDebet As String
-        Dim pTosnro As String
+        Dim Siirtopvm As String
         Dim Selite As String, Erapv As String, Summa As String
 
         Rivi = 0
@@ -21,7 +21,7 @@ Partial Public Class frmVerkkotiliote
                     And (Palat(UBound(Palat)).Contains("+") Or Palat(UBound(Palat)).Contains("-")) Then
                     ' For example "0503" becomes "05.03." followed by the year text. Palat(2)
                     ' needs at least four characters.
-                    pTosnro = Palat(2).Substring(0, 2) & "." & Palat(2).Substring(2, 2) & "." & txtVuosi.Text ' Siirtopvm
+                    Siirtopvm = Palat(2).Substring(0, 2) & "." & Palat(2).Substring(2, 2) & "." & txtVuosi.Text ' Siirtopvm
                     Selite = ""
                     If UBound(Palat) >= 5 Then
                         ' The last two tokens are left out of the description.
@@ -49,9 +49,9 @@ Partial Public Class frmVerkkotiliote
                     Summa = yhteiset.fe_KorvaaMerkki(Summa, "-", "")
                     Summa = yhteiset.fe_KorvaaMerkki(Summa, "+", "")
                     Summa = yhteiset.Summana(Summa)
-                    grd.Rows.Add(txtTosno.Text, pTosnro, txtLaji.Text, txtKustP.Text, txtLsno.Text, Selite, Erapv, iDebet, iKredit, Summa)
+                    grd.Rows.Add(txtTosno.Text, Siirtopvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, Selite, Erapv, iDebet, iKredit, Summa)
                 ElseIf Palat(1).Length = 4 And vainNumerot(Palat(1)) = Palat(1) And (Palat(UBound(Palat)).Contains("+") Or Palat(UBound(Palat)).Contains("-")) Then
-                    pTosnro = Palat(1).Substring(0, 2) & "." & Palat(1).Substring(2, 2) & "." & txtVuosi.Text ' Siirtopvm
+                    Siirtopvm = Palat(1).Substring(0, 2) & "." & Palat(1).Substring(2, 2) & "." & txtVuosi.Text ' Siirtopvm
                     Selite = ""
                     For t = 2 To UBound(Palat) - 2
                         Selite &= Palat(t) & " "
@@ -72,7 +72,7 @@ Partial Public Class frmVerkkotiliote
                     Summa = yhteiset.fe_KorvaaMerkki(Summa, "-", "")
                     Summa = yhteiset.fe_KorvaaMerkki(Summa, "+", "")
                     Summa = yhteiset.Summana(Summa)
-                    grd.Rows.Add(txtTosno.Text, pTosnro, txtLaji.Text, txtKustP.Text, txtLsno.Text, Selite, Erapv, iDebet, iKredit, Summa)
+                    grd.Rows.Add(txtTosno.Text, Siirtopvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, Selite, Erapv, iDebet, iKredit, Summa)
                 End If
             End If
             Rivi += 1
@@ -97,22 +97,22 @@ Partial Public Class frmVerkkotiliote
             ' starting "12 ". tnr advances only when a row is added, so numbers must run on from 1
             ' without gaps, and a missing number stops every later match.
             If Rivit(Rivi).StartsWith(tnr.ToString & " ") Then
-                Dim VeroTosite As String = Rivit(Rivi - 2).Trim
+                Dim Tosite As String = Rivit(Rivi - 2).Trim
                 ' The reference is two lines above when it starts with a number from 700 to 799,
                 ' otherwise three lines above.
-                If Val(VeroTosite.Substring(0, 3)) >= 700 And Val(VeroTosite.Substring(0, 3)) < 800 Then
+                If Val(Tosite.Substring(0, 3)) >= 700 And Val(Tosite.Substring(0, 3)) < 800 Then
                 Else
                     ' ei sattunut rivinvaihtojen takia näin alkavalle riville
-                    VeroTosite = Rivit(Rivi - 3).Trim
+                    Tosite = Rivit(Rivi - 3).Trim
                 End If
                 Dim Selite As String = Rivit(Rivi - 1).Trim
                 ' For text like "a/b/c" with a 700–799 prefix, b becomes the reference and c the
                 ' description.
-                Dim Tesi() As String = VeroTosite.Split("/")
-                If UBound(Tesi) > 1 Then
-                    If Val(Tesi(0).Substring(0, 3)) >= 700 And Val(Tesi(0).Substring(0, 3)) < 800 And Tesi(1).Length > 0 Then
-                        VeroTosite = Tesi(1).Trim
-                        Selite = Tesi(2).Trim
+                Dim Osat() As String = Tosite.Split("/")
+                If UBound(Osat) > 1 Then
+                    If Val(Osat(0).Substring(0, 3)) >= 700 And Val(Osat(0).Substring(0, 3)) < 800 And Osat(1).Length > 0 Then
+                        Tosite = Osat(1).Trim
+                        Selite = Osat(2).Trim
                     End If
                 End If
                 ' Only the minus is removed here, and Summana is not applied, unlike the other
@@ -126,7 +126,7 @@ Partial Public Class frmVerkkotiliote
                     iKredit = "????"
                 End If
                 Summa = yhteiset.fe_KorvaaMerkki(Summa, "-", "")
-                grd.Rows.Add(txtTosno.Text, tpvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, VeroTosite, Selite, iDebet, iKredit, Summa)
+                grd.Rows.Add(txtTosno.Text, tpvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, Tosite, Selite, iDebet, iKredit, Summa)
                 tnr += 1
             Else
                 If UBound(Palat) >= 1 Then
@@ -145,11 +145,11 @@ Partial Public Class frmVerkkotiliote
                             Tosite = Rivit(Rivi - 3).Trim
                         End If
                         Dim Selite As String = ""
-                        Dim Tesi() As String = Tosite.Split("/")
-                        If UBound(Tesi) > 1 Then
-                            If Val(Tesi(0).Substring(0, 3)) >= 700 And Val(Tesi(0).Substring(0, 3)) < 800 And Tesi(1).Length > 0 Then
-                                Tosite = Tesi(1).Trim
-                                Selite = Tesi(2).Trim
+                        Dim Osat() As String = Tosite.Split("/")
+                        If UBound(Osat) > 1 Then
+                            If Val(Osat(0).Substring(0, 3)) >= 700 And Val(Osat(0).Substring(0, 3)) < 800 And Osat(1).Length > 0 Then
+                                Tosite = Osat(1).Trim
+                                Selite = Osat(2).Trim
                             End If
                         End If
                         Dim Summa As String = Palat(UBound(Palat))
@@ -175,7 +175,7 @@ Partial Public Class frmVerkkotiliote
     Sub tulk_danske_pdf()
         Dim Rivi As Long
         Dim iKredit, iDebet As String
-        Dim Tosnro As String
+        Dim Pvm As String
         Dim Rivit() As String
         Dim Tosite As String
         Dim Selite As String = ""
@@ -186,18 +186,18 @@ Partial Public Class frmVerkkotiliote
         Rivit = LahdeAineisto.Split(Chr(10))
         ' The flag stays True unless the statement heading is found. It decides how transaction
         ' starts are recognised and which fix-ups run.
-        Dim Englishiqa As Boolean = True
+        Dim Tililla As Boolean = True
         Rivi = 0
         Do While Rivi < UBound(Rivit)
             If Rivit(Rivi).Contains("Financial account - Statement of Account") Then
-                Englishiqa = False
+                Tililla = False
                 Exit Do
             End If
             Rivi += 1
         Loop
         ' PDF to Text-konversiossa tulee finlandiaa -merkkien tilalle pieniä miinusmerkkejä
         ' vaikka niitäkään ei ole taulukon takaraunissa.
-        If Not Englishiqa Then
+        If Not Tililla Then
             Rivi = 0
             Do While Rivi < UBound(Rivit)
                 If Rivit(Rivi).StartsWith("- ") Then
@@ -214,7 +214,7 @@ Partial Public Class frmVerkkotiliote
             ' The seven padding spaces keep the position checks up to index 6 inside the string on
             ' short lines.
             RS = yhteiset.ilmanRivinvaihtoja(Rivit(Rivi)) & "       "
-            If Englishiqa Then
+            If Tililla Then
                 ' A transaction starts with "dd.mm. ", with dots at positions 2 and 5 and a space
                 ' at 6, e.g. "05.03. ".
                 Do Until Rivi >= UBound(Rivit) Or (RS.Substring(2, 1) = "." And RS.Substring(5, 1) = "." And RS.Substring(6, 1) = " ")
@@ -239,7 +239,7 @@ Partial Public Class frmVerkkotiliote
             If kolmasrivi >= UBound(Rivit) Then
                 rivimaara = UBound(Rivit) - Rivi + 1
             Else
-                If Englishiqa Then
+                If Tililla Then
                     RSS = yhteiset.ilmanRivinvaihtoja(Rivit(kolmasrivi)) & "              "
                     ' The block ends at a "0" line, a deposits total line, the next transaction
                     ' start, or the last line. The 14-space padding keeps Substring(0, 14) in range.
@@ -261,7 +261,7 @@ Partial Public Class frmVerkkotiliote
             End If
             RS = RS.Trim
             ' For example "05.03" from the trimmed line, then "." and the year text.
-            Tosnro = RS.Substring(0, 5) & "." & txtVuosi.Text
+            Pvm = RS.Substring(0, 5) & "." & txtVuosi.Text
             Dim TositeSiistitty As String = RS
             ' Text from the payment date label onward is dropped. The English label is checked
             ' last, so it wins if both appear.
@@ -280,9 +280,9 @@ Partial Public Class frmVerkkotiliote
                 Paikka -= 1
             Loop
             TositeSiistitty = Apu
-            ' Viite holds the amount token, and its length is used below to cut the amount off the
-            ' end of the line.
-            Dim Viite As String = Apu
+            ' SummaSana holds the amount token, and its length is used below to cut the amount
+            ' off the end of the line.
+            Dim SummaSana As String = Apu
 
             If TositeSiistitty.Contains("-") Then
                 iKredit = txtTili.Text
@@ -302,7 +302,7 @@ Partial Public Class frmVerkkotiliote
             TositeSiistitty = yhteiset.Summana(TositeSiistitty)
 
 
-            If Not Englishiqa Then
+            If Not Tililla Then
                 ' The block length picks which lines hold Tosite and Selite: 10 uses +3/+4, 11
                 ' uses +5/+6, 7 uses +4/+5, and other lengths up to 15 use +3/+4.
                 If rivimaara = 10 Then
@@ -332,9 +332,9 @@ Partial Public Class frmVerkkotiliote
                     Tosite = ilmanRivinvaihtoja(Rivit(Rivi + 3))
                     Selite = ilmanRivinvaihtoja(Rivit(Rivi + 4))
                 Else
-                    Tosite = RS.Substring(18, RS.Length - 18 - Viite.Length - 1).Trim
-                    Dim Pohdinta As Integer = fe_cposr(Tosite, " ")
-                    Tosite = Tosite.Substring(0, Pohdinta).Trim
+                    Tosite = RS.Substring(18, RS.Length - 18 - SummaSana.Length - 1).Trim
+                    Dim ValiKohta As Integer = fe_cposr(Tosite, " ")
+                    Tosite = Tosite.Substring(0, ValiKohta).Trim
                     Selite = ""
                 End If
                 ' Padding to three characters keeps Substring(2) below from failing on short
@@ -370,10 +370,10 @@ Partial Public Class frmVerkkotiliote
                         Tosite = ilmanRivinvaihtoja(Rivit(Rivi + 4))
                         Selite = ilmanRivinvaihtoja(Rivit(Rivi + 5))
                     Else
-                        Tosite = RS.Substring(18, Rivit(Rivi + 1).Length - 18 - Viite.Length - 1).Trim
+                        Tosite = RS.Substring(18, Rivit(Rivi + 1).Length - 18 - SummaSana.Length - 1).Trim
                         Selite = ""
-                        Dim Pohdinta As Integer = fe_cposr(Tosite, " ")
-                        Tosite = Tosite.Substring(0, Pohdinta).Trim
+                        Dim ValiKohta As Integer = fe_cposr(Tosite, " ")
+                        Tosite = Tosite.Substring(0, ValiKohta).Trim
                     End If
                 End If
                 If (Tosite.StartsWith("FI") Or Tosite.StartsWith("SE")) And fe_vainNumeroita(SisainenTrim(Tosite.Substring(2))) Or Tosite.StartsWith("REF:") Then
@@ -390,9 +390,9 @@ Partial Public Class frmVerkkotiliote
                         Tosite = ilmanRivinvaihtoja(Rivit(Rivi + 4))
                         Selite = ilmanRivinvaihtoja(Rivit(Rivi + 5))
                     Else
-                        Tosite = RS.Substring(18, Rivit(Rivi + 1).Length - 18 - Viite.Length - 1).Trim
-                        Dim Pohdinta As Integer = fe_cposr(Tosite, " ")
-                        Tosite = Tosite.Substring(0, Pohdinta).Trim
+                        Tosite = RS.Substring(18, Rivit(Rivi + 1).Length - 18 - SummaSana.Length - 1).Trim
+                        Dim ValiKohta As Integer = fe_cposr(Tosite, " ")
+                        Tosite = Tosite.Substring(0, ValiKohta).Trim
                         Selite = ""
                     End If
                 End If
@@ -401,9 +401,9 @@ Partial Public Class frmVerkkotiliote
                     Tosite = ilmanRivinvaihtoja(Rivit(Rivi + 3))
                     Selite = ilmanRivinvaihtoja(Rivit(Rivi + 4))
                 Else
-                    Tosite = RS.Substring(18, RS.Length - 18 - Viite.Length - 1).Trim
-                    Dim Pohdinta As Integer = fe_cposr(Tosite, " ")
-                    Tosite = Tosite.Substring(0, Pohdinta).Trim
+                    Tosite = RS.Substring(18, RS.Length - 18 - SummaSana.Length - 1).Trim
+                    Dim ValiKohta As Integer = fe_cposr(Tosite, " ")
+                    Tosite = Tosite.Substring(0, ValiKohta).Trim
                     Selite = ""
                 End If
 
@@ -414,17 +414,17 @@ Partial Public Class frmVerkkotiliote
                         Tosite = ilmanRivinvaihtoja(Rivit(Rivi + 4))
                         Selite = ilmanRivinvaihtoja(Rivit(Rivi + 5))
                     Else
-                        Tosite = RS.Substring(18, RS.Length - 18 - Viite.Length - 1).Trim
+                        Tosite = RS.Substring(18, RS.Length - 18 - SummaSana.Length - 1).Trim
                         Selite = ""
-                        Dim Pohdinta As Integer = fe_cposr(Tosite, " ")
-                        Tosite = Tosite.Substring(0, Pohdinta).Trim
+                        Dim ValiKohta As Integer = fe_cposr(Tosite, " ")
+                        Tosite = Tosite.Substring(0, ValiKohta).Trim
                     End If
                 End If
             End If
             ' Case-insensitive, so "Viite 12345" becomes "12345".
             If Selite.ToLower.StartsWith("viite ") Then Selite = Selite.Substring(6)
 
-            grd.Rows.Add(txtTosno.Text, Tosnro, txtLaji.Text, txtKustP.Text, txtLsno.Text, Tosite, Selite, iDebet, iKredit, TositeSiistitty)
+            grd.Rows.Add(txtTosno.Text, Pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, Tosite, Selite, iDebet, iKredit, TositeSiistitty)
             Rivi += 1
         Loop
 

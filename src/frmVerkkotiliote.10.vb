@@ -255,7 +255,7 @@ Partial Public Class frmVerkkotiliote
                                         PrevRow += 1
                                         ' Reaching the end of the array jumps straight to writing
                                         ' the sub-row with the Selite and Viesti found so far.
-                                        If PrevRow >= UBound(Arr) Then GoTo VieskeViesti
+                                        If PrevRow >= UBound(Arr) Then GoTo KirjoitaAlirivi
                                     Loop
                                     If Arr(PrevRow).StartsWith("SAAJA:") Then Selite = Arr(PrevRow).Substring(Len("SAAJA: "))
                                 End If
@@ -270,12 +270,12 @@ Partial Public Class frmVerkkotiliote
                                     ' the line after the "Viesti:" label.
                                     Do While Not Arr(PrevRow).StartsWith("Viesti:") And Not Arr(PrevRow).StartsWith("RAHAMÄÄRÄ:") And PrevRow < (Arvo + Row - 1)
                                         PrevRow += 1
-                                        If PrevRow >= UBound(Arr) Then GoTo VieskeViesti
+                                        If PrevRow >= UBound(Arr) Then GoTo KirjoitaAlirivi
                                     Loop
                                     If Arr(PrevRow).StartsWith("Viesti:") Then Viesti = Arr(PrevRow + 1)
                                 End If
                                 '------------------------------------------------------------------------
-VieskeViesti:
+KirjoitaAlirivi:
                                 ' Sub-rows carry placeholders on both sides. The bank account
                                 ' appears only on the summary row.
                                 If fs.Contains("-") Then
@@ -366,7 +366,7 @@ NextRivi:
         Dim Kier_First As String
         Dim Kier_Alku As String
         Dim Kier_Last As String
-        Dim Loppusumma As Boolean
+        Dim Kopioidaan As Boolean
 
         Dim KPos As Integer
         Dim vie As Integer
@@ -379,17 +379,17 @@ NextRivi:
         ' Internet" stops copying, and copying resumes after the "Tiliöinti Määrä euroa" line,
         ' which is itself dropped. Lines before the first header are kept.
         If UBound(Arr) > 0 Then
-            Loppusumma = True
+            Kopioidaan = True
             y = 0
             For i = 0 To UBound(Arr)
-                If Arr(i).StartsWith("Tiliote") Then Loppusumma = False
-                If Arr(i).StartsWith("Yhteystiedot Osoite Puhelin Internet") Then Loppusumma = False
-                If Loppusumma = True Then
+                If Arr(i).StartsWith("Tiliote") Then Kopioidaan = False
+                If Arr(i).StartsWith("Yhteystiedot Osoite Puhelin Internet") Then Kopioidaan = False
+                If Kopioidaan = True Then
                     ReDim Preserve Arr3(y)
                     Arr3(y) = Arr(i)
                     y = y + 1
                 End If
-                If Arr(i).StartsWith("Tiliöinti Määrä euroa") Then Loppusumma = True
+                If Arr(i).StartsWith("Tiliöinti Määrä euroa") Then Kopioidaan = True
             Next
         End If
 
@@ -397,25 +397,25 @@ NextRivi:
         ' with a type code and a comma third from the end, starts copying again and is itself
         ' kept. Other tapa values copy every line.
         If UBound(Arr3) > 2 Then
-            Loppusumma = True
+            Kopioidaan = True
             y = 0
             For i = 0 To UBound(Arr3)
                 If tapa = 2 Then
                     If Mid(Arr3(i), 1, 1) = ";" Then
                         ' The string "false" converts to the Boolean False.
-                        Loppusumma = "false"
+                        Kopioidaan = "false"
                     ElseIf Mid(Arr3(i), 1, 6) = "SALDO " Then
-                        Loppusumma = True
-                    ElseIf Loppusumma = False And Len(Arr3(i)) > 10 Then
+                        Kopioidaan = True
+                    ElseIf Kopioidaan = False And Len(Arr3(i)) > 10 Then
                         If InStr(Arr3(i), " J ") > 0 Or InStr(Arr3(i), " A ") > 0 Or InStr(Arr3(i), " K ") > 0 Then
                             ' Mid is 1-based, so position Len - 2 is the third character from the
                             ' end. For "-689,11" (7 characters) that is position 5, the comma of a
                             ' two-decimal amount.
-                            If Mid(Arr3(i), (Len(Arr3(i)) - 2), 1) = "," Then Loppusumma = True
+                            If Mid(Arr3(i), (Len(Arr3(i)) - 2), 1) = "," Then Kopioidaan = True
                         End If
                     End If
                 End If
-                If Loppusumma = True Then
+                If Kopioidaan = True Then
                     ReDim Preserve Arr2(y)
                     Arr2(y) = Arr3(i)
                     y = y + 1
@@ -597,7 +597,7 @@ NextRivi:
                                 If PrevRow < UBound(Arr2) Then
                                     Do While Not Arr2(PrevRow).StartsWith("SAAJA:") And PrevRow < (Arvo + Row - 1)
                                         PrevRow += 1
-                                        If PrevRow >= UBound(Arr2) Then GoTo VieskeViesti
+                                        If PrevRow >= UBound(Arr2) Then GoTo KirjoitaAlirivi
                                     Loop
                                     If Arr2(PrevRow).StartsWith("SAAJA:") Then Selite = Arr2(PrevRow).Substring(Len("SAAJA: "))
                                 End If
@@ -609,12 +609,12 @@ NextRivi:
                                 If PrevRow < UBound(Arr2) Then
                                     Do While Not Arr2(PrevRow).StartsWith("Viesti:") And Not Arr2(PrevRow).StartsWith("RAHAMÄÄRÄ:") And PrevRow < (Arvo + Row - 1)
                                         PrevRow += 1
-                                        If PrevRow >= UBound(Arr2) Then GoTo VieskeViesti
+                                        If PrevRow >= UBound(Arr2) Then GoTo KirjoitaAlirivi
                                     Loop
                                     If Arr2(PrevRow).StartsWith("Viesti:") Then Viesti = Arr2(PrevRow + 1)
                                 End If
                                 '------------------------------------------------------------------------
-VieskeViesti:
+KirjoitaAlirivi:
                                 If fs.Contains("-") Then
                                     TiliSaa = "****"
                                     TiliNro = "????"

@@ -5,18 +5,18 @@ Partial Public Class frmVerkkotiliote
 
         Dim rivit() As String
         Dim rivilaskuri As Long
-        Dim ilmansummia() As String
+        Dim palat() As String
         Dim tamasumma As String
-        Dim tamamaara As String
-        Dim tamasaldo As String
+        Dim tamadebet As String
+        Dim tamakredit As String
         Dim tulosarake As Long
-        Dim sakotetaan As Boolean
+        Dim ekaerittely As Boolean
         Dim tamapvm As String
         Dim tamaselite As String
         Dim tamapvm1 As String
         Dim tami As Integer
-        Dim tamanelas As Integer
-        Dim ekasumma As String
+        Dim erittelyrivi As Integer
+        Dim tamaselite2 As String
         Dim loppu As Long
         Dim montakotelaskuri As Long
         Dim rivimaara As Integer
@@ -52,85 +52,85 @@ Partial Public Class frmVerkkotiliote
 
             tamapvm1 = rivit(rivilaskuri)
             tamapvm = tamapvm1.Substring(0, 2) & "." & tamapvm1.Substring(2, 2) & "." & tamapvm1.Substring(4, 2)
-            ilmansummia = tamapvm1.Split(" ")
+            palat = tamapvm1.Split(" ")
             tamasumma = ""
             montakotelaskuri += 1
             tulosarake = 0
             ' The amount starts after the token equal to the running transaction count as text
             ' (the 3rd transaction looks for "3"). The tokens after it are joined, so "1 234,56-"
             ' becomes "1234,56-".
-            Do While (tulosarake < UBound(ilmansummia)) And (ilmansummia(tulosarake) <> "" & montakotelaskuri)
+            Do While (tulosarake < UBound(palat)) And (palat(tulosarake) <> "" & montakotelaskuri)
                 tulosarake += 1
             Loop
-            If ilmansummia(tulosarake) = "" & montakotelaskuri Then
-                For tami = tulosarake + 1 To UBound(ilmansummia)
-                    tamasumma = tamasumma & ilmansummia(tami)
+            If palat(tulosarake) = "" & montakotelaskuri Then
+                For tami = tulosarake + 1 To UBound(palat)
+                    tamasumma = tamasumma & palat(tami)
                 Next
             End If
             ' If no token matches the count, the amount is taken from the tokens from index 4 on.
             If tamasumma = "" Then
-                For tami = 4 To UBound(ilmansummia)
-                    tamasumma = tamasumma & ilmansummia(tami)
+                For tami = 4 To UBound(palat)
+                    tamasumma = tamasumma & palat(tami)
                 Next
             End If
 
-            tamaselite = ilmansummia(1) & " " & ilmansummia(2)
-            ekasumma = ""
+            tamaselite = palat(1) & " " & palat(2)
+            tamaselite2 = ""
             ' A "-" in the amount puts the account in the credit column (8) and "????" in the
             ' debit column (7). Otherwise the columns are swapped.
             If tamasumma.Contains("-") Then
-                tamasaldo = txtTili.Text
-                tamamaara = "????"
+                tamakredit = txtTili.Text
+                tamadebet = "????"
             Else
-                tamamaara = txtTili.Text
-                tamasaldo = "????"
+                tamadebet = txtTili.Text
+                tamakredit = "????"
             End If
             tamasumma = fe_KorvaaMerkki(tamasumma, "-", "")
             tamasumma = fe_KorvaaMerkki(tamasumma, "+", "")
             tamasumma = Summana(tamasumma)
 
-            grd.Rows.Add(txtTosno.Text, tamapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tamaselite, ekasumma, tamamaara, tamasaldo, tamasumma)
+            grd.Rows.Add(txtTosno.Text, tamapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tamaselite, tamaselite2, tamadebet, tamakredit, tamasumma)
 
-            tamanelas = rivilaskuri + 1
-            sakotetaan = True
+            erittelyrivi = rivilaskuri + 1
+            ekaerittely = True
             Do
                 ' Only lines that start with "702 Laskujen maksupalvelu" inside this block become
                 ' split rows. The search stops at the block end and before the last line.
-                Do While (tamanelas < UBound(rivit)) And (tamanelas < rivilaskuri + rivimaara) And (Not rivit(tamanelas).StartsWith(("702 Laskujen maksupalvelu")))
-                    tamanelas += 1
+                Do While (erittelyrivi < UBound(rivit)) And (erittelyrivi < rivilaskuri + rivimaara) And (Not rivit(erittelyrivi).StartsWith(("702 Laskujen maksupalvelu")))
+                    erittelyrivi += 1
                 Loop
-                If Not ((tamanelas < UBound(rivit)) And (tamanelas < rivilaskuri + rivimaara)) Then Exit Do
-                If sakotetaan Then
+                If Not ((erittelyrivi < UBound(rivit)) And (erittelyrivi < rivilaskuri + rivimaara)) Then Exit Do
+                If ekaerittely Then
                     ' The first split line under a transaction turns the parent row's "????" into
                     ' "****", once per transaction, so the parent's counter account is left to the
                     ' split rows that follow.
                     If grd(7, grd.Rows.Count - 1).Value = "????" Then grd(7, grd.Rows.Count - 1).Value = "****"
                     If grd(8, grd.Rows.Count - 1).Value = "????" Then grd(8, grd.Rows.Count - 1).Value = "****"
-                    sakotetaan = False
+                    ekaerittely = False
                 End If
                 tamasumma = ""
-                ilmansummia = rivit(tamanelas).Split(" ")
-                For tami = 3 To UBound(ilmansummia)
-                    tamasumma = tamasumma & ilmansummia(tami)
+                palat = rivit(erittelyrivi).Split(" ")
+                For tami = 3 To UBound(palat)
+                    tamasumma = tamasumma & palat(tami)
                 Next
-                tamaselite = rivit(tamanelas + 1)
+                tamaselite = rivit(erittelyrivi + 1)
                 ' If the second-last character is "/", that character and the last one are cut
                 ' off.
                 If tamaselite.Substring(tamaselite.Length - 2, 1) = "/" Then tamaselite = tamaselite.Substring(0, tamaselite.Length - 2)
-                ekasumma = ""
+                tamaselite2 = ""
                 If tamasumma.Contains("-") Then
-                    tamasaldo = "****"
-                    tamamaara = "????"
+                    tamakredit = "****"
+                    tamadebet = "????"
                 Else
-                    tamamaara = "****"
-                    tamasaldo = "????"
+                    tamadebet = "****"
+                    tamakredit = "????"
                 End If
                 tamasumma = fe_KorvaaMerkki(tamasumma, "-", "")
                 tamasumma = fe_KorvaaMerkki(tamasumma, "+", "")
                 tamasumma = Summana(tamasumma)
-                grd.Rows.Add(txtTosno.Text, tamapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tamaselite, ekasumma, tamamaara, tamasaldo, tamasumma)
+                grd.Rows.Add(txtTosno.Text, tamapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tamaselite, tamaselite2, tamadebet, tamakredit, tamasumma)
                 ' Skips the description line read above.
-                tamanelas += 2
+                erittelyrivi += 2
             Loop
             rivilaskuri += rivimaara
         Loop
@@ -141,18 +141,18 @@ Partial Public Class frmVerkkotiliote
 
         Dim rivit() As String
         Dim rivilaskuri As Long
-        Dim ilmansummia() As String
+        Dim palat() As String
         Dim tamasumma As String
-        Dim tamamaara As String
-        Dim tamasaldo As String
+        Dim tamadebet As String
+        Dim tamakredit As String
         Dim tulosarake As Long
-        Dim sakotetaan As Boolean
+        Dim ekaerittely As Boolean
         Dim tamapvm As String
         Dim tamaselite As String
         Dim tamapvm1 As String
-        Dim tamapvm2 As String
+        Dim tamaselite2 As String
         Dim tami As Integer
-        Dim tamanelas As Integer
+        Dim erittelyrivi As Integer
         Dim loppu As Long
         Dim montakotelaskuri As Long
         Dim rivimaara As Integer
@@ -188,16 +188,16 @@ Partial Public Class frmVerkkotiliote
                 ' the previous transaction's date.
                 If tamapvm1.Substring(0, 2) <> "  " Then tamapvm = tamapvm1.Substring(0, 2) & "." & tamapvm1.Substring(2, 2) & "." & tamapvm1.Substring(4, 2)
             End If
-            ilmansummia = tamapvm1.Split(" ")
+            palat = tamapvm1.Split(" ")
             tamasumma = ""
             montakotelaskuri += 1
             tulosarake = 0
-            Do While (tulosarake < UBound(ilmansummia)) And (ilmansummia(tulosarake) <> "" & montakotelaskuri)
+            Do While (tulosarake < UBound(palat)) And (palat(tulosarake) <> "" & montakotelaskuri)
                 tulosarake += 1
             Loop
-            If ilmansummia(tulosarake) = "" & montakotelaskuri Then
-                For tami = tulosarake + 1 To UBound(ilmansummia)
-                    tamasumma = tamasumma & ilmansummia(tami)
+            If palat(tulosarake) = "" & montakotelaskuri Then
+                For tami = tulosarake + 1 To UBound(palat)
+                    tamasumma = tamasumma & palat(tami)
                 Next
             End If
             If rivit(rivilaskuri).Contains("702 Laskujen maksupalvelu") Then
@@ -214,10 +214,10 @@ Partial Public Class frmVerkkotiliote
                 tamaselite = rivit(rivilaskuri + 1).Trim
                 ' For these blocks, the description is the next line, and column 6 gets the line
                 ' after it with its first seven characters dropped.
-                tamapvm2 = SisainenTrim(rivit(rivilaskuri + 2).Trim.Substring(7).Trim)
+                tamaselite2 = SisainenTrim(rivit(rivilaskuri + 2).Trim.Substring(7).Trim)
             Else
-                tamaselite = ilmansummia(2) & " " & ilmansummia(3)
-                tamapvm2 = ""
+                tamaselite = palat(2) & " " & palat(3)
+                tamaselite2 = ""
             End If
 
             ' "702 Laskujen maksupalvelu" rows get placeholders on both sides, with no account.
@@ -225,27 +225,27 @@ Partial Public Class frmVerkkotiliote
             ' method above.
             If rivit(rivilaskuri).Contains("702 Laskujen maksupalvelu") Then
                 If tamasumma.Contains("-") Then
-                    tamamaara = "????"
-                    tamasaldo = "****"
+                    tamadebet = "????"
+                    tamakredit = "****"
                 Else
-                    tamamaara = "****"
-                    tamasaldo = "????"
+                    tamadebet = "****"
+                    tamakredit = "????"
                 End If
             ElseIf rivit(rivilaskuri).Contains("702 TILISIIRTO") Then
                 If tamasumma.Contains("-") Then
-                    tamamaara = "****"
-                    tamasaldo = txtTili.Text
+                    tamadebet = "****"
+                    tamakredit = txtTili.Text
                 Else
-                    tamamaara = txtTili.Text
-                    tamasaldo = "****"
+                    tamadebet = txtTili.Text
+                    tamakredit = "****"
                 End If
             Else
                 If tamasumma.Contains("-") Then
-                    tamasaldo = txtTili.Text
-                    tamamaara = "????"
+                    tamakredit = txtTili.Text
+                    tamadebet = "????"
                 Else
-                    tamamaara = txtTili.Text
-                    tamasaldo = "????"
+                    tamadebet = txtTili.Text
+                    tamakredit = "????"
                 End If
             End If
 
@@ -253,40 +253,40 @@ Partial Public Class frmVerkkotiliote
             tamasumma = fe_KorvaaMerkki(tamasumma, "+", "")
             tamasumma = Summana(tamasumma)
 
-            grd.Rows.Add(txtTosno.Text, tamapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tamaselite, tamapvm2, tamamaara, tamasaldo, tamasumma)
+            grd.Rows.Add(txtTosno.Text, tamapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tamaselite, tamaselite2, tamadebet, tamakredit, tamasumma)
 
-            tamanelas = rivilaskuri + 1
-            sakotetaan = True
+            erittelyrivi = rivilaskuri + 1
+            ekaerittely = True
             Do
-                Do While (tamanelas < UBound(rivit)) And (tamanelas < rivilaskuri + rivimaara) And (Not rivit(tamanelas).StartsWith(("702 Laskujen maksupalvelu")))
-                    tamanelas += 1
+                Do While (erittelyrivi < UBound(rivit)) And (erittelyrivi < rivilaskuri + rivimaara) And (Not rivit(erittelyrivi).StartsWith(("702 Laskujen maksupalvelu")))
+                    erittelyrivi += 1
                 Loop
-                If Not ((tamanelas < UBound(rivit)) And (tamanelas < rivilaskuri + rivimaara)) Then Exit Do
-                If sakotetaan Then
+                If Not ((erittelyrivi < UBound(rivit)) And (erittelyrivi < rivilaskuri + rivimaara)) Then Exit Do
+                If ekaerittely Then
                     If grd(7, grd.Rows.Count - 1).Value = "????" Then grd(7, grd.Rows.Count - 1).Value = "****"
                     If grd(8, grd.Rows.Count - 1).Value = "????" Then grd(8, grd.Rows.Count - 1).Value = "****"
-                    sakotetaan = False
+                    ekaerittely = False
                 End If
                 tamasumma = ""
-                ilmansummia = rivit(tamanelas).Split(" ")
-                For tami = 3 To UBound(ilmansummia)
-                    tamasumma = tamasumma & ilmansummia(tami)
+                palat = rivit(erittelyrivi).Split(" ")
+                For tami = 3 To UBound(palat)
+                    tamasumma = tamasumma & palat(tami)
                 Next
-                tamaselite = rivit(tamanelas + 1)
+                tamaselite = rivit(erittelyrivi + 1)
                 If tamaselite.Substring(tamaselite.Length - 2, 1) = "/" Then tamaselite = tamaselite.Substring(0, tamaselite.Length - 2)
-                tamapvm2 = ""
+                tamaselite2 = ""
                 If tamasumma.Contains("-") Then
-                    tamasaldo = "****"
-                    tamamaara = "????"
+                    tamakredit = "****"
+                    tamadebet = "????"
                 Else
-                    tamamaara = "****"
-                    tamasaldo = "????"
+                    tamadebet = "****"
+                    tamakredit = "????"
                 End If
                 tamasumma = fe_KorvaaMerkki(tamasumma, "-", "")
                 tamasumma = fe_KorvaaMerkki(tamasumma, "+", "")
                 tamasumma = Summana(tamasumma)
-                grd.Rows.Add(txtTosno.Text, tamapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tamaselite, tamapvm2, tamamaara, tamasaldo, tamasumma)
-                tamanelas += 2
+                grd.Rows.Add(txtTosno.Text, tamapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tamaselite, tamaselite2, tamadebet, tamakredit, tamasumma)
+                erittelyrivi += 2
             Loop
 
             rivilaskuri += rivimaara
@@ -298,16 +298,16 @@ Partial Public Class frmVerkkotiliote
         Dim rivit() As String
         Dim rivilaskuri As Long
         Dim tamasumma As String
-        Dim tamamaara As String
-        Dim tamasaldo As String
+        Dim tamadebet As String
+        Dim tamakredit As String
         Dim tamapvm As String
         Dim tamaselite As String
-        Dim ekasumma As String
-        Dim kustannuspaikka As String
+        Dim tapahtumarivi As String
+        Dim tamaselite2 As String
         Dim TamaRivi As String
         Dim RiviLaskuri2 As Integer
         Dim RiviLaskuri3 As Integer
-        Dim tarista_sivu As Boolean
+        Dim sisaltaa_sivu As Boolean
 
         rivit = txtLahdeAineisto.Text.Split(Chr(10))
         rivilaskuri = 0
@@ -325,37 +325,37 @@ Partial Public Class frmVerkkotiliote
             If RiviLaskuri2 = UBound(rivit) And ((TamaRivi.Substring(2, 1) <> ".") Or (TamaRivi.Substring(5, 1) <> ".") Or (TamaRivi.Substring(13, 1) <> ".") Or (TamaRivi.Substring(16, 1) <> ".")) Then Exit Do
             rivilaskuri = RiviLaskuri2
             tamapvm = rivit(rivilaskuri).Substring(0, 10)
-            ekasumma = rivit(rivilaskuri)
-            tarista_sivu = ekasumma.Contains("SIVU ")
-            If tarista_sivu Then
+            tapahtumarivi = rivit(rivilaskuri)
+            sisaltaa_sivu = tapahtumarivi.Contains("SIVU ")
+            If sisaltaa_sivu Then
                 ' InStr is 1-based, so subtracting 1 gives the 0-based cut. "SIVU " at index 40
                 ' gives InStr 41, which gives Substring(0, 40). This drops the page text stuck to
                 ' the line.
-                RiviLaskuri2 = InStr(ekasumma, "SIVU ")
-                ekasumma = ekasumma.Substring(0, RiviLaskuri2 - 1)
+                RiviLaskuri2 = InStr(tapahtumarivi, "SIVU ")
+                tapahtumarivi = tapahtumarivi.Substring(0, RiviLaskuri2 - 1)
             End If
-            Dim Myymäläpaikka() As String
+            Dim jako() As String
 
-            Myymäläpaikka = ekasumma.Split(" ")
+            jako = tapahtumarivi.Split(" ")
             ' The last token is the signed amount. Tokens 0 and 1 are the two dates, and tokens 2
             ' up to the second last make the description.
-            tamasumma = Myymäläpaikka(UBound(Myymäläpaikka))
+            tamasumma = jako(UBound(jako))
             tamaselite = ""
-            For RiviLaskuri3 = 2 To UBound(Myymäläpaikka) - 1
-                tamaselite = tamaselite & Myymäläpaikka(RiviLaskuri3) & " "
+            For RiviLaskuri3 = 2 To UBound(jako) - 1
+                tamaselite = tamaselite & jako(RiviLaskuri3) & " "
             Next
             tamaselite = tamaselite.Trim
             If tamasumma.Contains("-") Then
-                tamasaldo = txtTili.Text
-                tamamaara = "????"
+                tamakredit = txtTili.Text
+                tamadebet = "????"
             Else
-                tamamaara = txtTili.Text
-                tamasaldo = "????"
+                tamadebet = txtTili.Text
+                tamakredit = "????"
             End If
             tamasumma = fe_KorvaaMerkki(tamasumma, "-", "")
             tamasumma = fe_KorvaaMerkki(tamasumma, "+", "")
             tamasumma = Summana(tamasumma)
-            grd.Rows.Add(txtTosno.Text, tamapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tamaselite, kustannuspaikka, tamamaara, tamasaldo, tamasumma)
+            grd.Rows.Add(txtTosno.Text, tamapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tamaselite, tamaselite2, tamadebet, tamakredit, tamasumma)
             rivilaskuri += 1
         Loop
 
@@ -365,11 +365,11 @@ Partial Public Class frmVerkkotiliote
         Dim rivit() As String
         Dim rivilaskuri As Long
         Dim tamasumma As String
-        Dim tamamaara As String
-        Dim tamasaldo As String
+        Dim tamadebet As String
+        Dim tamakredit As String
         Dim tamapvm As String
-        Dim kustannuspaikka As String
-        Dim viimeinen As Integer
+        Dim viite As String
+        Dim alku As Integer
         Dim laskuri As Integer
         Dim TamaRivi As String
 
@@ -402,19 +402,19 @@ Partial Public Class frmVerkkotiliote
                             tamasumma = tamasumma.Replace(".", "")
                             TamaRivi = ""
 
-                            If fe_vainNumeroita(jako(2)) And jako(2).Length = 4 Then viimeinen = 3 Else viimeinen = 2
+                            If fe_vainNumeroita(jako(2)) And jako(2).Length = 4 Then alku = 3 Else alku = 2
                             ' The second-last token is left out of the description.
-                            For laskuri = viimeinen To UBound(jako) - 2
+                            For laskuri = alku To UBound(jako) - 2
                                 TamaRivi = TamaRivi & jako(laskuri) & " "
                             Next
                             TamaRivi = TamaRivi.Trim
-                            kustannuspaikka = ""
+                            viite = ""
                             ' When the next line is exactly 15 characters with "TILISIIRTO" at
                             ' 5–14, the line after it is the reference. Otherwise the lines below
                             ' are searched up to the next transaction line.
                             If Len(rivit(rivilaskuri + 1)) = 15 Then
                                 If rivit(rivilaskuri + 1).Substring(5, 10) = "TILISIIRTO" Then
-                                    kustannuspaikka = rivit(rivilaskuri + 2)
+                                    viite = rivit(rivilaskuri + 2)
                                 End If
                             Else
 
@@ -436,36 +436,36 @@ Partial Public Class frmVerkkotiliote
 
                                     If Len(rivit(laskuri)) = 15 Then
                                         If rivit(laskuri).Substring(5, 10) = "TILISIIRTO" Then
-                                            kustannuspaikka = rivit(laskuri + 1)
+                                            viite = rivit(laskuri + 1)
                                             Exit For
                                         End If
                                     End If
                                 Next
                             End If
-                            If kustannuspaikka <> "" Then
+                            If viite <> "" Then
 
-                                kustannuspaikka = fe_etunollatpois(kustannuspaikka)
+                                viite = fe_etunollatpois(viite)
 
                                 ' A reference is kept only if it starts with "RF" or is all
                                 ' digits. Anything else is cleared.
-                                If kustannuspaikka.Substring(0, 2) = "RF" Or fe_vainNumeroita(kustannuspaikka) Then
+                                If viite.Substring(0, 2) = "RF" Or fe_vainNumeroita(viite) Then
                                 Else
-                                    kustannuspaikka = ""
+                                    viite = ""
                                 End If
                             End If
 
                             ' Both branches drop the trailing sign. A "-" sign puts the account in
                             ' the credit column.
                             If tamasumma.EndsWith("-") Then
-                                tamamaara = "????"
-                                tamasaldo = txtTili.Text
+                                tamadebet = "????"
+                                tamakredit = txtTili.Text
                                 tamasumma = tamasumma.Substring(0, tamasumma.Length - 1)
                             Else
-                                tamasaldo = "????"
-                                tamamaara = txtTili.Text
+                                tamakredit = "????"
+                                tamadebet = txtTili.Text
                                 tamasumma = tamasumma.Substring(0, tamasumma.Length - 1)
                             End If
-                            Me.grd.Rows.Add(txtTosno.Text, tamapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, TamaRivi, kustannuspaikka, tamamaara, tamasaldo, tamasumma)
+                            Me.grd.Rows.Add(txtTosno.Text, tamapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, TamaRivi, viite, tamadebet, tamakredit, tamasumma)
 
                         End If
                     End If

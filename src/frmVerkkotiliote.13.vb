@@ -195,22 +195,22 @@ Partial Public Class frmVerkkotiliote
 
             ' SELITE
 
-            Dim strSeliteTotuus As String = ""
+            Dim strSummaSana As String = ""
 
             ' Joining text split by ". " keeps a broken amount in one token.
             strRivi = strRivi.Replace(". ", "")
 
-            ' Collects the last space-free token, which is the signed amount. strSelite keeps it
-            ' so its length can be subtracted when the detail is cut from the start line.
+            ' Collects the last space-free token, which is the signed amount. strSummaTeksti keeps
+            ' it so its length can be subtracted when the detail is cut from the start line.
             intX = strRivi.Length - 1
             While intX >= 0 And strRivi.Substring(intX, 1) <> " "
-                strSeliteTotuus = strRivi.Substring(intX, 1) & strSeliteTotuus
+                strSummaSana = strRivi.Substring(intX, 1) & strSummaSana
                 intX = intX - 1
             End While
 
-            strRivi = strSeliteTotuus
+            strRivi = strSummaSana
 
-            Dim strSelite As String = strSeliteTotuus
+            Dim strSummaTeksti As String = strSummaSana
 
             ' A minus sign puts txtTili in the second account column. Otherwise it goes in the
             ' first. "????" fills the other column.
@@ -266,7 +266,7 @@ Partial Public Class frmVerkkotiliote
                     ElseIf intRivit <> 3 Then
                         strTarkenne = ilmanRivinvaihtoja(strUlosRivit(intI + 3))
                     Else
-                        strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSelite.Length - 1).Trim
+                        strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSummaTeksti.Length - 1).Trim
                         intA1 = fe_cposr(strTarkenne, " ")
                         strTarkenne = strTarkenne.Substring(0, intA1).Trim
                     End If
@@ -298,7 +298,7 @@ Partial Public Class frmVerkkotiliote
                         ElseIf intRivit <> 3 Then
                             strTarkenne = ilmanRivinvaihtoja(strUlosRivit(intI + 4))
                         Else
-                            strTarkenne = strTap.Substring(18, strUlosRivit(intI + 1).Length - 18 - strSelite.Length - 1).Trim
+                            strTarkenne = strTap.Substring(18, strUlosRivit(intI + 1).Length - 18 - strSummaTeksti.Length - 1).Trim
                             intA2 = fe_cposr(strTarkenne, " ")
                             strTarkenne = strTarkenne.Substring(0, intA2).Trim
                         End If
@@ -318,7 +318,7 @@ Partial Public Class frmVerkkotiliote
                         ElseIf intRivit <> 3 Then
                             strTarkenne = ilmanRivinvaihtoja(strUlosRivit(intI + 4))
                         Else
-                            strTarkenne = strTap.Substring(18, strUlosRivit(intI + 1).Length - 18 - strSelite.Length - 1).Trim
+                            strTarkenne = strTap.Substring(18, strUlosRivit(intI + 1).Length - 18 - strSummaTeksti.Length - 1).Trim
                             intA3 = fe_cposr(strTarkenne, " ")
                             strTarkenne = strTarkenne.Substring(0, intA3).Trim
                         End If
@@ -332,7 +332,7 @@ Partial Public Class frmVerkkotiliote
                     If intRivit <> 3 Then
                         strTarkenne = ilmanRivinvaihtoja(strUlosRivit(intI + 3))
                     Else
-                        strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSelite.Length - 1).Trim
+                        strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSummaTeksti.Length - 1).Trim
                         intA4 = fe_cposr(strTarkenne, " ")
                         strTarkenne = strTarkenne.Substring(0, intA4).Trim
                     End If
@@ -343,7 +343,7 @@ Partial Public Class frmVerkkotiliote
                         If intRivit <> 3 Then
                             strTarkenne = ilmanRivinvaihtoja(strUlosRivit(intI + 4))
                         Else
-                            strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSelite.Length - 1).Trim
+                            strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSummaTeksti.Length - 1).Trim
                             intA5 = fe_cposr(strTarkenne, " ")
                             strTarkenne = strTarkenne.Substring(0, intA5).Trim
                         End If
@@ -534,19 +534,19 @@ Partial Public Class frmVerkkotiliote
 
             ' SELITE
 
-            Dim strSeliteTotuus As String = ""
+            Dim strSummaSana As String = ""
 
             strRivi = strRivi.Replace(". ", "")
 
             intX = strRivi.Length - 1
             While intX >= 0 And strRivi.Substring(intX, 1) <> " "
-                strSeliteTotuus = strRivi.Substring(intX, 1) & strSeliteTotuus
+                strSummaSana = strRivi.Substring(intX, 1) & strSummaSana
                 intX = intX - 1
             End While
 
-            strRivi = strSeliteTotuus
+            strRivi = strSummaSana
 
-            Dim strSelite As String = strSeliteTotuus
+            Dim strSummaTeksti As String = strSummaSana
 
             If strRivi.Contains("-") Then
                 strVastatili = txtTili.Text
@@ -592,7 +592,7 @@ Partial Public Class frmVerkkotiliote
                     ElseIf intRivit <> 3 Then
                         strTarkenne = ilmanRivinvaihtoja(strUlosRivit(intI + 3))
                     Else
-                        strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSelite.Length - 1).Trim
+                        strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSummaTeksti.Length - 1).Trim
                         intA1 = fe_cposr(strTarkenne, " ")
                         strTarkenne = strTarkenne.Substring(0, intA1).Trim
                     End If
@@ -620,7 +620,7 @@ Partial Public Class frmVerkkotiliote
                         ElseIf intRivit <> 3 Then
                             strTarkenne = ilmanRivinvaihtoja(strUlosRivit(intI + 4))
                         Else
-                            strTarkenne = strTap.Substring(18, strUlosRivit(intI + 1).Length - 18 - strSelite.Length - 1).Trim
+                            strTarkenne = strTap.Substring(18, strUlosRivit(intI + 1).Length - 18 - strSummaTeksti.Length - 1).Trim
                             intA2 = fe_cposr(strTarkenne, " ")
                             strTarkenne = strTarkenne.Substring(0, intA2).Trim
                         End If
@@ -638,7 +638,7 @@ Partial Public Class frmVerkkotiliote
                         ElseIf intRivit <> 3 Then
                             strTarkenne = ilmanRivinvaihtoja(strUlosRivit(intI + 4))
                         Else
-                            strTarkenne = strTap.Substring(18, strUlosRivit(intI + 1).Length - 18 - strSelite.Length - 1).Trim
+                            strTarkenne = strTap.Substring(18, strUlosRivit(intI + 1).Length - 18 - strSummaTeksti.Length - 1).Trim
                             intA3 = fe_cposr(strTarkenne, " ")
                             strTarkenne = strTarkenne.Substring(0, intA3).Trim
                         End If
@@ -652,7 +652,7 @@ Partial Public Class frmVerkkotiliote
                         ' tulk_danske_pdf_tyyppi3 uses the third.
                         strTarkenne = ilmanRivinvaihtoja(strUlosRivit(intI + 1))
                     Else
-                        strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSelite.Length - 1).Trim
+                        strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSummaTeksti.Length - 1).Trim
                         intA4 = fe_cposr(strTarkenne, " ")
                         strTarkenne = strTarkenne.Substring(0, intA4).Trim
                     End If
@@ -662,7 +662,7 @@ Partial Public Class frmVerkkotiliote
                         If intRivit <> 3 Then
                             strTarkenne = ilmanRivinvaihtoja(strUlosRivit(intI + 4))
                         Else
-                            strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSelite.Length - 1).Trim
+                            strTarkenne = strTap.Substring(18, strTap.Length - 18 - strSummaTeksti.Length - 1).Trim
                             intA5 = fe_cposr(strTarkenne, " ")
                             strTarkenne = strTarkenne.Substring(0, intA5).Trim
                         End If

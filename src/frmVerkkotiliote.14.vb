@@ -16,12 +16,12 @@ Partial Public Class frmVerkkotiliote
         Dim viiva_pit As Integer
         Dim taulu() As String
         Dim taulu2() As String
-        Dim viesti_sslpit As Integer
+        Dim lohkon_pit As Integer
         Dim apustr, apustr2, apustr3 As String
         Dim ii As Integer
         Dim jj As Integer
         Dim uusipvm As String
-        Dim varattu1, varattu2 As String
+        Dim summastr, varattu2 As String
         Dim jrno As Long
 
         ' A final line break is dropped first, so the last line is never an empty one. Splitting
@@ -33,7 +33,7 @@ Partial Public Class frmVerkkotiliote
         Do Until jrno >= UBound(rivit)
             ncut = (jrno + 2)
             If ncut >= UBound(rivit) Then
-                viesti_sslpit = UBound(rivit) - jrno + 1
+                lohkon_pit = UBound(rivit) - jrno + 1
             Else
                 ' Ten trailing spaces keep Substring(2,1), (5,1) and (10,1) in range on short or
                 ' empty lines. A date line is recognised by dots at index 2 and 5.
@@ -61,8 +61,8 @@ Partial Public Class frmVerkkotiliote
                 ' Block length runs from the date line to the line before the next date or footer.
                 ' For example, jrno 10 and ncut 14 give 4. At the last line one is added so that
                 ' line is included.
-                viesti_sslpit = ncut - jrno
-                If ncut = UBound(rivit) Then viesti_sslpit = viesti_sslpit + 1
+                lohkon_pit = ncut - jrno
+                If ncut = UBound(rivit) Then lohkon_pit = lohkon_pit + 1
             End If
 CLN1:
             varapvm = rivit(jrno)
@@ -91,16 +91,16 @@ CLN1:
                         tsno = jrno
                         ' Move to the block's last line. Its next-to-last space-separated token is
                         ' the amount.
-                        jrno = jrno + viesti_sslpit - 1
+                        jrno = jrno + lohkon_pit - 1
 
                         varapvm = rivit(jrno)
-                        varattu1 = ""
+                        summastr = ""
                         viesti1 = ""
 
                         taulu = varapvm.Split(" ")
                         If UBound(taulu) >= 1 Then
                             varattu2 = taulu(UBound(taulu))
-                            varattu1 = taulu(UBound(taulu) - 1)
+                            summastr = taulu(UBound(taulu) - 1)
                             If UBound(taulu) >= 1 Then
                                 ' In ylipvm mode the first token of that line is left out of the
                                 ' message.
@@ -145,7 +145,7 @@ CLN1:
 
                         ' A minus sign puts the selected account on the credit side, otherwise on
                         ' the debit side. The other side gets "????".
-                        If varattu1.Contains("-") Then
+                        If summastr.Contains("-") Then
                             credtilno = txtTili.Text
                             debtilno = "????"
                         Else
@@ -154,25 +154,25 @@ CLN1:
                         End If
 
                         ' The sign is stripped only after the side has been chosen.
-                        varattu1 = yhteiset.fe_KorvaaMerkki(varattu1, "-", "")
-                        varattu1 = yhteiset.fe_KorvaaMerkki(varattu1, "+", "")
+                        summastr = yhteiset.fe_KorvaaMerkki(summastr, "-", "")
+                        summastr = yhteiset.fe_KorvaaMerkki(summastr, "+", "")
 
-                        varattu1 = yhteiset.Summana(varattu1)
+                        summastr = yhteiset.Summana(summastr)
 
-                        grd.Rows.Add(txtTosno.Text, lastp, txtLaji.Text, txtKustP.Text, txtLsno.Text, viesti1, viesti2, debtilno, credtilno, varattu1)
+                        grd.Rows.Add(txtTosno.Text, lastp, txtLaji.Text, txtKustP.Text, txtLsno.Text, viesti1, viesti2, debtilno, credtilno, summastr)
 
                     Else
                         taulu2 = varapvm.Split(" ")
                         lastp = taulu2(0)
                         ' Three-line block: if the date line holds only the date, the amount and
                         ' message come from the block's last line.
-                        If viesti_sslpit - 1 = 2 Then
+                        If lohkon_pit - 1 = 2 Then
                             If UBound(taulu2) = 0 Then
-                                jrno = jrno + viesti_sslpit - 1
+                                jrno = jrno + lohkon_pit - 1
                                 varapvm = rivit(jrno)
                                 taulu2 = varapvm.Split(" ")
                             End If
-                            If UBound(taulu2) >= 1 Then varattu1 = taulu2(UBound(taulu2) - 1) Else varattu1 = ""
+                            If UBound(taulu2) >= 1 Then summastr = taulu2(UBound(taulu2) - 1) Else summastr = ""
                             viesti1 = ""
                             For jj = 1 To UBound(taulu2) - 2
                                 viesti1 = viesti1 & " " & taulu2(jj)
@@ -182,7 +182,7 @@ CLN1:
                         Else
                             ' Longer block: the message comes from three lines below the date
                             ' line, and viiva_pit keeps the block's last line for the amount.
-                            viiva_pit = jrno + viesti_sslpit - 1
+                            viiva_pit = jrno + lohkon_pit - 1
                             jrno = jrno + 3
                             viesti1 = rivit(jrno)
                             If UBound(taulu2) = 0 Then
@@ -190,10 +190,10 @@ CLN1:
                                 varapvm = rivit(jrno)
                                 taulu2 = varapvm.Split(" ")
                             End If
-                            If UBound(taulu2) >= 1 Then varattu1 = taulu2(UBound(taulu2) - 1) Else varattu1 = ""
+                            If UBound(taulu2) >= 1 Then summastr = taulu2(UBound(taulu2) - 1) Else summastr = ""
                         End If
 
-                        If varattu1.Contains("-") Then
+                        If summastr.Contains("-") Then
                             credtilno = txtTili.Text
                             debtilno = "????"
                         Else
@@ -201,12 +201,12 @@ CLN1:
                             credtilno = "????"
                         End If
 
-                        varattu1 = yhteiset.fe_KorvaaMerkki(varattu1, "-", "")
-                        varattu1 = yhteiset.fe_KorvaaMerkki(varattu1, "+", "")
+                        summastr = yhteiset.fe_KorvaaMerkki(summastr, "-", "")
+                        summastr = yhteiset.fe_KorvaaMerkki(summastr, "+", "")
 
-                        varattu1 = yhteiset.Summana(varattu1)
+                        summastr = yhteiset.Summana(summastr)
 
-                        grd.Rows.Add(txtTosno.Text, lastp, txtLaji.Text, txtKustP.Text, txtLsno.Text, viesti1, viesti2, debtilno, credtilno, varattu1)
+                        grd.Rows.Add(txtTosno.Text, lastp, txtLaji.Text, txtKustP.Text, txtLsno.Text, viesti1, viesti2, debtilno, credtilno, summastr)
 
                     End If
                 End If
@@ -241,7 +241,7 @@ CLN2:
             ' this method.
             If seurrivi.Trim.Length > 2 AndAlso (seurrivi.Trim.Substring(seurrivi.Trim.Length - 3, 1) = ",") And (seurrivi.Substring(2, 1) = ".") And (seurrivi.Substring(5, 1) = ".") Then
                 jrno = ncut
-                viesti_sslpit = 1
+                lohkon_pit = 1
                 ncut += 1
                 If ncut <= UBound(rivit) Then seurrivi = rivit(ncut) & "          " Else seurrivi = "          "
                 ylipvm = True
