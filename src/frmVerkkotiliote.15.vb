@@ -14,16 +14,16 @@ Partial Public Class frmVerkkotiliote
         Dim tili, vtili As String
         Dim teksti As String
         Dim rivi As String
-        Dim selite As String
+        Dim pvm As String
         Dim lisaaselitteita() As String
         Dim lisaselite As String
         Dim lisaselite2 As String = ""
         Dim korjaus As Boolean
         Dim summa As String
-        Dim katko As String
+        Dim saldo As String
 
-        Dim tositenro As Int32
-        Dim koko As Int32
+        Dim rivimaara As Int32
+        Dim seuraavaAlku As Int32
 
         '¡ = (alt+161)
         ' A final line break is dropped first, so the last row is never an empty one.
@@ -98,36 +98,36 @@ Partial Public Class frmVerkkotiliote
         korjaus = False
         Do While i < UBound(rivit)
             '2) seuraava rivi
-            koko = i + 2
+            seuraavaAlku = i + 2
 
-            If koko >= UBound(rivit) Then
+            If seuraavaAlku >= UBound(rivit) Then
                 ' Near the end of the data, the entry takes all remaining rows.
-                tositenro = UBound(rivit) - i + 1
+                rivimaara = UBound(rivit) - i + 1
             Else
                 ' The ten spaces of padding keep Substring(2,1), (5,1) and (10,1) from throwing on
                 ' short rows.
-                teksti = rivit(koko) & "          "
-                ' Moves koko forward until it finds the row that starts the next entry. That is a
+                teksti = rivit(seuraavaAlku) & "          "
+                ' Moves seuraavaAlku forward until it finds the row that starts the next entry. That is a
                 ' row with dots at positions 2 and 5 plus either a space at position 10 or at most
                 ' 10 trimmed characters. A page header row or the last row also ends the search.
                 ' And binds tighter than Or, so the length test only qualifies the position-10
-                ' test. Row koko + 1 and the characters of teksti are read only while koko is short
+                ' test. Row seuraavaAlku + 1 and the characters of teksti are read only while seuraavaAlku is short
                 ' of the last row.
-                While Not teksti.Contains("Tuloste Business Onlinesta") And Not teksti.StartsWith("Danske Bank Oyj") And koko < UBound(rivit) AndAlso Not rivit(koko + 1).StartsWith("Rekisteröity") AndAlso (Not teksti.Substring(2, 1) = "." Or Not teksti.Substring(5, 1) = "." Or Not teksti.Substring(10, 1) = " " And teksti.Trim.Length > 10)
-                    koko = koko + 1
-                    teksti = rivit(koko) & "          "
+                While Not teksti.Contains("Tuloste Business Onlinesta") And Not teksti.StartsWith("Danske Bank Oyj") And seuraavaAlku < UBound(rivit) AndAlso Not rivit(seuraavaAlku + 1).StartsWith("Rekisteröity") AndAlso (Not teksti.Substring(2, 1) = "." Or Not teksti.Substring(5, 1) = "." Or Not teksti.Substring(10, 1) = " " And teksti.Trim.Length > 10)
+                    seuraavaAlku = seuraavaAlku + 1
+                    teksti = rivit(seuraavaAlku) & "          "
                 End While
 
                 ' A header row ending in an amount bypasses Tulkinta and goes straight to the
                 ' checks.
-                If (teksti.Contains("Tuloste Business Onlinesta") Or teksti.StartsWith("Danske Bank Oyj") AndAlso rivit(koko + 1).StartsWith("Rekisteröity")) And teksti.Trim.Substring(teksti.Trim.Length - 3, 1) = "," Then
+                If (teksti.Contains("Tuloste Business Onlinesta") Or teksti.StartsWith("Danske Bank Oyj") AndAlso rivit(seuraavaAlku + 1).StartsWith("Rekisteröity")) And teksti.Trim.Substring(teksti.Trim.Length - 3, 1) = "," Then
                     GoTo Tarkistus
                 Else
-                    ' tositenro is the number of rows the entry spans: from row i up to, but not
+                    ' rivimaara is the number of rows the entry spans: from row i up to, but not
                     ' including, the next entry start.
-                    tositenro = koko - i
-                    If koko = UBound(rivit) Then
-                        tositenro = tositenro + 1
+                    rivimaara = seuraavaAlku - i
+                    If seuraavaAlku = UBound(rivit) Then
+                        rivimaara = rivimaara + 1
                     End If
                 End If
             End If
@@ -144,7 +144,7 @@ Tulkinta:
                     ' neither a date row nor a page header.
                     If korjaus Or (Not seuraava.Substring(2, 1) = "." Or Not seuraava.Substring(5, 1) = ".") And Not seuraava.Contains("Tuloste Business Onlinesta") And Not seuraava.StartsWith("Danske Bank Oyj") And (i + 2 > UBound(rivit) OrElse Not rivit(i + 2).StartsWith("Rekisteröity")) Then
                         'uso 2022: Jos aiempi aineistonrivi oli pelkkä päivämäärä, siirrytään läpivientiin
-                        selite = rivi.Substring(0, 10)
+                        pvm = rivi.Substring(0, 10)
                         lisaselite2 = ""
                         If Not korjaus Then
                             If rivi.Length > 11 Then
@@ -152,12 +152,11 @@ Tulkinta:
                             End If
                         End If
                         Dim knt As Int32
-                        Dim alkurivi As Int32 = i
                         Dim paivarivi As Int32 = i
 
                         'ohjataan kulkemaan aineisto rivit päivämäärän jälkeen..
 
-                        i = i + tositenro - 1
+                        i = i + rivimaara - 1
                         ' The last row of the entry carries the amount and balance as its two
                         ' final words.
                         rivi = rivit(i) 'summa ja saldo
@@ -168,8 +167,8 @@ Tulkinta:
                         lisaaselitteita = rivi.Split(" ")
 
                         If UBound(lisaaselitteita) >= 1 Then
-                            ' katko is the balance, and the word before it is the amount.
-                            katko = lisaaselitteita(UBound(lisaaselitteita))
+                            ' saldo is the balance, and the word before it is the amount.
+                            saldo = lisaaselitteita(UBound(lisaaselitteita))
                             summa = lisaaselitteita(UBound(lisaaselitteita) - 1)
                             If UBound(lisaaselitteita) >= 1 Then
                                 If korjaus Then
@@ -192,7 +191,7 @@ Tulkinta:
                         ' When the amount row has no other words, the row after the date row is
                         ' used instead.
                         If lisaselite = "" Then
-                            lisaselite = rivit(alkurivi + 1)
+                            lisaselite = rivit(paivarivi + 1)
                         End If
                         Dim paivaTeksti As String = rivit(paivarivi) & "          "
                         Dim toinenRivi As String = rivit(paivarivi + 1) & "          "
@@ -232,23 +231,23 @@ Tulkinta:
                         summa = yhteiset.Summana(summa)
 
                         'Joskus arvot ovat väärinpäin?!?
-                        If tositenro = 3 Then
+                        If rivimaara = 3 Then
                             'lisaselite ja lisaselite2 ovat eri päin
                             Dim apu As String = lisaselite
                             lisaselite = lisaselite2
                             lisaselite2 = apu
                         End If
-                        grd.Rows.Add(txtTosno.Text, selite, txtLaji.Text, txtKustP.Text, txtLsno.Text, lisaselite, lisaselite2, vtili, tili, summa)
+                        grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, lisaselite, lisaselite2, vtili, tili, summa)
                     Else
                         'Uso 2022: Numeroarvot, maksaja ja saaja vasta seuraavalla rivillä (kaikki?)
                         lisaaselitteita = rivi.Split(" ")
-                        selite = lisaaselitteita(0)
+                        pvm = lisaaselitteita(0)
                         ' Three-row entry: if the first row holds only the date, the words are
                         ' taken from the entry's last row.
-                        If tositenro - 1 = 2 Then
+                        If rivimaara - 1 = 2 Then
                             'Kun kyseisen rivin perässä ei ole summaa, siirrytään seuraavalle riville
                             If UBound(lisaaselitteita) = 0 Then
-                                i = i + tositenro - 1
+                                i = i + rivimaara - 1
                                 rivi = rivit(i)
                                 lisaaselitteita = rivi.Split(" ")
                             End If
@@ -265,7 +264,7 @@ Tulkinta:
                             ' Longer entries take the description from the third row after the
                             ' date row. When the date row has nothing else, the amount comes from
                             ' the entry's last row.
-                            Dim paluurivi As Int32 = i + tositenro - 1
+                            Dim paluurivi As Int32 = i + rivimaara - 1
                             i = i + 3
                             lisaselite = rivit(i)
                             If UBound(lisaaselitteita) = 0 Then
@@ -290,12 +289,12 @@ Tulkinta:
                         summa = fe_KorvaaMerkki(summa, "-", "")
                         summa = fe_KorvaaMerkki(summa, "+", "")
                         summa = yhteiset.Summana(summa)
-                        If tositenro = 3 Then
+                        If rivimaara = 3 Then
                             Dim apu As String = lisaselite
                             lisaselite = lisaselite2 'lisaselite ja lisaselite2 ovat eri päin
                             lisaselite2 = apu
                         End If
-                        grd.Rows.Add(txtTosno.Text, selite, txtLaji.Text, txtKustP.Text, txtLsno.Text, lisaselite, lisaselite2, vtili, tili, summa)
+                        grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, lisaselite, lisaselite2, vtili, tili, summa)
 
                     End If
                 End If
@@ -306,20 +305,20 @@ Tarkistus:
                 If i + 2 <= UBound(rivit) Then
                     If rivit(i + 1).Contains("Tuloste Business Onlinesta") Or rivit(i + 1).StartsWith("Danske Bank Oyj") And rivit(i + 2).StartsWith("Rekisteröity") Then
                         'Jos rivin jälkeen seuraa Danske:n tuloste, jumpataan sen yli
-                        koko = i + 2
-                        teksti = rivit(koko) & "          "
-                        If koko < UBound(rivit) Then
+                        seuraavaAlku = i + 2
+                        teksti = rivit(seuraavaAlku) & "          "
+                        If seuraavaAlku < UBound(rivit) Then
                             ' Skips a page header that follows the entry by advancing to the next
                             ' date row.
-                            While Not teksti.Contains("Tuloste Business Onlinesta") And Not teksti.StartsWith("Danske Bank Oyj") And Not rivit(koko + 1).StartsWith("Rekisteröity") And koko < UBound(rivit) And (Not teksti.Substring(2, 1) = "." Or Not teksti.Substring(5, 1) = ".")
-                                koko = koko + 1
-                                teksti = rivit(koko) & "          "
-                                If koko >= UBound(rivit) Then
+                            While Not teksti.Contains("Tuloste Business Onlinesta") And Not teksti.StartsWith("Danske Bank Oyj") And Not rivit(seuraavaAlku + 1).StartsWith("Rekisteröity") And seuraavaAlku < UBound(rivit) And (Not teksti.Substring(2, 1) = "." Or Not teksti.Substring(5, 1) = ".")
+                                seuraavaAlku = seuraavaAlku + 1
+                                teksti = rivit(seuraavaAlku) & "          "
+                                If seuraavaAlku >= UBound(rivit) Then
                                     Exit While
                                 End If
                             End While
                             'tätä ei ymmärrä enää maksaa mitenkään ja siirretään seuraavan erän alkuun
-                            i = koko - 1
+                            i = seuraavaAlku - 1
                         End If
                     End If
                 End If
@@ -331,10 +330,10 @@ Tarkistus:
             If teksti.Trim.Length > 3 AndAlso teksti.Trim.Substring(teksti.Trim.Length - 3, 1) = "," And teksti.Substring(2, 1) = "." And teksti.Substring(5, 1) = "." Then
                 'jos kyseessä ei pyritäkään tuomaan (pelkkää) maksuviitesumma, vaan että se olisi saaja-viite etc,
                 'pitää rivi hylätä ja jatkaa seuraavan rivin alkuun
-                i = koko
-                tositenro = 1
-                koko = koko + 1
-                teksti = rivit(koko) & "          "
+                i = seuraavaAlku
+                rivimaara = 1
+                seuraavaAlku = seuraavaAlku + 1
+                teksti = rivit(seuraavaAlku) & "          "
                 korjaus = True
                 GoTo Tulkinta
             Else

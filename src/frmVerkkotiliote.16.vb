@@ -21,7 +21,7 @@ Partial Public Class frmVerkkotiliote
         Dim Erapvm As String
         Dim j As Integer
         Dim Selite As String = ""
-        Dim Maara As String
+        Dim Kuvaus As String
         Dim Saldo As String
         Dim vTili As String
         Dim aTili As String
@@ -93,10 +93,10 @@ Kasittele:
                         i = i + tapahtumalkm - 1
                         rivi3 = rivit(i)
                         Summa = ""
-                        Maara = ""
+                        Kuvaus = ""
 
                         ' On the last line of the transaction, the final token goes to Saldo and
-                        ' is not used, and the token before it is the amount. The rest form Maara.
+                        ' is not used, and the token before it is the amount. The rest form Kuvaus.
                         ' With Lisa2 this is the date line itself (tapahtumalkm = 1), so token 0,
                         ' the date, is skipped.
                         rivit2 = rivi3.Split(" ")
@@ -108,28 +108,28 @@ Kasittele:
                             If UBound(rivit2) >= 1 Then
                                 If Lisa2 Then
                                     For j = 1 To UBound(rivit2) - 2
-                                        Maara = Maara + rivit2(j) + " "
+                                        Kuvaus = Kuvaus + rivit2(j) + " "
                                     Next
 
                                 Else
                                     For j = 0 To UBound(rivit2) - 2
-                                        Maara = Maara + rivit2(j) + " "
+                                        Kuvaus = Kuvaus + rivit2(j) + " "
                                     Next
 
                                 End If
 
                             End If
                         End If
-                        Maara = Maara.Trim
+                        Kuvaus = Kuvaus.Trim
                         ' With no tokens before the amount, the line after the date line is used.
-                        If Maara = "" Then Maara = rivit(j0 + 1)
+                        If Kuvaus = "" Then Kuvaus = rivit(j0 + 1)
                         Dim rivia As String = rivit(j0) + "          "
                         Dim rivib As String = rivit(j0 + 1) + "          "
                         Dim rivic As String = rivit(j0).Trim
                         ' For two consecutive date lines where the first does not end in an
-                        ' amount, Maara comes from three lines below. It comes from two lines
+                        ' amount, Kuvaus comes from three lines below. It comes from two lines
                         ' below when that line is itself a date line. A page marker three lines
-                        ' below leaves Maara unchanged.
+                        ' below leaves Kuvaus unchanged.
                         If rivia.Substring(2, 1) = "." And rivia.Substring(5, 1) = "." And
                         rivib.Substring(2, 1) = "." And rivib.Substring(5, 1) = "." And
                         rivic.Length > 3 Then
@@ -137,10 +137,10 @@ Kasittele:
                                 If Not rivit(j0 + 3).Contains("Tuloste Business Onlinesta") And
                             Not rivit(j0 + 3).StartsWith("Danske Bank Oyj") And
                             Not rivit(j0 + 4).StartsWith("Rekisteröity") Then
-                                    Maara = rivit(j0 + 3)
-                                    Dim rivid As String = Maara + "          "
+                                    Kuvaus = rivit(j0 + 3)
+                                    Dim rivid As String = Kuvaus + "          "
                                     If rivid.Substring(2, 1) = "." And rivid.Substring(5, 1) = "." Then
-                                        Maara = rivit(j0 + 2)
+                                        Kuvaus = rivit(j0 + 2)
 
                                     End If
 
@@ -163,16 +163,16 @@ Kasittele:
                         Summa = fe_KorvaaMerkki(Summa, "+", "")
                         Summa = Summana(Summa)
 
-                        ' For exactly three lines, Maara and Selite are swapped before the row is
+                        ' For exactly three lines, Kuvaus and Selite are swapped before the row is
                         ' added.
                         If tapahtumalkm = 3 Then
-                            Dim rivi5 As String = Maara
-                            Maara = Selite
+                            Dim rivi5 As String = Kuvaus
+                            Kuvaus = Selite
                             Selite = rivi5
                         End If
 
                         ' Argument order must match the grid's column order.
-                        Me.grd.Rows.Add(txtTosno.Text, Erapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, Maara, Selite, vTili, aTili, Summa)
+                        Me.grd.Rows.Add(txtTosno.Text, Erapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, Kuvaus, Selite, vTili, aTili, Summa)
 
                     Else
                         rivit2 = rivi3.Split(" ")
@@ -188,20 +188,20 @@ Kasittele:
                             End If
 
                             Summa = rivit2(UBound(rivit2) - 1)
-                            Maara = ""
+                            Kuvaus = ""
                             For j = 1 To UBound(rivit2) - 2
-                                Maara = Maara + " " + rivit2(j)
+                                Kuvaus = Kuvaus + " " + rivit2(j)
 
                             Next
-                            Maara = Maara.Trim
+                            Kuvaus = Kuvaus.Trim
                             Selite = ""
                         Else
                             Dim j0 As Integer = i + tapahtumalkm - 1
-                            ' Maara comes from three lines below the date line. If the date line
+                            ' Kuvaus comes from three lines below the date line. If the date line
                             ' holds only the date, i moves back to the last line of the
                             ' transaction for the amount.
                             i = i + 3
-                            Maara = rivit(i)
+                            Kuvaus = rivit(i)
 
                             If UBound(rivit2) = 0 Then
                                 i = j0
@@ -229,13 +229,13 @@ Kasittele:
 
 
                         If tapahtumalkm = 3 Then
-                            Dim rivi5 As String = Maara
-                            Maara = Selite
+                            Dim rivi5 As String = Kuvaus
+                            Kuvaus = Selite
                             Selite = rivi5
 
                         End If
 
-                        Me.grd.Rows.Add(txtTosno.Text, Erapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, Maara, Selite, vTili, aTili, Summa)
+                        Me.grd.Rows.Add(txtTosno.Text, Erapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, Kuvaus, Selite, vTili, aTili, Summa)
 
                     End If
                 End If
@@ -300,12 +300,12 @@ Seuraava:
         Dim i As Integer = 0
         Dim Erapvm As String
         Dim Selite As String
-        Dim Maara As String
+        Dim Muoto As String
         Dim Summa As String
         Dim vTili As String
         Dim Tili As String
         ' A transaction starts at a line of exactly six characters with dots at 2 and 5, and its
-        ' fields follow at fixed offsets. Example: a date at 10 gives Maara at 12, amount at 13,
+        ' fields follow at fixed offsets. Example: a date at 10 gives Muoto at 12, amount at 13,
         ' sign at 14 and Selite at 15.
         While i < UBound(rivit)
 
@@ -315,7 +315,7 @@ Seuraava:
                     Erapvm = rivit(i) + txtVuosi.Text
 
                     Selite = rivit(i + 5) 'nimi
-                    Maara = rivit(i + 2) 'muoto
+                    Muoto = rivit(i + 2) 'muoto
                     Summa = rivit(i + 3)
 
                     ' A lone "-" line means a negative amount. With Tili and vTili passed in that
@@ -331,8 +331,8 @@ Seuraava:
                     Summa = fe_KorvaaMerkki(Summa, " ", "")
                     Summa = fe_KorvaaMerkki(Summa, ".", "")
                     Summa = Summana(Summa)
-                    If Maara = "Palveluyhteenveto" Or Maara = "Palvelumaksut yhteensä" Then Selite = "Danske Bank Oyj"
-                    Me.grd.Rows.Add(txtTosno.Text, Erapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, Selite, Maara, Tili, vTili, Summa)
+                    If Muoto = "Palveluyhteenveto" Or Muoto = "Palvelumaksut yhteensä" Then Selite = "Danske Bank Oyj"
+                    Me.grd.Rows.Add(txtTosno.Text, Erapvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, Selite, Muoto, Tili, vTili, Summa)
                     ' Together with the i + 1 below, the next scan starts at offset 5, the Selite
                     ' line.
                     i = i + 4

@@ -12,7 +12,7 @@ Partial Public Class frmVerkkotiliote
     Public Sub tulk_danske_yksit_pdf_tyyppi2()
         Dim t() As String = txtLahdeAineisto.Text.Split(vbLf)
         Dim i As Long = 0
-        Dim korrtili As String
+        Dim maara As String
         Dim päivä As String
         Dim lisät As String = ""
         Dim kat, kat1 As String
@@ -139,7 +139,7 @@ flatLoppuun:
                             End If
                             ' Takes the next-to-last space-separated token as the amount, so the
                             ' line must have one more token after the amount.
-                            korrtili = osat(UBound(osat) - 1)
+                            maara = osat(UBound(osat) - 1)
                             lisät = ""
                         Else
 
@@ -150,20 +150,20 @@ flatLoppuun:
                                 kat = t(i)
                                 osat = kat.Split(" ")
                             End If
-                            korrtili = osat(UBound(osat) - 1)
+                            maara = osat(UBound(osat) - 1)
 
                         End If
-                        If korrtili.Contains("-") Then
+                        If maara.Contains("-") Then
                             krtili = txtTili.Text
                             debtili = "????"
                         Else
                             debtili = txtTili.Text
                             krtili = "????"
                         End If
-                        korrtili = fe_KorvaaMerkki(korrtili, "-", "")
-                        korrtili = fe_KorvaaMerkki(korrtili, "+", "")
-                        korrtili = Summana(korrtili)
-                        grd.Rows.Add(txtTosno.Text, päivä, txtLaji.Text, txtKustP.Text, txtLsno.Text, lnsno, lisät, debtili, krtili, korrtili)
+                        maara = fe_KorvaaMerkki(maara, "-", "")
+                        maara = fe_KorvaaMerkki(maara, "+", "")
+                        maara = Summana(maara)
+                        grd.Rows.Add(txtTosno.Text, päivä, txtLaji.Text, txtKustP.Text, txtLsno.Text, lnsno, lisät, debtili, krtili, maara)
 
                     End If
 
@@ -437,7 +437,7 @@ viittausRivi:
     Public Sub tulk_eurocard_csv()
 
         Dim t() As String = txtLahdeAineisto.Text.Split(vbLf)
-        Dim s(), s57, lnsno, krtili, debtili As String
+        Dim s(), s57, summa, krtili, debtili As String
         Dim i As Integer = 0
         Dim p, m, d As String
 
@@ -457,9 +457,9 @@ viittausRivi:
                     Val(d.Substring(0, 4)).ToString.Trim
                     p = s(3)
                     m = ""
-                    lnsno = s(14)
+                    summa = s(14)
 
-                    If lnsno.Contains("-") Then
+                    If summa.Contains("-") Then
                         ' "****" marks the card's own account and "????" the other side.
                         krtili = "****"
                         debtili = "????"
@@ -468,10 +468,10 @@ viittausRivi:
                         krtili = "????"
                     End If
 
-                    lnsno = fe_KorvaaMerkki(lnsno, "-", "")
-                    lnsno = Summana(lnsno)
+                    summa = fe_KorvaaMerkki(summa, "-", "")
+                    summa = Summana(summa)
 
-                    grd.Rows.Add(txtTosno.Text, d, txtLaji.Text, txtKustP.Text, txtLsno.Text, p, m, krtili, debtili, lnsno)
+                    grd.Rows.Add(txtTosno.Text, d, txtLaji.Text, txtKustP.Text, txtLsno.Text, p, m, krtili, debtili, summa)
 
                 End If
             End If
@@ -482,7 +482,7 @@ viittausRivi:
 #Region "tulk_eurocard_csv_muoto2 25.03.2020"
     Public Sub tulk_eurocard_csv_muoto2()
         Dim t() As String = txtLahdeAineisto.Text.Replace(vbCr, "").Split(vbLf)
-        Dim s(), s57, lnsno, krtili, debtili As String
+        Dim s(), s57, summa, krtili, debtili As String
         Dim i As Integer
 
         Dim m, d As String
@@ -498,9 +498,9 @@ viittausRivi:
                 If d.Length >= 8 And Val(d) <> 0 Then
                     maksaja = s(2)
                     m = ""
-                    lnsno = s(4)
+                    summa = s(4)
 
-                    If lnsno.Contains("-") Then
+                    If summa.Contains("-") Then
                         krtili = "****"
                         debtili = "????"
                     Else
@@ -508,10 +508,10 @@ viittausRivi:
                         krtili = "????"
                     End If
 
-                    lnsno = fe_KorvaaMerkki(lnsno, "-", "")
-                    lnsno = Summana(lnsno)
+                    summa = fe_KorvaaMerkki(summa, "-", "")
+                    summa = Summana(summa)
 
-                    grd.Rows.Add(txtTosno.Text, d, txtLaji.Text, txtKustP.Text, txtLsno.Text, maksaja, m, krtili, debtili, lnsno)
+                    grd.Rows.Add(txtTosno.Text, d, txtLaji.Text, txtKustP.Text, txtLsno.Text, maksaja, m, krtili, debtili, summa)
 
                 End If
             End If

@@ -7,9 +7,9 @@ Partial Public Class frmVerkkotiliote
 
         Dim tied As String = txtLahdeAineisto.Text
         Dim rivit() As String = tied.Split(vbLf)
-        Dim t_sel, rivi, rivi2, rivi3 As String
+        Dim pvm, rivi, rivi2, rivi3 As String
 
-        t_sel = ""
+        pvm = ""
 
         Dim yhteensä As Double = 0
         Dim i As Integer = 0
@@ -26,7 +26,7 @@ Partial Public Class frmVerkkotiliote
                 ' The line ends in a DDMMYY date, so "150324" becomes "15.03.2024", always in the
                 ' 2000s.
                 Dim pvm_2 As String = rivi.Trim.Substring(rivi.Length - 6, 6)
-                t_sel = pvm_2.Substring(0, 2) + "." + pvm_2.Substring(2, 2) + "." + CStr(2000 + Val(pvm_2.Substring(4, 2)))
+                pvm = pvm_2.Substring(0, 2) + "." + pvm_2.Substring(2, 2) + "." + CStr(2000 + Val(pvm_2.Substring(4, 2)))
 
             End If
 
@@ -44,11 +44,11 @@ Partial Public Class frmVerkkotiliote
                             rivi3 = rivi.Substring(39, 25).Trim
                             Dim rivi4 = rivi.Substring(rivi.Length - 10, 10)
 
-                            Dim selvite As String = "????"
-                            Dim määrä As String = "****"
+                            Dim debtili As String = "????"
+                            Dim krtili As String = "****"
                             yhteensä += EuroYht.fe_yleisVal(rivi4)
 
-                            grd.Rows.Add(txtTosno.Text, t_sel, txtLaji.Text, txtKustP.Text, txtLsno.Text, rivi2, rivi3, selvite, määrä, CStr(rivi4))
+                            grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, rivi2, rivi3, debtili, krtili, rivi4)
 
                         End If
                     End If
@@ -63,7 +63,7 @@ Partial Public Class frmVerkkotiliote
 
         ' The closing row puts "****" in debit and the account from txtTili in credit. Its amount
         ' is the unrounded sum formatted by the current culture.
-        grd.Rows.Add(txtTosno.Text, t_sel, txtLaji.Text, txtKustP.Text, txtLsno.Text, "Nordea Business Card", "", "****", txtTili.Text, yhteensä.ToString)
+        grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, "Nordea Business Card", "", "****", txtTili.Text, yhteensä.ToString)
 
 
     End Sub
@@ -72,9 +72,9 @@ Partial Public Class frmVerkkotiliote
 
         Dim tied As String = txtLahdeAineisto.Text
         Dim rivit() As String = tied.Split(vbLf)
-        Dim t_sel, rivi, rivi2, rivi3 As String
+        Dim pvm, rivi, rivi2, rivi3 As String
 
-        t_sel = ""
+        pvm = ""
 
         Dim yhteensä As Double = 0
         Dim i As Integer = 0
@@ -95,7 +95,7 @@ Partial Public Class frmVerkkotiliote
                     ' whichever year that is.
                     Dim mj As Integer = InStrRev(rivi, ".", InStrRev(rivi, " "))
 
-                    t_sel = rivi.Substring(mj).Substring(0, 5)
+                    pvm = rivi.Substring(mj).Substring(0, 5)
 
                     Dim kaa As Integer = mj - 1
                     Dim vara As String = rivi.Substring(kaa, 1)
@@ -104,7 +104,7 @@ Partial Public Class frmVerkkotiliote
                     ' below index 2.
                     Do While kaa > 2 And Not vara = " "
 
-                        t_sel = vara + t_sel
+                        pvm = vara + pvm
 
                         kaa -= 1
                         vara = rivi.Substring(kaa, 1)
@@ -112,35 +112,34 @@ Partial Public Class frmVerkkotiliote
 
                     ' The description is the line just before the next transaction line or the
                     ' "LASKU YHTEENSÄ" line. At the end of the text it is the last line.
-                    Dim porautus As Integer = i + 1
-                    Dim mutrjono As String = yhteiset.ilmanRivinvaihtoja(rivit(porautus))
+                    Dim seuraava As Integer = i + 1
+                    Dim seuraavaRivi As String = yhteiset.ilmanRivinvaihtoja(rivit(seuraava))
 
                     ' And binds tighter than Or, so the scan stops at either a transaction line or
                     ' the total line.
-                    Do While porautus < UBound(rivit) And Not (mutrjono.Length > 3 AndAlso mutrjono.Substring(mutrjono.Length - 3, 1) = "," And mutrjono.Contains("/ ") Or mutrjono.StartsWith("LASKU YHTEENSÄ"))
-                        porautus += 1
-                        mutrjono = yhteiset.ilmanRivinvaihtoja(rivit(porautus))
+                    Do While seuraava < UBound(rivit) And Not (seuraavaRivi.Length > 3 AndAlso seuraavaRivi.Substring(seuraavaRivi.Length - 3, 1) = "," And seuraavaRivi.Contains("/ ") Or seuraavaRivi.StartsWith("LASKU YHTEENSÄ"))
+                        seuraava += 1
+                        seuraavaRivi = yhteiset.ilmanRivinvaihtoja(rivit(seuraava))
                     Loop
 
 
                     Dim rivi_2 As String
-                    If porautus = UBound(rivit) Then
-                        rivi_2 = rivit(porautus)
+                    If seuraava = UBound(rivit) Then
+                        rivi_2 = rivit(seuraava)
                     Else
-                        rivi_2 = rivit(porautus - 1)
+                        rivi_2 = rivit(seuraava - 1)
                     End If
 
-                    Dim rivi_3 As String = rivi
-                    Dim rivilajittelu As String() = rivi_3.Split(" ")
+                    Dim sanat As String() = rivi.Split(" ")
                     ' The amount is the last space-separated token of the transaction line.
-                    Dim rivi_4 As String = rivilajittelu(UBound(rivilajittelu))
+                    Dim summa As String = sanat(UBound(sanat))
 
-                    Dim selvite As String = "????"
-                    Dim määrä As String = "****"
+                    Dim debtili As String = "????"
+                    Dim krtili As String = "****"
 
-                    grd.Rows.Add(txtTosno.Text, t_sel, txtLaji.Text, txtKustP.Text, txtLsno.Text, rivi_2, rivi3, selvite, määrä, rivi_4)
+                    grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, rivi_2, rivi3, debtili, krtili, summa)
 
-                    yhteensä += EuroYht.fe_yleisVal(rivi_4)
+                    yhteensä += EuroYht.fe_yleisVal(summa)
 
                 End If
 
@@ -150,7 +149,7 @@ Partial Public Class frmVerkkotiliote
 
         Loop
 
-        grd.Rows.Add(txtTosno.Text, t_sel, txtLaji.Text, txtKustP.Text, txtLsno.Text, "Nordea Business Card", "", "****", txtTili.Text, yhteensä.ToString)
+        grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, "Nordea Business Card", "", "****", txtTili.Text, yhteensä.ToString)
 
     End Sub
 
@@ -168,33 +167,33 @@ Partial Public Class frmVerkkotiliote
         Do Until i < 1
 
             rivi = rivit(i)
-            Dim rivilajittelu As String()
+            Dim kentat As String()
 
             If rivi.Length > 5 Then
 
                 ' Tab-separated text is tried first, and fewer than three fields falls back to
                 ' commas.
-                rivilajittelu = rivi.Split(vbTab)
+                kentat = rivi.Split(vbTab)
 
-                If UBound(rivilajittelu) < 2 Then
-                    rivilajittelu = rivi.Split(",")
+                If UBound(kentat) < 2 Then
+                    kentat = rivi.Split(",")
                 End If
 
                 ' Fields are quoted, and Substring(1, Length - 2) drops the quotes. The date is
                 ' M/D/Y and becomes D.M.Y, e.g. "3/15/2024" gives "15.3.2024".
-                Dim pvv_rv As String = rivilajittelu(0).Substring(1, rivilajittelu(0).Length - 2)
-                Dim pvastalyt() As String = pvv_rv.Split("/")
+                Dim pvmteksti As String = kentat(0).Substring(1, kentat(0).Length - 2)
+                Dim pvmosat() As String = pvmteksti.Split("/")
                 Dim pv, kk, vv As String
-                pv = pvastalyt(1)
-                kk = pvastalyt(0)
-                vv = pvastalyt(2)
+                pv = pvmosat(1)
+                kk = pvmosat(0)
+                vv = pvmosat(2)
 
                 Dim pvm As String = pv & "." & kk & "." & vv
-                Dim asiakas As String = rivilajittelu(3).Substring(1, rivilajittelu(3).Length - 2)
+                Dim asiakas As String = kentat(3).Substring(1, kentat(3).Length - 2)
 
-                Dim määrä As String = ""
+                Dim lisaselite As String = ""
                 Dim maara As String
-                Select Case rivilajittelu(4).Substring(1, rivilajittelu(4).Length - 2)
+                Select Case kentat(4).Substring(1, kentat(4).Length - 2)
 
                     ' "ei" marks types that produce no row.
                     Case "Charge From Credit Card"
@@ -207,24 +206,24 @@ Partial Public Class frmVerkkotiliote
                         maara = "ei"
                     Case Else
 
-                        Dim valiuutinen As String = rivilajittelu(6).Substring(1, rivilajittelu(6).Length - 2)
+                        Dim valuutta As String = kentat(6).Substring(1, kentat(6).Length - 2)
 
-                        If valiuutinen = "EUR" Then
+                        If valuutta = "EUR" Then
 
-                            maara = rivilajittelu(7).Substring(1, rivilajittelu(7).Length - 2)
+                            maara = kentat(7).Substring(1, kentat(7).Length - 2)
 
                         Else
 
                             ' Non-euro amounts are booked as zero with their sign kept. The
                             ' currency and original amount go to the reference column.
-                            If rivilajittelu(7).Substring(1, rivilajittelu(7).Length - 2).Contains("-") Then
+                            If kentat(7).Substring(1, kentat(7).Length - 2).Contains("-") Then
                                 maara = "-0,00"
                             Else
                                 maara = "0,00"
                             End If
 
-                            määrä = rivilajittelu(6).Substring(1, rivilajittelu(6).Length - 2) & " " &
-                                    rivilajittelu(7).Substring(1, rivilajittelu(7).Length - 2)
+                            lisaselite = kentat(6).Substring(1, kentat(6).Length - 2) & " " &
+                                    kentat(7).Substring(1, kentat(7).Length - 2)
 
                         End If
 
@@ -233,22 +232,22 @@ Partial Public Class frmVerkkotiliote
 
                 If Not maara = "ei" Then
 
-                    Dim selvite As String
-                    Dim määrä_2 As String
+                    Dim debtili As String
+                    Dim krtili As String
 
                     ' A negative amount puts "****" in debit and "????" in credit. The amount
                     ' itself is written without a sign.
                     If maara.Contains("-") Then
-                        selvite = "****"
-                        määrä_2 = "????"
+                        debtili = "****"
+                        krtili = "????"
                     Else
-                        määrä_2 = "****"
-                        selvite = "????"
+                        krtili = "****"
+                        debtili = "????"
                     End If
 
                     maara = yhteiset.fe_KorvaaMerkki(maara, "-", "")
                     maara = yhteiset.Summana(maara)
-                    grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, asiakas, määrä, selvite, määrä_2, maara)
+                    grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, asiakas, lisaselite, debtili, krtili, maara)
 
                 End If
 
@@ -273,33 +272,33 @@ Partial Public Class frmVerkkotiliote
         For luku = 1 To UBound(rivit)
 
             rivi = rivit(luku)
-            Dim rivilajittelu As String()
+            Dim kentat As String()
 
             If rivi.Length > 5 Then
 
-                rivilajittelu = rivi.Split(vbTab)
+                kentat = rivi.Split(vbTab)
 
-                If UBound(rivilajittelu) < 2 Then
+                If UBound(kentat) < 2 Then
                     ' Semicolons are the fallback. Only the type field is stripped of its first
                     ' and last character, and the other fields are used as they stand. The date is
                     ' split on slashes, month first.
-                    rivilajittelu = rivi.Split(";")
+                    kentat = rivi.Split(";")
                 End If
 
-                Dim pvv_rv As String = rivilajittelu(0)
-                Dim pvastalyt() As String = pvv_rv.Split("/")
+                Dim pvmteksti As String = kentat(0)
+                Dim pvmosat() As String = pvmteksti.Split("/")
                 Dim pv, kk, vv As String
-                pv = pvastalyt(1)
-                kk = pvastalyt(0)
-                vv = pvastalyt(2)
+                pv = pvmosat(1)
+                kk = pvmosat(0)
+                vv = pvmosat(2)
 
                 Dim pvm As String = pv & "." & kk & "." & vv
-                Dim selvite As String = rivilajittelu(3)
+                Dim selvite As String = kentat(3)
 
-                Dim määrä As String = ""
+                Dim lisaselite As String = ""
                 Dim maara As String
 
-                Select Case rivilajittelu(4).Substring(1, rivilajittelu(4).Length - 2)
+                Select Case kentat(4).Substring(1, kentat(4).Length - 2)
 
                     Case "Charge From Credit Card"
                         maara = "ei"
@@ -311,23 +310,23 @@ Partial Public Class frmVerkkotiliote
                         maara = "ei"
                     Case Else
 
-                        Dim valijuutinen As String = rivilajittelu(6)
+                        Dim valuutta As String = kentat(6)
 
-                        If valijuutinen = "EUR" Then
+                        If valuutta = "EUR" Then
 
                             ' A euro line yields up to three rows: gross from field 7, net from
                             ' field 9 and fees from field 8.
                             selvite = "PayPal bruttomyynti"
-                            määrä = rivilajittelu(3)
-                            maara = rivilajittelu(7)
+                            lisaselite = kentat(3)
+                            maara = kentat(7)
 
-                            Dim määrä_m, määrä_v As String
+                            Dim debtili, krtili As String
                             If maara.Contains("-") Then
-                                määrä_m = "????"
-                                määrä_v = "****"
+                                debtili = "????"
+                                krtili = "****"
                             Else
-                                määrä_v = "????"
-                                määrä_m = "****"
+                                krtili = "????"
+                                debtili = "****"
                             End If
 
                             maara = yhteiset.fe_KorvaaMerkki(maara, "-", "")
@@ -337,22 +336,22 @@ Partial Public Class frmVerkkotiliote
                             ' Format uses the current culture's decimal separator.
                             If Not EuroYht.fe_yleisVal(maara) = 0 Then
 
-                                grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, selvite, määrä, määrä_m, määrä_v, maara)
+                                grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, selvite, lisaselite, debtili, krtili, maara)
 
                             End If
 
                             selvite = "PayPal nettomyynti"
-                            määrä = rivilajittelu(3)
-                            maara = rivilajittelu(9)
+                            lisaselite = kentat(3)
+                            maara = kentat(9)
 
                             ' For the same sign, the net row places the placeholders the opposite
                             ' way to the gross and fee rows.
                             If maara.Contains("-") Then
-                                määrä_m = "****"
-                                määrä_v = "????"
+                                debtili = "****"
+                                krtili = "????"
                             Else
-                                määrä_v = "****"
-                                määrä_m = "????"
+                                krtili = "****"
+                                debtili = "????"
                             End If
 
                             maara = yhteiset.fe_KorvaaMerkki(maara, "-", "")
@@ -360,20 +359,20 @@ Partial Public Class frmVerkkotiliote
 
                             If Not EuroYht.fe_yleisVal(maara) = 0 Then
 
-                                grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, selvite, määrä, määrä_m, määrä_v, maara)
+                                grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, selvite, lisaselite, debtili, krtili, maara)
 
                             End If
 
 
                             selvite = "PayPal kulut"
-                            määrä = rivilajittelu(3)
-                            maara = rivilajittelu(8)
+                            lisaselite = kentat(3)
+                            maara = kentat(8)
                             If maara.Contains("-") Then
-                                määrä_m = "????"
-                                määrä_v = "****"
+                                debtili = "????"
+                                krtili = "****"
                             Else
-                                määrä_v = "????"
-                                määrä_m = "****"
+                                krtili = "????"
+                                debtili = "****"
                             End If
 
                             maara = yhteiset.fe_KorvaaMerkki(maara, "-", "")
@@ -381,19 +380,19 @@ Partial Public Class frmVerkkotiliote
 
                             If Not EuroYht.fe_yleisVal(maara) = 0 Then
 
-                                grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, selvite, määrä, määrä_m, määrä_v, maara)
+                                grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, selvite, lisaselite, debtili, krtili, maara)
 
                             End If
 
                         Else
-                            If rivilajittelu(7).Contains("-") Then
+                            If kentat(7).Contains("-") Then
                                 maara = "-0,00"
                             Else
                                 maara = "0,00"
                             End If
 
-                            määrä = rivilajittelu(6) & " " &
-                                    rivilajittelu(7)
+                            lisaselite = kentat(6) & " " &
+                                    kentat(7)
 
                         End If
 
@@ -417,31 +416,31 @@ Partial Public Class frmVerkkotiliote
         Do Until i < 1
 
             rivi = rivit(i)
-            Dim rivilajittelu As String()
+            Dim kentat As String()
 
             If rivi.Length > 5 Then
 
-                rivilajittelu = rivi.Split(vbTab)
+                kentat = rivi.Split(vbTab)
 
-                If UBound(rivilajittelu) < 2 Then
-                    rivilajittelu = rivi.Split(",")
+                If UBound(kentat) < 2 Then
+                    kentat = rivi.Split(",")
                 End If
 
-                Dim pvv_rv As String = rivilajittelu(0).Substring(1, rivilajittelu(0).Length - 2)
-                Dim pvastalyt() As String = pvv_rv.Split("/")
+                Dim pvmteksti As String = kentat(0).Substring(1, kentat(0).Length - 2)
+                Dim pvmosat() As String = pvmteksti.Split("/")
                 Dim pv, kk, vv As String
-                pv = pvastalyt(1)
-                kk = pvastalyt(0)
-                vv = pvastalyt(2)
+                pv = pvmosat(1)
+                kk = pvmosat(0)
+                vv = pvmosat(2)
 
                 Dim pvm As String = pv & "." & kk & "." & vv
-                Dim asiakas As String = rivilajittelu(3).Substring(1, rivilajittelu(3).Length - 2)
+                Dim asiakas As String = kentat(3).Substring(1, kentat(3).Length - 2)
 
-                Dim määrä As String = ""
+                Dim lisaselite As String = ""
                 Dim maara As String
-                Dim valiuutinen As Boolean = False
+                Dim valuutanvaihto As Boolean = False
 
-                Select Case rivilajittelu(4).Substring(1, rivilajittelu(4).Length - 2)
+                Select Case kentat(4).Substring(1, kentat(4).Length - 2)
 
                     Case "Charge From Credit Card"
                         maara = "ei"
@@ -450,34 +449,34 @@ Partial Public Class frmVerkkotiliote
                     Case "Currency Conversion"
 
                         ' In this layout the currency is field 7 and the amount field 10.
-                        If rivilajittelu(7).Substring(1, rivilajittelu(7).Length - 2) = "EUR" Then
-                            maara = rivilajittelu(10).Substring(1, rivilajittelu(10).Length - 2)
+                        If kentat(7).Substring(1, kentat(7).Length - 2) = "EUR" Then
+                            maara = kentat(10).Substring(1, kentat(10).Length - 2)
                         End If
 
-                        valiuutinen = True
+                        valuutanvaihto = True
 
                     Case "Order"
                         maara = "ei"
                     Case Else
 
-                        Select Case rivilajittelu(7).Substring(1, rivilajittelu(7).Length - 2)
+                        Select Case kentat(7).Substring(1, kentat(7).Length - 2)
 
                             Case "EUR"
 
                                 'jos valuutta on euro niin otetaan summa
-                                maara = rivilajittelu(10).Substring(1, rivilajittelu(10).Length - 2)
+                                maara = kentat(10).Substring(1, kentat(10).Length - 2)
 
                             ' jos ei ole euro niin selite muodostuu valuutasta ja summasta
                             Case Else
 
-                                If rivilajittelu(10).Substring(1, rivilajittelu(10).Length - 2).Contains("-") Then
+                                If kentat(10).Substring(1, kentat(10).Length - 2).Contains("-") Then
                                     maara = "-0,00"
                                 Else
                                     maara = "0,00"
                                 End If
 
-                                määrä = rivilajittelu(7).Substring(1, rivilajittelu(7).Length - 2) & " " &
-                                    rivilajittelu(10).Substring(1, rivilajittelu(10).Length - 2)
+                                lisaselite = kentat(7).Substring(1, kentat(7).Length - 2) & " " &
+                                    kentat(10).Substring(1, kentat(10).Length - 2)
 
                         End Select
 
@@ -487,24 +486,24 @@ Partial Public Class frmVerkkotiliote
 
                 If Not maara = "ei" Then
 
-                    Dim selvite As String
-                    Dim määrä_2 As String
+                    Dim debtili As String
+                    Dim krtili As String
 
                     If maara.Contains("-") Then
-                        selvite = "****"
-                        määrä_2 = "????"
+                        debtili = "****"
+                        krtili = "????"
                     Else
-                        määrä_2 = "****"
-                        selvite = "????"
+                        krtili = "****"
+                        debtili = "????"
                     End If
 
                     maara = yhteiset.fe_KorvaaMerkki(maara, "-", "")
                     maara = yhteiset.Summana(maara)
 
-                    ' Conversion rows set valiuutinen and are never added, though their amount is
+                    ' Conversion rows set valuutanvaihto and are never added, though their amount is
                     ' still read.
-                    If Not valiuutinen Then
-                        grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, asiakas, määrä, selvite, määrä_2, maara)
+                    If Not valuutanvaihto Then
+                        grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, asiakas, lisaselite, debtili, krtili, maara)
                     End If
 
                 End If
@@ -551,28 +550,28 @@ Partial Public Class frmVerkkotiliote
                       pvm.Substring(4, 2) & "." & pvm.Substring(0, 4)
 
                 Dim rivin_selite As String = If(s.selite, "")
-                Dim maara As String = ""
+                Dim lisaselite As String = ""
 
-                Dim selvite As String
+                Dim debtili As String
+                Dim krtili As String
                 Dim summa As String
-                Dim selvite_summa As String
 
                 ' A minus sign swaps the placeholders, and every minus is dropped from the amount.
                 If s.rivisumma.ToString.Contains("-") Then
-                    selvite = "****"
-                    summa = "????"
+                    debtili = "****"
+                    krtili = "????"
 
-                    selvite_summa = s.rivisumma.ToString.Replace("-", "")
+                    summa = s.rivisumma.ToString.Replace("-", "")
                 Else
-                    summa = "****"
-                    selvite = "????"
+                    krtili = "****"
+                    debtili = "????"
 
-                    selvite_summa = s.rivisumma.ToString
+                    summa = s.rivisumma.ToString
                 End If
 
-                selvite_summa = yhteiset.Summana(selvite_summa)
+                summa = yhteiset.Summana(summa)
 
-                grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, rivin_selite, maara, selvite, summa, selvite_summa)
+                grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, rivin_selite, lisaselite, debtili, krtili, summa)
 
             End If
 
@@ -685,17 +684,17 @@ Partial Public Class frmVerkkotiliote
                     selite_2 = selite_2.Substring(5).Trim
                 End If
 
-                Dim selvite As String
-                Dim määrä As String
+                Dim debtili As String
+                Dim krtili As String
 
                 ' A minus means money out, so the account in txtTili goes to the credit column.
                 ' Otherwise it goes to debit.
                 If summa.Contains("-") Then
-                    selvite = "????"
-                    määrä = txtTili.Text
+                    debtili = "????"
+                    krtili = txtTili.Text
                 Else
-                    määrä = "????"
-                    selvite = txtTili.Text
+                    krtili = "????"
+                    debtili = txtTili.Text
                 End If
 
                 ' Signs, spaces and thousand-separator dots are removed before formatting, e.g.
@@ -707,7 +706,7 @@ Partial Public Class frmVerkkotiliote
                 summa = yhteiset.Summana(summa)
 
                 grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite_1, selite_2,
-                             selvite, määrä, summa)
+                             debtili, krtili, summa)
 
             End If
 
