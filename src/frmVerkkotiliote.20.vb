@@ -5,36 +5,36 @@ Partial Public Class frmVerkkotiliote
 
     Public Sub tulk_nordea_hlo_tapmaal()
 
-        Dim tilioterivit, erittelyn_paarivit(), erittelyn_paarit() As String
-        Dim laskuri_e_1 As Int32
-        Dim aineistorivi_6 As String
+        Dim tilioterivit, erittelyn_paarivit(), kentat() As String
+        Dim laskuri As Int32
+        Dim aineistorivi As String
 
-        Dim euromaara, selitys, debvir, kredvir, paivays, tilinumero_1 As String
+        Dim euromaara, selitys, debvir, kredvir, paivays, tilinumero As String
         tilioterivit = txtLahdeAineisto.Text
 
         erittelyn_paarivit = tilioterivit.Split(Chr(10))
 
         ' Lines are read from last to first, so the grid gets them in reverse paste order. The
         ' text is split on LF only, and Trim removes any trailing CR.
-        For laskuri_e_1 = UBound(erittelyn_paarivit) To 0 Step -1
+        For laskuri = UBound(erittelyn_paarivit) To 0 Step -1
 
-            aineistorivi_6 = erittelyn_paarivit(laskuri_e_1).Trim
+            aineistorivi = erittelyn_paarivit(laskuri).Trim
 
-            If aineistorivi_6.Length >= 12 Then
-                paivays = aineistorivi_6.Substring(0, 10).Trim
+            If aineistorivi.Length >= 12 Then
+                paivays = aineistorivi.Substring(0, 10).Trim
 
-                selitys = aineistorivi_6.Substring(12, aineistorivi_6.Length - 12)
+                selitys = aineistorivi.Substring(12, aineistorivi.Length - 12)
 
                 selitys = fe_KorvaaMerkki(selitys, "  ", Chr(255))
 
                 ' Chr(255) serves as the field separator, so a real Chr(255) in the pasted text
                 ' would also split here. The first three fields are the account, the description
                 ' and the amount.
-                erittelyn_paarit = selitys.Split(Chr(255))
+                kentat = selitys.Split(Chr(255))
 
-                tilinumero_1 = erittelyn_paarit(0).Trim
-                selitys = erittelyn_paarit(1).Trim
-                euromaara = erittelyn_paarit(2).Trim
+                tilinumero = kentat(0).Trim
+                selitys = kentat(1).Trim
+                euromaara = kentat(2).Trim
 
 
                 ' A minus anywhere in the amount puts the form's account into debvir, otherwise
@@ -57,7 +57,7 @@ Partial Public Class frmVerkkotiliote
                 euromaara = fe_KorvaaMerkki(euromaara, ".", "")
                 euromaara = euromaara.Trim
 
-                grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, tilinumero_1, kredvir, debvir, euromaara})
+                grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, tilinumero, kredvir, debvir, euromaara})
 
             End If
 
@@ -67,23 +67,23 @@ Partial Public Class frmVerkkotiliote
 
     Public Sub tulk_alands_yr_tapmaal()
 
-        Dim tilioterivit, erittelyn_paarivit(), erittelyn_paarit() As String
-        Dim laskuri_e_1 As Int32
-        Dim aineistorivi_6 As String
+        Dim tilioterivit, erittelyn_paarivit(), kentat() As String
+        Dim laskuri As Int32
+        Dim aineistorivi As String
 
-        Dim euromaara, selitys, debvir, kredvir, paivays, tilinumero_1 As String
+        Dim euromaara, selitys, debvir, kredvir, paivays, tilinumero As String
         tilioterivit = txtLahdeAineisto.Text
 
         erittelyn_paarivit = tilioterivit.Split(Chr(10))
 
-        For laskuri_e_1 = UBound(erittelyn_paarivit) To 0 Step -1
+        For laskuri = UBound(erittelyn_paarivit) To 0 Step -1
 
-            aineistorivi_6 = erittelyn_paarivit(laskuri_e_1)
+            aineistorivi = erittelyn_paarivit(laskuri)
 
-            If aineistorivi_6.Length >= 10 Then
-                paivays = aineistorivi_6.Substring(0, 10).Trim
+            If aineistorivi.Length >= 10 Then
+                paivays = aineistorivi.Substring(0, 10).Trim
 
-                selitys = aineistorivi_6.Substring(10, aineistorivi_6.Length - 10).Trim
+                selitys = aineistorivi.Substring(10, aineistorivi.Length - 10).Trim
 
                 ' Longer runs are replaced first so a wide gap becomes a single separator.
                 ' Replacing two spaces first would turn six spaces into three separators with
@@ -93,13 +93,13 @@ Partial Public Class frmVerkkotiliote
                 selitys = fe_KorvaaMerkki(selitys, "    ", Chr(255))
                 selitys = fe_KorvaaMerkki(selitys, "  ", Chr(255))
 
-                erittelyn_paarit = selitys.Split(Chr(255))
+                kentat = selitys.Split(Chr(255))
 
                 ' In this format the amount comes first, then the account, then the description.
-                euromaara = erittelyn_paarit(0).Trim
+                euromaara = kentat(0).Trim
                 euromaara = SisainenTrim(euromaara)
-                tilinumero_1 = erittelyn_paarit(1).Trim
-                selitys = erittelyn_paarit(2).Trim
+                tilinumero = kentat(1).Trim
+                selitys = kentat(2).Trim
 
 
                 If euromaara.Contains("-") Then
@@ -119,7 +119,7 @@ Partial Public Class frmVerkkotiliote
                 euromaara = fe_KorvaaMerkki(euromaara, ".", "")
                 euromaara = euromaara.Trim
 
-                grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, tilinumero_1, kredvir, debvir, euromaara})
+                grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, tilinumero, kredvir, debvir, euromaara})
 
             End If
 
@@ -129,71 +129,71 @@ Partial Public Class frmVerkkotiliote
 
     Public Sub tulk_spankki_hlo_tapmaal()
         Dim tilioterivit, erittelyn_paarivit() As String
-        Dim laskuri_e_1 As Int32
+        Dim laskuri As Int32
 
         Dim euromaara, selitys, debvir, kredvir, paivays As String
-        Dim rivi_5, aineistorivi_6, tap_2, siirroscp As String
+        Dim rivi, aineistorivi, tap, siirroscp As String
         Dim taplisatty, siirroslisatty As Boolean
-        Dim eropos_3() As String
+        Dim kentat() As String
 
         tilioterivit = txtLahdeAineisto.Text
 
         erittelyn_paarivit = tilioterivit.Split(Chr(10))
 
-        For laskuri_e_1 = UBound(erittelyn_paarivit) To 0 Step -1
+        For laskuri = UBound(erittelyn_paarivit) To 0 Step -1
 
-            aineistorivi_6 = erittelyn_paarivit(laskuri_e_1)
+            aineistorivi = erittelyn_paarivit(laskuri)
 
-            If aineistorivi_6.Length >= 10 Then
+            If aineistorivi.Length >= 10 Then
 
-                rivi_5 = aineistorivi_6
+                rivi = aineistorivi
 
                 ' Longest runs first, for the same reason as in the other formats, so each gap
                 ' gives exactly one separator.
-                rivi_5 = fe_KorvaaMerkki(rivi_5, "      ", Chr(255))
-                rivi_5 = fe_KorvaaMerkki(rivi_5, "     ", Chr(255))
-                rivi_5 = fe_KorvaaMerkki(rivi_5, "    ", Chr(255))
-                rivi_5 = fe_KorvaaMerkki(rivi_5, "   ", Chr(255))
-                rivi_5 = fe_KorvaaMerkki(rivi_5, "  ", Chr(255))
+                rivi = fe_KorvaaMerkki(rivi, "      ", Chr(255))
+                rivi = fe_KorvaaMerkki(rivi, "     ", Chr(255))
+                rivi = fe_KorvaaMerkki(rivi, "    ", Chr(255))
+                rivi = fe_KorvaaMerkki(rivi, "   ", Chr(255))
+                rivi = fe_KorvaaMerkki(rivi, "  ", Chr(255))
 
                 taplisatty = False
                 siirroslisatty = False
 
                 ' Tab and asterisk are checked before tabs become separators. Each one adds a
                 ' field and shifts the transaction and counterparty indexes by one.
-                If rivi_5.Contains(Chr(9)) Then
+                If rivi.Contains(Chr(9)) Then
                     taplisatty = True
                 End If
 
-                If rivi_5.Contains("*") Then
+                If rivi.Contains("*") Then
                     siirroslisatty = True
                 End If
 
 
-                rivi_5 = fe_KorvaaMerkki(rivi_5, Chr(9), Chr(255))
+                rivi = fe_KorvaaMerkki(rivi, Chr(9), Chr(255))
 
-                eropos_3 = rivi_5.Split(Chr(255))
+                kentat = rivi.Split(Chr(255))
 
-                paivays = eropos_3(0).Trim
+                paivays = kentat(0).Trim
 
                 ' Lines whose first field is not a date, such as headings, add no row.
                 If fe_isdate(paivays) Then
-                    selitys = eropos_3(1).Trim
+                    selitys = kentat(1).Trim
                     If taplisatty Then
                         If siirroslisatty Then
-                            tap_2 = eropos_3(4).Trim
-                            siirroscp = eropos_3(5).Trim
+                            tap = kentat(4).Trim
+                            siirroscp = kentat(5).Trim
                         Else
-                            tap_2 = eropos_3(3).Trim
-                            siirroscp = eropos_3(4).Trim
+                            tap = kentat(3).Trim
+                            siirroscp = kentat(4).Trim
                         End If
                     Else
                         If siirroslisatty Then
-                            tap_2 = eropos_3(3).Trim
-                            siirroscp = eropos_3(4).Trim
+                            tap = kentat(3).Trim
+                            siirroscp = kentat(4).Trim
                         Else
-                            tap_2 = eropos_3(2).Trim
-                            siirroscp = eropos_3(3).Trim
+                            tap = kentat(2).Trim
+                            siirroscp = kentat(3).Trim
                         End If
                     End If
 
@@ -213,7 +213,7 @@ Partial Public Class frmVerkkotiliote
                     euromaara = fe_KorvaaMerkki(euromaara, ".", "")
                     euromaara = euromaara.Trim
 
-                    grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, siirroscp, tap_2, kredvir, debvir, euromaara})
+                    grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, siirroscp, tap, kredvir, debvir, euromaara})
                 End If
             End If
 
@@ -222,9 +222,9 @@ Partial Public Class frmVerkkotiliote
     End Sub
 
     Public Sub tulk_spankki_hlo_visa_pdf_tapmaal()
-        Dim tilioterivit, erittelyn_paarivit() As String, laskuri_e_1 As Int32
-        Dim debvir, kredvir, paivays, eurom_2 As String
-        Dim aineistorivi_6, tap_2, siirroscp As String, erat() As String, laskuri_erat_2 As Int32
+        Dim tilioterivit, erittelyn_paarivit() As String, laskuri As Int32
+        Dim debvir, kredvir, paivays, euromaara As String
+        Dim aineistorivi, tap, siirroscp As String, erat() As String, laskuri_erat As Int32
 
         tilioterivit = txtLahdeAineisto.Text
 
@@ -232,27 +232,27 @@ Partial Public Class frmVerkkotiliote
         erittelyn_paarivit = tilioterivit.Split(Chr(10))
 
         ' This format is read top to bottom, unlike the others.
-        For laskuri_e_1 = 0 To UBound(erittelyn_paarivit)
+        For laskuri = 0 To UBound(erittelyn_paarivit)
 
-            aineistorivi_6 = erittelyn_paarivit(laskuri_e_1)
+            aineistorivi = erittelyn_paarivit(laskuri)
 
-            If aineistorivi_6.Length >= 10 Then
+            If aineistorivi.Length >= 10 Then
 
-                erat = aineistorivi_6.Split(Chr(32))
+                erat = aineistorivi.Split(Chr(32))
 
                 paivays = erat(0)
-                tap_2 = ""
-                laskuri_erat_2 = 1
+                tap = ""
+                laskuri_erat = 1
                 ' The words after the date form the description up to a word starting with "*" or
                 ' up to the last word. The last word is always taken as the amount.
-                Do While laskuri_erat_2 < UBound(erat) AndAlso Not erat(laskuri_erat_2).StartsWith("*")
-                    tap_2 = tap_2 & " " & erat(laskuri_erat_2)
-                    laskuri_erat_2 = laskuri_erat_2 + 1
+                Do While laskuri_erat < UBound(erat) AndAlso Not erat(laskuri_erat).StartsWith("*")
+                    tap = tap & " " & erat(laskuri_erat)
+                    laskuri_erat = laskuri_erat + 1
                 Loop
-                tap_2 = tap_2.Trim
+                tap = tap.Trim
                 siirroscp = ""
-                eurom_2 = erat(UBound(erat))
-                If eurom_2.Contains("-") Then
+                euromaara = erat(UBound(erat))
+                If euromaara.Contains("-") Then
                     ' This format writes "****" on the side where the others use the form's
                     ' account.
                     debvir = "****"
@@ -262,12 +262,12 @@ Partial Public Class frmVerkkotiliote
                     debvir = "????"
                 End If
 
-                eurom_2 = fe_KorvaaMerkki(eurom_2, "+", "")
-                eurom_2 = fe_KorvaaMerkki(eurom_2, "-", "")
-                eurom_2 = fe_KorvaaMerkki(eurom_2, ".", "")
-                eurom_2 = eurom_2.Trim
+                euromaara = fe_KorvaaMerkki(euromaara, "+", "")
+                euromaara = fe_KorvaaMerkki(euromaara, "-", "")
+                euromaara = fe_KorvaaMerkki(euromaara, ".", "")
+                euromaara = euromaara.Trim
 
-                grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, tap_2, siirroscp, debvir, kredvir, eurom_2})
+                grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, tap, siirroscp, debvir, kredvir, euromaara})
 
             End If
         Next
@@ -281,12 +281,12 @@ Partial Public Class frmVerkkotiliote
     Public Sub tulk_RevolutBusiness(tapa As Int32)
 
         Dim tilioterivit, erittelyn_paarivit() As String
-        Dim laskuri_e_1 As Int32
-        Dim aineistorivi_6 As String
+        Dim laskuri As Int32
+        Dim aineistorivi As String
 
         Dim euromaara, selitys, kredvir, paivays As String
-        Dim valuvir_2, kustp_4, vuosi_1 As String
-        Dim valutus_1, oikeavuotinen As Boolean
+        Dim valuvir, kulu, vuosi As String
+        Dim valutus, oikeavuotinen As Boolean
         Dim alkupos As Int32, debkredvalu As String
 
 
@@ -295,24 +295,24 @@ Partial Public Class frmVerkkotiliote
         erittelyn_paarivit = tilioterivit.Split(Chr(10))
 
 
-        For laskuri_e_1 = UBound(erittelyn_paarivit) To 0 Step -1
+        For laskuri = UBound(erittelyn_paarivit) To 0 Step -1
 
-            aineistorivi_6 = erittelyn_paarivit(laskuri_e_1)
+            aineistorivi = erittelyn_paarivit(laskuri)
 
-            valutus_1 = False
+            valutus = False
 
-            If Len(aineistorivi_6) > 14 Then
+            If Len(aineistorivi) > 14 Then
                 ' A transaction line has a space at index 3, and the next eight characters hold ",
                 ' " and end in a year from 2019 to 2030.
-                If aineistorivi_6.Substring(3, 1) = " " Then
-                    kustp_4 = aineistorivi_6.Substring(4, 8).Trim
+                If aineistorivi.Substring(3, 1) = " " Then
+                    kulu = aineistorivi.Substring(4, 8).Trim
 
-                    If InStr(kustp_4, ", ") > 0 Then
+                    If InStr(kulu, ", ") > 0 Then
 
 
-                        vuosi_1 = kustp_4.Substring(Len(kustp_4) - 4, 4)
+                        vuosi = kulu.Substring(Len(kulu) - 4, 4)
 
-                        Select Case vuosi_1
+                        Select Case vuosi
 
                             Case "2019", "2020", "2021", "2022", "2023", "2024", "2025", "2026", "2027", "2028", "2029", "2030"
                                 oikeavuotinen = True
@@ -323,7 +323,7 @@ Partial Public Class frmVerkkotiliote
                         End Select
 
                         If oikeavuotinen = True Then
-                            valutus_1 = True
+                            valutus = True
 
                         End If
 
@@ -331,33 +331,33 @@ Partial Public Class frmVerkkotiliote
 
                 End If
             End If
-            kustp_4 = ""
+            kulu = ""
 
-            If valutus_1 = True Then
+            If valutus = True Then
 
                 ' Because rows are read bottom-up, the following lines were already visited. When
                 ' a "Fee: " line follows, it is kept for the fee rows, and the line after it is
                 ' appended to this row's text.
-                If laskuri_e_1 < UBound(erittelyn_paarivit) AndAlso Len(erittelyn_paarivit(laskuri_e_1 + 1)) > 6 Then
+                If laskuri < UBound(erittelyn_paarivit) AndAlso Len(erittelyn_paarivit(laskuri + 1)) > 6 Then
 
-                    If erittelyn_paarivit(laskuri_e_1 + 1).Substring(0, 5) = "Fee: " Then
-                        kustp_4 = erittelyn_paarivit(laskuri_e_1 + 1)
-                        If laskuri_e_1 + 2 <= UBound(erittelyn_paarivit) Then aineistorivi_6 = aineistorivi_6 & " " & erittelyn_paarivit(laskuri_e_1 + 2)
+                    If erittelyn_paarivit(laskuri + 1).Substring(0, 5) = "Fee: " Then
+                        kulu = erittelyn_paarivit(laskuri + 1)
+                        If laskuri + 2 <= UBound(erittelyn_paarivit) Then aineistorivi = aineistorivi & " " & erittelyn_paarivit(laskuri + 2)
                     End If
 
                 End If
             End If
 
-            If valutus_1 = True Then
+            If valutus = True Then
 
                 ' The first 12 characters hold the date text.
-                paivays = fe_augtopvm(aineistorivi_6.Substring(0, 12))
+                paivays = fe_augtopvm(aineistorivi.Substring(0, 12))
 
-                alkupos = fe_cposr(aineistorivi_6, "EUR")
+                alkupos = fe_cposr(aineistorivi, "EUR")
 
-                selitys = aineistorivi_6.Substring(12, alkupos - 14).Trim
+                selitys = aineistorivi.Substring(12, alkupos - 14).Trim
 
-                euromaara = aineistorivi_6.Substring(alkupos + 2).Trim
+                euromaara = aineistorivi.Substring(alkupos + 2).Trim
                 ' Only two digits after the decimal point are kept. For example, in "12.50 EUR
                 ' 100.00" the dot is at 1-based position 3, so Substring(0, 6) gives "12.50". The
                 ' dot is a decimal point here and is not removed.
@@ -376,20 +376,20 @@ Partial Public Class frmVerkkotiliote
                 euromaara = fe_KorvaaMerkki(euromaara, "-", "")
                 euromaara = euromaara.Trim
 
-                valuvir_2 = "Payment from "
-                If Len(selitys) > Len(valuvir_2) + 2 Then
-                    If selitys.Substring(0, Len(valuvir_2)) = valuvir_2 Then
+                valuvir = "Payment from "
+                If Len(selitys) > Len(valuvir) + 2 Then
+                    If selitys.Substring(0, Len(valuvir)) = valuvir Then
                         ' Substring from length minus one starts at the prefix's trailing space,
                         ' which Trim then drops. The length guard makes sure some text remains
                         ' after the prefix.
-                        selitys = selitys.Substring(Len(valuvir_2) - 1).Trim
+                        selitys = selitys.Substring(Len(valuvir) - 1).Trim
                     End If
                 End If
 
-                valuvir_2 = "To "
-                If Len(selitys) > Len(valuvir_2) + 2 Then
-                    If selitys.Substring(0, Len(valuvir_2)) = valuvir_2 Then
-                        selitys = selitys.Substring(Len(valuvir_2) - 1).Trim
+                valuvir = "To "
+                If Len(selitys) > Len(valuvir) + 2 Then
+                    If selitys.Substring(0, Len(valuvir)) = valuvir Then
+                        selitys = selitys.Substring(Len(valuvir) - 1).Trim
                     End If
                 End If
 
@@ -398,41 +398,41 @@ Partial Public Class frmVerkkotiliote
                 ' on the credit side, and the third row books the fee itself.
                 If tapa = 2 Then 'Paivan kurssilla, kurssierot huomioidaan
 
-                    If kustp_4 <> "" Then
-                        valuvir_2 = fe_etsiSana(kustp_4, 2, "€").trim 'EUR-osuus
-                        kustp_4 = fe_etsiSana(kustp_4, 1, ":").trim
+                    If kulu <> "" Then
+                        valuvir = fe_etsiSana(kulu, 2, "€").trim 'EUR-osuus
+                        kulu = fe_etsiSana(kulu, 1, ":").trim
 
                         If debkredvalu = "????" Then 'Kyseessa debet valuuttasumma
                             grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, "", kredvir, "****", euromaara})
 
                             ' Format "0.00" writes the decimal separator of the current culture.
-                            euromaara = Format(fe_yleisVal(euromaara) + fe_yleisVal(valuvir_2), "0.00")
+                            euromaara = Format(fe_yleisVal(euromaara) + fe_yleisVal(valuvir), "0.00")
 
                             grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, "", "****", debkredvalu, euromaara})
 
-                            grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, kustp_4, "", "????", "****", valuvir_2})
+                            grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, kulu, "", "????", "****", valuvir})
                         Else 'kyseessa kredvalu
 
                             grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, "", "****", debkredvalu, euromaara})
 
-                            euromaara = Format(fe_yleisVal(euromaara) - fe_yleisVal(valuvir_2), "0.00")
+                            euromaara = Format(fe_yleisVal(euromaara) - fe_yleisVal(valuvir), "0.00")
 
                             grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, "", kredvir, "****", euromaara})
 
-                            grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, kustp_4, "", "????", "****", valuvir_2})
+                            grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, kulu, "", "????", "****", valuvir})
 
                         End If
 
                     Else
 
-                        grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, kustp_4, kredvir, debkredvalu, euromaara})
+                        grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, kulu, kredvir, debkredvalu, euromaara})
 
                     End If
 
                 Else
 
 
-                    grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, kustp_4, kredvir, debkredvalu, euromaara})
+                    grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, kulu, kredvir, debkredvalu, euromaara})
 
                 End If
 
@@ -447,32 +447,32 @@ Partial Public Class frmVerkkotiliote
         'Lahtee liikkeelle vikasta vientirivista.
 
         Dim tilioterivit, erittelyn_paarivit() As String
-        Dim laskuri_e_1 As Int32
+        Dim laskuri As Int32
 
         Dim selitys, debvir, kredvir, paivays As String
-        Dim valuvir_2, rivi_5, tilino_1 As String
+        Dim valuvir, rivi, euromaara As String
         Dim transex As Boolean
-        Dim alkupos_5 As Int32
+        Dim alkupos As Int32
 
         tilioterivit = txtLahdeAineisto.Text
 
         erittelyn_paarivit = tilioterivit.Split(Chr(10))
 
-        laskuri_e_1 = UBound(erittelyn_paarivit)
+        laskuri = UBound(erittelyn_paarivit)
 
         Do While True
 
-            rivi_5 = erittelyn_paarivit(laskuri_e_1).Trim
+            rivi = erittelyn_paarivit(laskuri).Trim
 
             transex = False
 
             ' An amount line is longer than 16 characters, contains " EUR " and ends with " EUR".
             ' Its first word is the signed amount.
-            If Len(rivi_5) > 16 Then
+            If Len(rivi) > 16 Then
 
-                alkupos_5 = InStr(rivi_5, " EUR ")
-                If alkupos_5 > 0 Then
-                    If rivi_5.Substring(Len(rivi_5) - 4) = " EUR" Then
+                alkupos = InStr(rivi, " EUR ")
+                If alkupos > 0 Then
+                    If rivi.Substring(Len(rivi) - 4) = " EUR" Then
                         transex = True
                     End If
                 End If
@@ -482,52 +482,52 @@ Partial Public Class frmVerkkotiliote
 
                 paivays = ""
                 selitys = ""
-                tilino_1 = fe_etsiSana(rivi_5, 1, " ").trim
+                euromaara = fe_etsiSana(rivi, 1, " ").trim
 
                 ' The search stops at the first pasted line, and the description then stays
                 ' empty when no prefix was found.
-                Do While laskuri_e_1 > 0
+                Do While laskuri > 0
 
-                    laskuri_e_1 = laskuri_e_1 - 1
-                    rivi_5 = erittelyn_paarivit(laskuri_e_1).Trim
+                    laskuri = laskuri - 1
+                    rivi = erittelyn_paarivit(laskuri).Trim
                     ' The date comes from the first line above the amount for which fe_september
                     ' gives a non-empty result.
-                    If paivays = "" Then paivays = fe_september(rivi_5)
+                    If paivays = "" Then paivays = fe_september(rivi)
 
 
-                    If rivi_5.StartsWith("Received money from") Then
-                        selitys = rivi_5.Substring(19).Trim
-                        alkupos_5 = InStr(selitys, " with reference")
-                        If alkupos_5 > 0 Then
-                            selitys = selitys.Substring(0, alkupos_5 - 1).Trim
+                    If rivi.StartsWith("Received money from") Then
+                        selitys = rivi.Substring(19).Trim
+                        alkupos = InStr(selitys, " with reference")
+                        If alkupos > 0 Then
+                            selitys = selitys.Substring(0, alkupos - 1).Trim
                         End If
 
                     End If
 
-                    If rivi_5.StartsWith("Card transaction of") Then
-                        alkupos_5 = InStr(rivi_5, " by ")
-                        selitys = rivi_5.Substring(alkupos_5 + 3).Trim
+                    If rivi.StartsWith("Card transaction of") Then
+                        alkupos = InStr(rivi, " by ")
+                        selitys = rivi.Substring(alkupos + 3).Trim
                     End If
 
-                    If rivi_5.StartsWith("Sent money to") Then
-                        selitys = rivi_5.Substring(13).Trim
+                    If rivi.StartsWith("Sent money to") Then
+                        selitys = rivi.Substring(13).Trim
                     End If
 
-                    If rivi_5.StartsWith("Topped up balance") Then
-                        selitys = rivi_5
+                    If rivi.StartsWith("Topped up balance") Then
+                        selitys = rivi
                     End If
 
                     If selitys <> "" Then Exit Do
 
-                    alkupos_5 = InStr(rivi_5, " EUR ")
-                    If alkupos_5 > 0 Then
-                        If rivi_5.Substring(Len(rivi_5) - 4) = " EUR" Then
+                    alkupos = InStr(rivi, " EUR ")
+                    If alkupos > 0 Then
+                        If rivi.Substring(Len(rivi) - 4) = " EUR" Then
                             ' When no known prefix is found before the next amount line, the line
                             ' just below that amount line becomes the description.
-                            selitys = erittelyn_paarivit(laskuri_e_1 + 1)
+                            selitys = erittelyn_paarivit(laskuri + 1)
                             ' Stepping forward one lets the outer decrement land on that amount
                             ' line, so it is processed as its own transaction.
-                            laskuri_e_1 = laskuri_e_1 + 1
+                            laskuri = laskuri + 1
                             Exit Do
                         End If
                     End If
@@ -535,22 +535,22 @@ Partial Public Class frmVerkkotiliote
                 Loop
 
                 ' Unlike the other formats, a minus puts the form's account into kredvir here.
-                If tilino_1.Contains("-") Then
+                If euromaara.Contains("-") Then
                     debvir = "????"
                     kredvir = txtTili.Text
-                    tilino_1 = fe_KorvaaMerkki(tilino_1, "-", "")
+                    euromaara = fe_KorvaaMerkki(euromaara, "-", "")
                 Else
                     kredvir = "????"
                     debvir = txtTili.Text
                 End If
-                tilino_1 = tilino_1.Trim
+                euromaara = euromaara.Trim
 
-                grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, valuvir_2, debvir, kredvir, tilino_1})
+                grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, selitys, valuvir, debvir, kredvir, euromaara})
             End If
 
-            laskuri_e_1 = laskuri_e_1 - 1
+            laskuri = laskuri - 1
 
-            If laskuri_e_1 < 0 Then Exit Do
+            If laskuri < 0 Then Exit Do
 
         Loop
 
@@ -559,12 +559,12 @@ Partial Public Class frmVerkkotiliote
     Public Sub tulk_aktia_yr_tapmaal()
 
         Dim tilioterivit, erittelyn_paarivit() As String
-        Dim laskuri_e_1 As Int32
-        Dim aineistorivi_6 As String
+        Dim laskuri As Int32
+        Dim aineistorivi As String
 
         Dim selitys, debvir, kredvir, paivays As String
-        Dim seliteosa1_5, seliteosa2_6, eurom_2 As String
-        Dim tilinfaktottu() As String
+        Dim seliteosa1, seliteosa2, euromaara As String
+        Dim kentat() As String
 
         tilioterivit = txtLahdeAineisto.Text
 
@@ -575,12 +575,12 @@ Partial Public Class frmVerkkotiliote
 
         If UBound(erittelyn_paarivit) > 0 Then
 
-            For laskuri_e_1 = UBound(erittelyn_paarivit) To 1 Step -1
+            For laskuri = UBound(erittelyn_paarivit) To 1 Step -1
 
-                If erittelyn_paarivit(laskuri_e_1).Length > 5 Then
-                    If erittelyn_paarivit(laskuri_e_1).Substring(2, 1) <> "." Or erittelyn_paarivit(laskuri_e_1).Substring(5, 1) <> "." Then
-                        erittelyn_paarivit(laskuri_e_1 - 1) = erittelyn_paarivit(laskuri_e_1 - 1) & erittelyn_paarivit(laskuri_e_1)
-                        erittelyn_paarivit(laskuri_e_1) = ""
+                If erittelyn_paarivit(laskuri).Length > 5 Then
+                    If erittelyn_paarivit(laskuri).Substring(2, 1) <> "." Or erittelyn_paarivit(laskuri).Substring(5, 1) <> "." Then
+                        erittelyn_paarivit(laskuri - 1) = erittelyn_paarivit(laskuri - 1) & erittelyn_paarivit(laskuri)
+                        erittelyn_paarivit(laskuri) = ""
 
                     End If
 
@@ -591,28 +591,28 @@ Partial Public Class frmVerkkotiliote
 
 
         ' Blanked continuation lines are shorter than 10 characters and add no row.
-        For laskuri_e_1 = erittelyn_paarivit.Length - 1 To 0 Step -1
+        For laskuri = erittelyn_paarivit.Length - 1 To 0 Step -1
 
-            aineistorivi_6 = erittelyn_paarivit(laskuri_e_1)
+            aineistorivi = erittelyn_paarivit(laskuri)
 
-            If aineistorivi_6.Length >= 10 Then
+            If aineistorivi.Length >= 10 Then
 
-                paivays = aineistorivi_6.Substring(0, 10).Trim
-                selitys = aineistorivi_6.Substring(10, aineistorivi_6.Length - 10)
+                paivays = aineistorivi.Substring(0, 10).Trim
+                selitys = aineistorivi.Substring(10, aineistorivi.Length - 10)
                 selitys = selitys.Trim
 
                 selitys = fe_KorvaaMerkki(selitys, "   ", Chr(255))
                 selitys = fe_KorvaaMerkki(selitys, "  ", Chr(255))
                 selitys = fe_KorvaaMerkki(selitys, Chr(9), Chr(255))
 
-                tilinfaktottu = selitys.Split(Chr(255))
+                kentat = selitys.Split(Chr(255))
 
-                seliteosa1_5 = tilinfaktottu(0).Trim
+                seliteosa1 = kentat(0).Trim
                 ' The first field is the first description part, the second-to-last field the
                 ' second part, and the last field the signed amount.
-                seliteosa2_6 = tilinfaktottu(UBound(tilinfaktottu) - 1).Trim
+                seliteosa2 = kentat(UBound(kentat) - 1).Trim
 
-                If tilinfaktottu(UBound(tilinfaktottu)).Contains("-") Then
+                If kentat(UBound(kentat)).Contains("-") Then
                     debvir = txtTili.Text
                     kredvir = "????"
                 Else
@@ -623,12 +623,12 @@ Partial Public Class frmVerkkotiliote
                 ' Dots and spaces are both removed as thousand separators. For example, "-1
                 ' 234.50" would lose its dot, so the format is expected to use a decimal comma:
                 ' "-1.234,50" becomes "1234,50".
-                eurom_2 = fe_KorvaaMerkki(tilinfaktottu(UBound(tilinfaktottu)), "-", "")
-                eurom_2 = fe_KorvaaMerkki(eurom_2, ".", "")
-                eurom_2 = fe_KorvaaMerkki(eurom_2, " ", "")
-                eurom_2 = eurom_2.Trim
+                euromaara = fe_KorvaaMerkki(kentat(UBound(kentat)), "-", "")
+                euromaara = fe_KorvaaMerkki(euromaara, ".", "")
+                euromaara = fe_KorvaaMerkki(euromaara, " ", "")
+                euromaara = euromaara.Trim
 
-                grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, seliteosa1_5, seliteosa2_6, kredvir, debvir, eurom_2})
+                grd.Rows.Add(New Object() {txtTosno.Text, paivays, txtLaji.Text, txtKustP.Text, txtLsno.Text, seliteosa1, seliteosa2, kredvir, debvir, euromaara})
 
             End If
 

@@ -8,7 +8,7 @@ Partial Public Class frmVerkkotiliote
         Dim laskuri As Integer, paiva As String, SaajanNimi As String, Maksajanlili As String, viite As String
         Dim jaa As Boolean, apurivi As String, x As Integer
         Dim selite As String
-        Dim Tunniste3 As String
+        Dim seuraavarivi As String
         Dim rivit() As String
         s = txtLahdeAineisto.Text
         ' CR is removed so that CRLF text splits on LF alone.
@@ -156,10 +156,10 @@ Partial Public Class frmVerkkotiliote
                     ' The padding keeps Substring(33) in range on short lines. If the next line is
                     ' also dated, two lines are skipped. With the increment at the loop top, the
                     ' scan then resumes three lines below.
-                    Tunniste3 = lin(p + 1) & Space(35)
-                    If Tunniste3.Substring(26, 1) = " " And Tunniste3.Substring(29, 1) = "." And
-                        Tunniste3.Substring(32, 1) = "." And
-                        Tunniste3.Substring(33, 1) = " " Then
+                    seuraavarivi = lin(p + 1) & Space(35)
+                    If seuraavarivi.Substring(26, 1) = " " And seuraavarivi.Substring(29, 1) = "." And
+                        seuraavarivi.Substring(32, 1) = "." And
+                        seuraavarivi.Substring(33, 1) = " " Then
                         p += 2
                     End If
                 End If
@@ -623,10 +623,10 @@ Partial Public Class frmVerkkotiliote
                 tapp -= 1
                 rivi = lin(tapp) & "      "
             Loop
-            Dim vuosienero As Integer = tap - tapp + 2
-            ' vuosienero is the count from the dated line to the amount line, plus one. For
+            Dim maara As Integer = tap - tapp + 2
+            ' maara is the count from the dated line to the amount line, plus one. For
             ' example, it is 5 when the amount is three lines below the date.
-            If tap < vuosienero - 1 Then Exit Do
+            If tap < maara - 1 Then Exit Do
             muuttuja = lin(tap)
             If muuttuja.Length >= 3 Then
                 Summa = ""
@@ -645,16 +645,16 @@ Partial Public Class frmVerkkotiliote
                 Summa = Summa.Trim
             End If
 
-            ' With vuosienero = 5 the account is read two lines below the dated line, otherwise
+            ' With maara = 5 the account is read two lines below the dated line, otherwise
             ' three below. The name is always the line after the dated one, and the date the line
             ' before it.
-            If vuosienero = 5 Then
+            If maara = 5 Then
                 tap -= 1
             Else
-                tap -= 2 + vuosienero - 7
+                tap -= 2 + maara - 7
             End If
             Dim SaajanTilinumero As String = lin(tap)
-            If vuosienero = 5 Then
+            If maara = 5 Then
                 tap -= 1
             Else
                 tap -= 2
