@@ -12,7 +12,7 @@ Partial Public Class frmVerkkotiliote
 
         ' cn.html-tiliote on HTML
         ' beginning Saldo, Debit, Credit ja EndingSaldo merkitty
-        Dim Erapvm As Integer
+        Dim lohkonKk As Integer
 
         Dim d() As String
         Dim tulos As String = ""
@@ -26,7 +26,7 @@ Partial Public Class frmVerkkotiliote
         list2.Clear()
         list3.Clear()
 
-        Erapvm = -1
+        lohkonKk = -1
 
         outp2 = -1
         apu = txtLahdeAineisto.Text
@@ -37,15 +37,15 @@ Partial Public Class frmVerkkotiliote
         Dim L4() As String
 
 
-        Dim mjmj() As String = apu.Split(Chr(10))
+        Dim rivit() As String = apu.Split(Chr(10))
 
-        For i = 0 To UBound(mjmj)
+        For i = 0 To UBound(rivit)
 
             ' A "Viite" line with three tab fields is split into two entries: the reference, then
             ' the payee and message rejoined by a tab. This keeps the reference as the first tab
             ' field of its own entry, the one read from d(i + 2).
-            If mjmj(i).StartsWith("Viite ") Then
-                Dim L3() As String = mjmj(i).Split(Chr(9))
+            If rivit(i).StartsWith("Viite ") Then
+                Dim L3() As String = rivit(i).Split(Chr(9))
 
                 If UBound(L3) = 2 Then ' tapahtumalinja, jossa viitenumero mukana
                     outp2 = outp2 + 2
@@ -55,12 +55,12 @@ Partial Public Class frmVerkkotiliote
                 Else ' ei viitenumeroa, makselijn maksaja ja selite
                     outp2 = outp2 + 1
                     ReDim Preserve d(outp2)
-                    d(outp2) = mjmj(i) ' saajan nimi ja selite/viesti
+                    d(outp2) = rivit(i) ' saajan nimi ja selite/viesti
                 End If
             Else
                 outp2 = outp2 + 1
                 ReDim Preserve d(outp2)
-                d(outp2) = mjmj(i) ' saajan nimi ja selite/viesti
+                d(outp2) = rivit(i) ' saajan nimi ja selite/viesti
             End If
 
         Next
@@ -84,8 +84,8 @@ Partial Public Class frmVerkkotiliote
                 ' The year field is appended as is, so "05.03." and "2024" give "05.03.2024".
                 ' Substring(3, 2) then yields the month.
                 paiva = l(0) & txtVuosi.Text
-                If Erapvm = -1 Then
-                    Erapvm = CInt(Val(paiva.Substring(3, 2)))
+                If lohkonKk = -1 Then
+                    lohkonKk = CInt(Val(paiva.Substring(3, 2)))
                 End If
                 maksaja = l(1)
                 ' A leading "/" is dropped together with the character after it.
@@ -186,12 +186,12 @@ Partial Public Class frmVerkkotiliote
                 ' the block moves reversed into list3 and a new block starts. With the final
                 ' backward copy to the grid, order inside a block is kept but the blocks come out
                 ' reversed: months 3,3,2 give grid rows 2,3,3.
-                If Erapvm > (Val(paiva.Substring(3, 2))) And Val(paiva.Substring(3, 2)) <> 12 Then
+                If lohkonKk > (Val(paiva.Substring(3, 2))) And Val(paiva.Substring(3, 2)) <> 12 Then
                     For PP3 = list2.Count - 1 To 0 Step -1
                         list3.Add(list2.Item(PP3))
                     Next
                     list2.Clear()
-                    Erapvm = CInt(Val(paiva.Substring(3, 2)))
+                    lohkonKk = CInt(Val(paiva.Substring(3, 2)))
 
 
                 End If
@@ -227,7 +227,7 @@ Partial Public Class frmVerkkotiliote
 
         ' cn.html-tiliote on HTML
         ' beginning Saldo, Debit, Credit ja EndingSaldo merkitty
-        Dim Erapvm As Integer
+        Dim lohkonKk As Integer
 
 
         Dim l, tulos() As String
@@ -236,12 +236,12 @@ Partial Public Class frmVerkkotiliote
         Dim list3 As New List(Of System.Array)
         Dim maksaja, lahde As String, lasku_kk, Arvo As String
 
-        Dim mjmj() As String
+        Dim rivit() As String
         Arvo = ""
         list2.Clear()
         list3.Clear()
 
-        Erapvm = -1
+        lohkonKk = -1
         apu = txtLahdeAineisto.Text
 
         Dim PP3 As Integer
@@ -251,30 +251,30 @@ Partial Public Class frmVerkkotiliote
         Dim paiva, AInes() As String
         Dim L3 As String
         Dim i As Integer
-        mjmj = apu.Split(Chr(10))
+        rivit = apu.Split(Chr(10))
 
         i = 0
 
-        Do While i < UBound(mjmj)
+        Do While i < UBound(rivit)
 
-            L3 = mjmj(i) & "        "
+            L3 = rivit(i) & "        "
 
             ' In this copy the date is followed by a space, not a tab, and the payer starts at
             ' index 7.
             If L3.Substring(2, 1) = "." And L3.Substring(5, 1) = "." And L3.Substring(6, 1) = " " Then
 
 
-                paiva = mjmj(i).Substring(0, 6) & txtVuosi.Text
+                paiva = rivit(i).Substring(0, 6) & txtVuosi.Text
 
 
-                If Erapvm = -1 Then
-                    Erapvm = CInt(Val(paiva.Substring(3, 2)))
+                If lohkonKk = -1 Then
+                    lohkonKk = CInt(Val(paiva.Substring(3, 2)))
                 End If
-                maksaja = mjmj(i).Substring(7)
+                maksaja = rivit(i).Substring(7)
                 If maksaja.Substring(0, 1) = "/" Then
                     maksaja = maksaja.Substring(2)
                 End If
-                lahde = mjmj(i + 1).Trim()
+                lahde = rivit(i + 1).Trim()
 
                 lahde = lahde.Replace(vbCr, "")
                 ' The line is cut down to its last 20 characters only when all of them are digits,
@@ -295,14 +295,14 @@ Partial Public Class frmVerkkotiliote
                 Else
                     Arvo = ""
                     i = i + 1
-                    Selite = mjmj(i).Trim.Replace(vbCr, "")
-                    Do While i < UBound(mjmj) And Not Selite.EndsWith("+") And Not Selite.EndsWith("-")
+                    Selite = rivit(i).Trim.Replace(vbCr, "")
+                    Do While i < UBound(rivit) And Not Selite.EndsWith("+") And Not Selite.EndsWith("-")
                         i = i + 1
-                        Selite = mjmj(i).Trim.Replace(vbCr, "")
+                        Selite = rivit(i).Trim.Replace(vbCr, "")
 
                     Loop
 
-                    If i = UBound(mjmj) And Not Selite.EndsWith("+") And Not Selite.EndsWith("-") Then Exit Do
+                    If i = UBound(rivit) And Not Selite.EndsWith("+") And Not Selite.EndsWith("-") Then Exit Do
 
                     If Selite.EndsWith("+") Or Selite.EndsWith("-") Then  ' rivinloppuun ilmoitettu yhteissumma
 
@@ -325,12 +325,12 @@ Partial Public Class frmVerkkotiliote
                 Arvo = fe_KorvaaMerkki(Arvo, ".", "")
                 Arvo = Arvo.Trim
 
-                If Erapvm > (Val(paiva.Substring(3, 2))) And Val(paiva.Substring(3, 2)) <> 12 Then
+                If lohkonKk > (Val(paiva.Substring(3, 2))) And Val(paiva.Substring(3, 2)) <> 12 Then
                     For PP3 = list2.Count - 1 To 0 Step -1
                         list3.Add(list2.Item(PP3))
                     Next
                     list2.Clear()
-                    Erapvm = CInt(Val(paiva.Substring(3, 2)))
+                    lohkonKk = CInt(Val(paiva.Substring(3, 2)))
 
 
                 End If
@@ -371,16 +371,16 @@ Partial Public Class frmVerkkotiliote
         ' CR is removed first, so the EndsWith tests see the sign as the last character.
         apu = txtLahdeAineisto.Text.Replace(vbCr, "")
         Dim apu4 As String
-        Dim mjmj() As String
-        mjmj = apu.Split(Chr(10))
+        Dim rivit() As String
+        rivit = apu.Split(Chr(10))
 
 
-        For i = 0 To UBound(mjmj)
-            If Len(mjmj(i)) > 2 Then
+        For i = 0 To UBound(rivit)
+            If Len(rivit(i)) > 2 Then
                 ' A trailing "-" whose previous character fails fe_vainNumeroita is cut off, so a
                 ' remaining "-" ending marks an amount.
-                If mjmj(i).EndsWith("-") And Not fe_vainNumeroita(mjmj(i).Substring(Len(mjmj(i)) - 2, 1)) Then
-                    mjmj(i) = mjmj(i).Substring(0, Len(mjmj(i)) - 1)
+                If rivit(i).EndsWith("-") And Not fe_vainNumeroita(rivit(i).Substring(Len(rivit(i)) - 2, 1)) Then
+                    rivit(i) = rivit(i).Substring(0, Len(rivit(i)) - 1)
 
                 End If
             End If
@@ -388,9 +388,9 @@ Partial Public Class frmVerkkotiliote
 
 
         ii = 0
-        Do While ii < UBound(mjmj)
+        Do While ii < UBound(rivit)
 
-            apu4 = mjmj(ii) & "        "
+            apu4 = rivit(ii) & "        "
             If apu4.Substring(2, 1) = "." And apu4.Substring(5, 1) = "." And apu4.Substring(6, 1) = vbTab Then
 
 
@@ -398,13 +398,13 @@ Partial Public Class frmVerkkotiliote
                 Dim AInes() As String
                 Dim paiva, lasku_kk As String
 
-                paiva = mjmj(ii).Substring(0, 6) & txtVuosi.Text
+                paiva = rivit(ii).Substring(0, 6) & txtVuosi.Text
 
-                maksaja = mjmj(ii).Substring(7)
+                maksaja = rivit(ii).Substring(7)
                 If maksaja.Substring(0, 1) = "/" Then
                     maksaja = maksaja.Substring(2)
                 End If
-                lahde = mjmj(ii + 1).Trim()
+                lahde = rivit(ii + 1).Trim()
 
                 '  ongelma tulee, jos lahde on pitempi kuin maksaja
                 lahde = lahde.Replace(vbCr, "")
@@ -424,10 +424,10 @@ Partial Public Class frmVerkkotiliote
                     Arvo = ""
 
                     ii = ii + 1
-                    apu4 = mjmj(ii).Trim.Replace(vbCr, "")
-                    Do While ii < UBound(mjmj) And Not apu4.EndsWith("+") And Not apu4.EndsWith("-")
+                    apu4 = rivit(ii).Trim.Replace(vbCr, "")
+                    Do While ii < UBound(rivit) And Not apu4.EndsWith("+") And Not apu4.EndsWith("-")
                         ii = ii + 1
-                        apu4 = mjmj(ii).Trim.Replace(vbCr, "")
+                        apu4 = rivit(ii).Trim.Replace(vbCr, "")
 
                     Loop
 
@@ -476,14 +476,14 @@ Partial Public Class frmVerkkotiliote
         Dim L1 As Integer
         Dim L As Integer
         Dim L3() As String
-        Dim kolmrivi As Boolean
+        Dim viimeinenLohko As Boolean
 
         Selite = txtLahdeAineisto.Text
         Selite = Selite & vbLf
         Dim kolumnit() As String = Selite.Split(Chr(10))
 
         L1 = 0
-        kolmrivi = False
+        viimeinenLohko = False
         While True
             ind = L1 + 2
             l2 = kolumnit(ind) & "      "
@@ -495,7 +495,7 @@ Partial Public Class frmVerkkotiliote
                 l2 = kolumnit(ind) & "      "
             Loop
             ' With no further date line the block is the last one. It ends at the next line
-            ' containing a comma, and kolmrivi makes the loop return after that block.
+            ' containing a comma, and viimeinenLohko makes the loop return after that block.
             If ind > UBound(kolumnit) Then
                 ind = L1 + 1
                 l2 = kolumnit(ind) & "      "
@@ -506,7 +506,7 @@ Partial Public Class frmVerkkotiliote
                     l2 = kolumnit(ind) & "      "
                 Loop
                 L = ind - L1 + 2
-                kolmrivi = True
+                viimeinenLohko = True
             Else
                 L = ind - L1
             End If
@@ -590,9 +590,8 @@ Partial Public Class frmVerkkotiliote
 
             apu2 = kolumnit(L1)
             If apu2.Length >= 3 Then
-                Dim l7 = apu2
 
-                L3 = l7.Split(Chr(9))
+                L3 = apu2.Split(Chr(9))
                 If UBound(L3) > 2 Then
                     l2 = L3(2).Trim
 
@@ -602,14 +601,13 @@ Partial Public Class frmVerkkotiliote
                     l2 = ""
                 End If
 
-                Dim l8 = l2
                 Arvo = ""
 
                 ' The amount is built from the end of the field. Digits, comma and minus are kept,
                 ' space, dot and plus are skipped, and any other character stops the scan. "EUR
                 ' 1.234,56-" gives "1234,56-".
-                For ii As Integer = l8.Length - 1 To 0 Step -1
-                    Dim testaMerkki As String = l8.Substring(ii, 1)
+                For ii As Integer = l2.Length - 1 To 0 Step -1
+                    Dim testaMerkki As String = l2.Substring(ii, 1)
                     If Val(testaMerkki) <> 0 Or testaMerkki = "0" Or testaMerkki = "," Or testaMerkki = "-" Then
                         Arvo = testaMerkki & Arvo
                     ElseIf testaMerkki = " " Or testaMerkki = "." Or testaMerkki = "+" Then
@@ -646,7 +644,7 @@ Partial Public Class frmVerkkotiliote
                 grd.Rows.Add(txtTosno.Text, maksaja, txtLaji.Text, txtKustP.Text, txtLsno.Text, lahde, Selite, lasku, cn, Arvo)
 
             End If
-            If kolmrivi Then Return
+            If viimeinenLohko Then Return
             L1 = L1 + 2
 
         End While

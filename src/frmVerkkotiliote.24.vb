@@ -12,12 +12,12 @@ Partial Public Class frmVerkkotiliote
         Dim SiirtoD As String
         Dim erittely As String = ""
 
-        Dim oletilipair As String
+        Dim teksti As String
 
-        oletilipair = Me.txtLahdeAineisto.Text
+        teksti = Me.txtLahdeAineisto.Text
 
         Dim rivit() As String
-        rivit = oletilipair.Split(Chr(10))
+        rivit = teksti.Split(Chr(10))
         mr = UBound(rivit)
 
         While rivit(mr).Length < 3
@@ -102,14 +102,14 @@ Partial Public Class frmVerkkotiliote
         Dim SiirtoD As String
         Dim erittely As String = ""
 
-        Dim oletilipair As String
+        Dim teksti As String
 
         ' The two extra empty rows give the look-ahead indexes rows to land on at the end of the
         ' text.
-        oletilipair = Me.txtLahdeAineisto.Text & vbLf & vbLf
+        teksti = Me.txtLahdeAineisto.Text & vbLf & vbLf
 
         Dim rivit() As String
-        rivit = oletilipair.Split(Chr(10))
+        rivit = teksti.Split(Chr(10))
         mr = 0
 
         While rivit(mr).Trim.Length < 3
@@ -179,16 +179,16 @@ Partial Public Class frmVerkkotiliote
         Dim SiirtoS As String
         Dim erittely As String
         Dim erittely2 As String
-        Dim vilaus As String
+        Dim viesti As String
 
         Dim arvo As String
 
-        Dim oletilipair As String
+        Dim teksti As String
 
-        oletilipair = Me.txtLahdeAineisto.Text
+        teksti = Me.txtLahdeAineisto.Text
 
         Dim rivit() As String
-        rivit = oletilipair.Split(Chr(10))
+        rivit = teksti.Split(Chr(10))
         mr = 0
         Dim indeksi As Integer
         Dim nn As Integer
@@ -279,29 +279,29 @@ Partial Public Class frmVerkkotiliote
             erittely = kaikki.Substring(10, nn - 9)
             erittely = erittely.Trim()
 
-            vilaus = rivit(mr + 1).Trim
+            viesti = rivit(mr + 1).Trim
             ' For these row types the readable text sits further down: 5 rows below for "Girering"
             ' and 3 rows below for "Serviceavgift".
-            If rivit(mr + 1).Trim = "Girering" Then vilaus = rivit(mr + 5)
-            If vilaus = "Serviceavgift" Then
-                vilaus = rivit(mr + 3).Trim
+            If rivit(mr + 1).Trim = "Girering" Then viesti = rivit(mr + 5)
+            If viesti = "Serviceavgift" Then
+                viesti = rivit(mr + 3).Trim
             End If
 
             ' A reference row two lines below overrides the text chosen above.
             If Len(rivit(mr + 2)) > 8 Then
                 If rivit(mr + 2).Substring(0, 7) = "VIITE =" Then
-                    vilaus = rivit(mr + 2)
+                    viesti = rivit(mr + 2)
                 End If
             End If
 
-            If vilaus.Length > 7 Then
-                If vilaus.Substring(0, 7) = "VIITE =" Then
+            If viesti.Length > 7 Then
+                If viesti.Substring(0, 7) = "VIITE =" Then
                     ' This drops "VIITE =" and the space after it, which is 8 characters.
-                    vilaus = vilaus.Substring(8, vilaus.Length - 8)
+                    viesti = viesti.Substring(8, viesti.Length - 8)
                 End If
             End If
 
-            grd.Rows.Add(Me.txtTosno.Text, pvm, Me.txtLaji.Text, Me.txtKustP.Text, Me.txtLsno.Text, erittely, vilaus, SiirtoD, SiirtoS, erittely2)
+            grd.Rows.Add(Me.txtTosno.Text, pvm, Me.txtLaji.Text, Me.txtKustP.Text, Me.txtLsno.Text, erittely, viesti, SiirtoD, SiirtoS, erittely2)
             mr = mr + 1
 
         Loop
@@ -314,16 +314,16 @@ Partial Public Class frmVerkkotiliote
         Dim TiliD As String
         Dim TiliS As String
 
-        Dim oletilipair As String
-        oletilipair = Me.txtLahdeAineisto.Text
+        Dim teksti As String
+        teksti = Me.txtLahdeAineisto.Text
         ' CR is turned into LF and doubled LFs are merged, so both CRLF and LF line ends give one
         ' row per line. Tabs become the field separator.
-        oletilipair = oletilipair.Replace(Chr(13), Chr(10))
-        oletilipair = oletilipair.Replace(Chr(10) & Chr(10), Chr(10))  'rivien välistä pois
-        oletilipair = oletilipair.Replace(Chr(9), ";")  'erotin ; 
+        teksti = teksti.Replace(Chr(13), Chr(10))
+        teksti = teksti.Replace(Chr(10) & Chr(10), Chr(10))  'rivien välistä pois
+        teksti = teksti.Replace(Chr(9), ";")  'erotin ; 
 
         Dim rivit() As String
-        rivit = oletilipair.Split(Chr(10))
+        rivit = teksti.Split(Chr(10))
         Dim i As Integer = UBound(rivit)
 
         ' The loop runs down to row 1, so row 0 is never read as data and rows go into the grid in
@@ -369,11 +369,11 @@ Partial Public Class frmVerkkotiliote
 
         Dim erittelyKohta As Integer
 
-        Dim oletilipair As String
-        oletilipair = Me.txtLahdeAineisto.Text
+        Dim teksti As String
+        teksti = Me.txtLahdeAineisto.Text
 
         Dim rivit() As String
-        rivit = oletilipair.Split(Chr(10))
+        rivit = teksti.Split(Chr(10))
         Dim i As Integer = 0
         gTulkinnanTyyppi = "myynti"
         While i < UBound(rivit) - 1
@@ -492,13 +492,13 @@ Partial Public Class frmVerkkotiliote
         Dim SiirtoS As String
         Dim arvo As String
         Dim erittely As String
-        Dim vilaus As String
+        Dim viesti As String
 
-        Dim oletilipair As String
-        oletilipair = Me.txtLahdeAineisto.Text
+        Dim teksti As String
+        teksti = Me.txtLahdeAineisto.Text
 
         Dim rivit() As String
-        rivit = oletilipair.Split(Chr(10))
+        rivit = teksti.Split(Chr(10))
         Dim i As Integer = 0
         gTulkinnanTyyppi = "osto"
         While i < UBound(rivit) - 1
@@ -593,7 +593,7 @@ Partial Public Class frmVerkkotiliote
 
             Debug.Print(InvoiceNo)
 
-            grd.Rows.Add(InvoiceNo, pvm, Me.txtLaji.Text, Me.txtKustP.Text, Me.txtLsno.Text, erittely, vilaus, SiirtoD, SiirtoS, erittely2)
+            grd.Rows.Add(InvoiceNo, pvm, Me.txtLaji.Text, Me.txtKustP.Text, Me.txtLsno.Text, erittely, viesti, SiirtoD, SiirtoS, erittely2)
             i = i + 1
         End While
     End Sub
@@ -607,12 +607,12 @@ Partial Public Class frmVerkkotiliote
         Dim SiirtoD As String
         Dim erittely As String = ""
 
-        Dim oletilipair As String
+        Dim teksti As String
 
-        oletilipair = Me.txtLahdeAineisto.Text
+        teksti = Me.txtLahdeAineisto.Text
 
         Dim rivit() As String
-        rivit = oletilipair.Split(Chr(10))
+        rivit = teksti.Split(Chr(10))
         mr = 0
         Dim indeksi As Integer
 
@@ -688,14 +688,14 @@ Partial Public Class frmVerkkotiliote
             erittely = erittely.Substring(10, erittely.Length - 10 - 10 - 1 - kaikki.Length).Trim
 
             ' The row after a transaction holds its message or reference.
-            Dim vilaus As String = rivit(mr + 1)
-            If vilaus.Length > 7 Then
-                If vilaus.Substring(0, 7) = "VIITE =" Then
-                    vilaus = vilaus.Substring(8, vilaus.Length - 8)
+            Dim viesti As String = rivit(mr + 1)
+            If viesti.Length > 7 Then
+                If viesti.Substring(0, 7) = "VIITE =" Then
+                    viesti = viesti.Substring(8, viesti.Length - 8)
                 End If
             End If
 
-            grd.Rows.Add(Me.txtTosno.Text, pvm, Me.txtLaji.Text, Me.txtKustP.Text, Me.txtLsno.Text, erittely, vilaus, SiirtoD, SiirtoS, kaikki)
+            grd.Rows.Add(Me.txtTosno.Text, pvm, Me.txtLaji.Text, Me.txtKustP.Text, Me.txtLsno.Text, erittely, viesti, SiirtoD, SiirtoS, kaikki)
             mr = mr + 1
 
         Loop

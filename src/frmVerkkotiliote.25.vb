@@ -9,7 +9,7 @@ Partial Public Class frmVerkkotiliote
     Public Sub tulk_hand_yr_pdf_verkkotiliote_maal()
         Dim laus() As String
         Dim k As Integer
-        Dim Tap_Asiakas1 As String
+        Dim Tap_Kirjauspvm As String
         Dim nro As Integer
         Dim pp_kk_vvvv As String
         Dim pp As String
@@ -19,7 +19,7 @@ Partial Public Class frmVerkkotiliote
         k = 0
 
         nro = 1
-        Tap_Asiakas1 = ""
+        Tap_Kirjauspvm = ""
 
 
         While k < UBound(laus) - 1
@@ -33,7 +33,7 @@ Partial Public Class frmVerkkotiliote
                 k += 1
                 ' A KIRJAUSPÄIVÄ line seen while skipping sets the date for the next entry only.
                 ' Its day is at offsets 0-1 and its month at 3-4; it is cleared after use.
-                If laus(k).StartsWith("KIRJAUSPÄIVÄ") Then Tap_Asiakas1 = laus(k).Substring(13, 8)
+                If laus(k).StartsWith("KIRJAUSPÄIVÄ") Then Tap_Kirjauspvm = laus(k).Substring(13, 8)
                 rivi = laus(k) & "          "
             Loop
 
@@ -43,9 +43,9 @@ Partial Public Class frmVerkkotiliote
 
             pp_kk_vvvv = pp_kk_vvvv.Substring(0, 2) & "." & pp_kk_vvvv.Substring(2, 2) & "." & txtVuosi.Text
 
-            If Tap_Asiakas1 <> "" Then
-                pp_kk_vvvv = Tap_Asiakas1.Substring(0, 2) & "." & Tap_Asiakas1.Substring(3, 2) & "." & txtVuosi.Text
-                Tap_Asiakas1 = ""
+            If Tap_Kirjauspvm <> "" Then
+                pp_kk_vvvv = Tap_Kirjauspvm.Substring(0, 2) & "." & Tap_Kirjauspvm.Substring(3, 2) & "." & txtVuosi.Text
+                Tap_Kirjauspvm = ""
             End If
 
             Dim Tapahtuma_Debit, Tapahtuma_Credit As String
@@ -118,11 +118,11 @@ Partial Public Class frmVerkkotiliote
                 ' space, so pp starts at the payer or payee text.
                 etusij = etusij + 6
                 pp = rivi.Substring(etusij - 1)
-                Dim sutno = pp.Split("/"c)
-                pp = sutno(0).Trim
+                Dim osat = pp.Split("/"c)
+                pp = osat(0).Trim
                 ' With no "/" in the text, trailing digits, signs, points and spaces (the amount)
                 ' are stripped. At least one character is always kept.
-                If UBound(sutno) = 0 Then
+                If UBound(osat) = 0 Then
                     Dim luku As Integer
                     luku = pp.Length - 1
                     mc = pp.Substring(luku, 1)
@@ -180,14 +180,14 @@ Partial Public Class frmVerkkotiliote
 
             Dim maara As Integer = Val(node.Descendants(namspce & "NtryDtls").Descendants(namspce & "Btch").Descendants(namspce & "NbOfTxs").Value)
 
-            Dim latraukset = From tapahtuma In node.Descendants(namspce & "NtryDtls").Descendants(namspce & "TxDtls")
+            Dim tapahtumat = From tapahtuma In node.Descendants(namspce & "NtryDtls").Descendants(namspce & "TxDtls")
             ' Failing that, TxDtls without a namespace are looked for. The namespace found above
             ' stays, so an entry without TxDtls still reads its own date and amount.
-            If latraukset.Count = 0 Then latraukset = From tapahtuma In node.Descendants("NtryDtls").Descendants("TxDtls")
+            If tapahtumat.Count = 0 Then tapahtumat = From tapahtuma In node.Descendants("NtryDtls").Descendants("TxDtls")
 
             ' An entry with several TxDtls gives a total row holding the statement account, then
             ' one row per transaction with "****" on that side.
-            If latraukset.Count > 1 Then
+            If tapahtumat.Count > 1 Then
 
                 p = node.Elements(namspce & "BookgDt").Elements(namspce & "Dt").Value
                 If p Is Nothing Then p = node.Elements(namspce & "BookgDt").Elements(namspce & "DtTm").Value
@@ -195,7 +195,7 @@ Partial Public Class frmVerkkotiliote
                 ' YYYY-MM-DD becomes DD.MM.YYYY: characters 8-9 give the day, 5-6 the month and
                 ' 0-3 the year.
                 p = p.Substring(8, 2) & "." & p.Substring(5, 2) & "." & p.Substring(0, 4)
-                Dim kieli As String = ""
+                Dim selite As String = ""
 
 
                 If node.Elements(namspce & "CdtDbtInd").Value = "DBIT" Then
@@ -209,70 +209,70 @@ Partial Public Class frmVerkkotiliote
                 End If
                 Dim summa As String = node.Elements(namspce & "Amt").Value
 
-                grd.Rows.Add(txtTosno.Text, p, txtLaji.Text, txtKustP.Text, txtLsno.Text, t, kieli, tied, tied2, summa)
+                grd.Rows.Add(txtTosno.Text, p, txtLaji.Text, txtKustP.Text, txtLsno.Text, t, selite, tied, tied2, summa)
 
-                Dim latraus As XElement
+                Dim tx As XElement
 
 
-                For Each latraus In latraukset
+                For Each tx In tapahtumat
                     p = node.Elements(namspce & "BookgDt").Elements(namspce & "Dt").Value
                     If p Is Nothing Then p = node.Elements(namspce & "BookgDt").Elements(namspce & "DtTm").Value
                     p = p.Substring(8, 2) & "." & p.Substring(5, 2) & "." & p.Substring(0, 4)
-                    Dim kielx As String
-                    kieli = ""
+                    Dim seliteEd As String
+                    selite = ""
 
-                    kieli = latraus.Elements(namspce & "RmtInf").Elements(namspce & "Strd").Elements(namspce & "CdtrRefInf").Elements(namspce & "Ref").Value
-                    If Not IsNothing(kieli) Then
-                        If Not IsDBNull(kieli) Then
-                            If kieli.Length > 0 Then kieli = ilmanEtunollia(kieli)
+                    selite = tx.Elements(namspce & "RmtInf").Elements(namspce & "Strd").Elements(namspce & "CdtrRefInf").Elements(namspce & "Ref").Value
+                    If Not IsNothing(selite) Then
+                        If Not IsDBNull(selite) Then
+                            If selite.Length > 0 Then selite = ilmanEtunollia(selite)
                         End If
                     End If
 
 
                     ' A missing element's Value is Nothing, which VB compares equal to "", so the
                     ' next source is tried.
-                    If kieli = "" Then kieli = latraus.Elements(namspce & "RmtInf").Elements(namspce & "Ustrd").Value
+                    If selite = "" Then selite = tx.Elements(namspce & "RmtInf").Elements(namspce & "Ustrd").Value
 
 
-                    kielx = ""
+                    seliteEd = ""
 
                     ' Repeats until no double spaces remain; four spaces collapse to one.
-                    While kielx <> kieli
-                        kielx = kieli
-                        kieli = kieli.Replace("  ", " ")
+                    While seliteEd <> selite
+                        seliteEd = selite
+                        selite = selite.Replace("  ", " ")
                     End While
 
                     If node.Elements(namspce & "CdtDbtInd").Value = "DBIT" Then
-                        t = latraus.Elements(namspce & "RltdPties").Elements(namspce & "Cdtr").Elements(namspce & "Nm").Value
+                        t = tx.Elements(namspce & "RltdPties").Elements(namspce & "Cdtr").Elements(namspce & "Nm").Value
                         tied2 = "****" : tied = "????"
                     Else
-                        t = latraus.Elements(namspce & "RltdPties").Elements(namspce & "Dbtr").Elements(namspce & "Nm").Value
+                        t = tx.Elements(namspce & "RltdPties").Elements(namspce & "Dbtr").Elements(namspce & "Nm").Value
                         tied = "****" : tied2 = "????"
                     End If
 
-                    summa = latraus.Elements(namspce & "AmtDtls").Elements(namspce & "TxAmt").Elements(namspce & "Amt").Value
+                    summa = tx.Elements(namspce & "AmtDtls").Elements(namspce & "TxAmt").Elements(namspce & "Amt").Value
 
 
-                    grd.Rows.Add(txtTosno.Text, p, txtLaji.Text, txtKustP.Text, txtLsno.Text, t, kieli, tied, tied2, summa)
+                    grd.Rows.Add(txtTosno.Text, p, txtLaji.Text, txtKustP.Text, txtLsno.Text, t, selite, tied, tied2, summa)
 
                 Next
             Else
                 p = node.Elements(namspce & "BookgDt").Elements(namspce & "Dt").Value
                 If p Is Nothing Then p = node.Elements(namspce & "BookgDt").Elements(namspce & "DtTm").Value
                 p = p.Substring(8, 2) & "." & p.Substring(5, 2) & "." & p.Substring(0, 4)
-                Dim kielx As String
-                Dim kieli As String
-                kieli = ""
+                Dim seliteEd As String
+                Dim selite As String
+                selite = ""
 
-                kieli = node.Elements(namspce & "NtryDtls").Elements(namspce & "TxDtls").Elements(namspce & "RmtInf").Elements(namspce & "Strd").Elements(namspce & "CdtrRefInf").Elements(namspce & "Ref").Value
-                If Val(kieli) > 0 Then kieli = ilmanEtunollia(kieli)
+                selite = node.Elements(namspce & "NtryDtls").Elements(namspce & "TxDtls").Elements(namspce & "RmtInf").Elements(namspce & "Strd").Elements(namspce & "CdtrRefInf").Elements(namspce & "Ref").Value
+                If Val(selite) > 0 Then selite = ilmanEtunollia(selite)
 
-                If kieli = "" Then
-                    kieli = node.Elements(namspce & "NtryDtls").Elements(namspce & "TxDtls").Elements(namspce & "Refs").Elements(namspce & "PmtInfId").Value
+                If selite = "" Then
+                    selite = node.Elements(namspce & "NtryDtls").Elements(namspce & "TxDtls").Elements(namspce & "Refs").Elements(namspce & "PmtInfId").Value
 
-                    If Not IsNothing(kieli) Then
-                        If Not IsDBNull(kieli) Then
-                            If kieli.Length > 0 Then kieli = ilmanEtunollia(kieli)
+                    If Not IsNothing(selite) Then
+                        If Not IsDBNull(selite) Then
+                            If selite.Length > 0 Then selite = ilmanEtunollia(selite)
                         End If
                     End If
 
@@ -280,13 +280,13 @@ Partial Public Class frmVerkkotiliote
 
                 ' The fallback order is creditor reference, payment info id of the transaction,
                 ' then of the batch, then the free message, then the bank transaction code.
-                If kieli = "" Then kieli = node.Elements(namspce & "NtryDtls").Elements(namspce & "Btch").Elements(namspce & "PmtInfId").Value
-                If kieli = "" Then kieli = node.Elements(namspce & "NtryDtls").Elements(namspce & "TxDtls").Elements(namspce & "RmtInf").Elements(namspce & "Ustrd").Value
-                If kieli = "" Then kieli = node.Elements(namspce & "BkTxCd").Elements(namspce & "Prtry").Elements(namspce & "Cd").Value
-                kielx = ""
-                While kielx <> kieli
-                    kielx = kieli
-                    kieli = kieli.Replace("  ", " ")
+                If selite = "" Then selite = node.Elements(namspce & "NtryDtls").Elements(namspce & "Btch").Elements(namspce & "PmtInfId").Value
+                If selite = "" Then selite = node.Elements(namspce & "NtryDtls").Elements(namspce & "TxDtls").Elements(namspce & "RmtInf").Elements(namspce & "Ustrd").Value
+                If selite = "" Then selite = node.Elements(namspce & "BkTxCd").Elements(namspce & "Prtry").Elements(namspce & "Cd").Value
+                seliteEd = ""
+                While seliteEd <> selite
+                    seliteEd = selite
+                    selite = selite.Replace("  ", " ")
                 End While
 
                 If node.Elements(namspce & "CdtDbtInd").Value = "DBIT" Then
@@ -298,7 +298,7 @@ Partial Public Class frmVerkkotiliote
                 End If
                 Dim summa As String = node.Elements(namspce & "Amt").Value
 
-                grd.Rows.Add(txtTosno.Text, p, txtLaji.Text, txtKustP.Text, txtLsno.Text, t, kieli, tied, tied2, summa)
+                grd.Rows.Add(txtTosno.Text, p, txtLaji.Text, txtKustP.Text, txtLsno.Text, t, selite, tied, tied2, summa)
 
             End If
 

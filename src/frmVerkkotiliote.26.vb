@@ -29,21 +29,21 @@ Partial Public Class frmVerkkotiliote
 
         Dim cns As String = "{urn:iso:std:iso:20022:tech:xsd:camt.053.001.02}"
 
-        Dim obj As IEnumerable(Of XElement)
-        obj = From n In myxml.Descendants(cns + "Ntry")
+        Dim merkinnat As IEnumerable(Of XElement)
+        merkinnat = From n In myxml.Descendants(cns + "Ntry")
         ' Entries are first looked up in the camt.053.001.02 namespace, then with no namespace. A
         ' file in any other namespace matches neither, and no rows are added.
-        If obj.Count = 0 Then
+        If merkinnat.Count = 0 Then
             cns = ""
-            obj = From n In myxml.Descendants(cns + "Ntry")
+            merkinnat = From n In myxml.Descendants(cns + "Ntry")
 
         End If
 
         Dim nd As XElement
         Dim t0 As String
         Dim selite1, selite2, summa1 As String
-        Dim Velkatili, TiliNettituloon As String
-        For Each nd In obj
+        Dim TiliD, TiliS As String
+        For Each nd In merkinnat
             t0 = nd.Elements(cns + "BookgDt").Elements(cns + "Dt").Value
             If t0 Is Nothing Then t0 = nd.Elements(cns + "BookgDt").Elements(cns + "DtTm").Value
             ' This needs BookgDt/Dt or BookgDt/DtTm with at least 10 characters, starting
@@ -74,18 +74,18 @@ Partial Public Class frmVerkkotiliote
             ' counter account is left as "????". Anything other than DBIT is treated as money in.
             If nd.Elements(cns + "CdtDbtInd").Value = "DBIT" Then
                 selite2 = nd.Elements(cns + "NtryDtls").Elements(cns + "TxDtls").Elements(cns + "RltdPties").Elements(cns + "Cdtr").Elements(cns + "Nm").Value
-                TiliNettituloon = txtTili.Text
-                Velkatili = "????"
+                TiliS = txtTili.Text
+                TiliD = "????"
             Else
                 selite2 = nd.Elements(cns + "NtryDtls").Elements(cns + "TxDtls").Elements(cns + "RltdPties").Elements(cns + "Dbtr").Elements(cns + "Nm").Value
-                Velkatili = txtTili.Text
-                TiliNettituloon = "????"
+                TiliD = txtTili.Text
+                TiliS = "????"
             End If
 
             summa1 = nd.Elements(cns + "Amt").Value
             ' The amount is passed on as the XML text with a decimal dot. It is unsigned, because
             ' the direction is shown only by the account column.
-            grd.Rows.Add(txtTosno.Text, t0, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite2, selite1, Velkatili, TiliNettituloon, summa1)
+            grd.Rows.Add(txtTosno.Text, t0, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite2, selite1, TiliD, TiliS, summa1)
 
         Next ' (t)
     End Sub
@@ -97,7 +97,7 @@ Partial Public Class frmVerkkotiliote
         Dim selite1, selite2, summa1 As String
         Dim sel2, tp, summa2 As String
         Dim p1 As Integer
-        Dim Velkatili, TiliNettituloon As String
+        Dim TiliD, TiliS As String
 
         strR = txtLahdeAineisto.Text
         ' This splits on LF only, so any CR stays at the end of each line.
@@ -166,11 +166,11 @@ Partial Public Class frmVerkkotiliote
 
 
             If summa2.Contains("-") Then
-                TiliNettituloon = txtTili.Text
-                Velkatili = "????"
+                TiliS = txtTili.Text
+                TiliD = "????"
             Else
-                Velkatili = txtTili.Text
-                TiliNettituloon = "????"
+                TiliD = txtTili.Text
+                TiliS = "????"
             End If
 
             ' "1.234,56-" becomes "1234,56" before Summana.
@@ -184,7 +184,7 @@ Partial Public Class frmVerkkotiliote
             If i + 2 <= UBound(rows, 1) Then selite1 = rows(i + 2) Else selite1 = ""
 
             selite1 = ilmanEtunollia(selite1)
-            grd.Rows.Add(txtTosno.Text, t0, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite2, selite1, Velkatili, TiliNettituloon, summa2)
+            grd.Rows.Add(txtTosno.Text, t0, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite2, selite1, TiliD, TiliS, summa2)
 
             i = i + 1 'laskuri
         Loop
@@ -203,7 +203,7 @@ Partial Public Class frmVerkkotiliote
         Dim selite1, selite2, summa1, seli2 As String
         Dim aa() As String
         Dim siv() As String
-        Dim Velkatili, TiliNettituloon As String
+        Dim TiliD, TiliS As String
 
         strR = txtLahdeAineisto.Text
         Dim vRows() As String = strR.Split(vbLf)
@@ -255,11 +255,11 @@ Partial Public Class frmVerkkotiliote
                     If i + 2 <= UBound(vRows) Then selite2 = ilmanEtunollia(vRows(i + 2)) Else selite2 = ""
 
                     If summa1.Contains("-") Then
-                        TiliNettituloon = txtTili.Text
-                        Velkatili = "????"
+                        TiliS = txtTili.Text
+                        TiliD = "????"
                     Else
-                        Velkatili = txtTili.Text
-                        TiliNettituloon = "????"
+                        TiliD = txtTili.Text
+                        TiliS = "????"
                     End If
 
                     summa1 = fe_KorvaaMerkki(summa1, ".", "") ' euromäärän pilkku piste
@@ -267,7 +267,7 @@ Partial Public Class frmVerkkotiliote
                     summa1 = fe_KorvaaMerkki(summa1, "+", "")
                     summa1 = Summana(summa1)
 
-                    grd.Rows.Add(txtTosno.Text, t0, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, Velkatili, TiliNettituloon, summa1)
+                    grd.Rows.Add(txtTosno.Text, t0, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, TiliD, TiliS, summa1)
 
                 ElseIf siv(1).Length = 4 And vainNumerot(siv(1)) = siv(1) And (siv(UBound(siv)).Contains("+") Or siv(UBound(siv)).Contains("-")) Then
 
@@ -293,11 +293,11 @@ Partial Public Class frmVerkkotiliote
 
 
                     If summa1.Contains("-") Then
-                        TiliNettituloon = txtTili.Text
-                        Velkatili = "????"
+                        TiliS = txtTili.Text
+                        TiliD = "????"
                     Else
-                        Velkatili = txtTili.Text
-                        TiliNettituloon = "????"
+                        TiliD = txtTili.Text
+                        TiliS = "????"
                     End If
 
                     summa1 = fe_KorvaaMerkki(summa1, ".", "") ' euromäärän pilkku piste
@@ -305,7 +305,7 @@ Partial Public Class frmVerkkotiliote
                     summa1 = fe_KorvaaMerkki(summa1, "+", "")
                     summa1 = Summana(summa1)
 
-                    grd.Rows.Add(txtTosno.Text, t0, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, Velkatili, TiliNettituloon, summa1)
+                    grd.Rows.Add(txtTosno.Text, t0, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, TiliD, TiliS, summa1)
 
                 End If
 
@@ -325,7 +325,7 @@ Partial Public Class frmVerkkotiliote
         Dim i, ii As Integer
         Dim vk As String
         Dim t0 As String
-        Dim selite1, selite2, selite0, summa1, s1, vastatili As String
+        Dim selite1, TiliD, selite0, summa1, s1, TiliS As String
         Dim laji As Integer
         Dim p, p2 As Integer
         Dim p1 As Integer
@@ -382,8 +382,8 @@ Partial Public Class frmVerkkotiliote
                 vk = ""
             End If
 
-            selite2 = "????"
-            vastatili = "????"
+            TiliD = "????"
+            TiliS = "????"
 
             p = -1
 
@@ -401,15 +401,13 @@ Partial Public Class frmVerkkotiliote
 
             If p > 0 Then
 
-                ' The sign sits four characters after p, right after the two decimals. In this
-                ' routine selite2 and vastatili are the debit and credit account columns, not
-                ' descriptions.
+                ' The sign sits four characters after p, right after the two decimals.
                 If selite1.Substring(p + 4, 1) = "+" Then
-                    selite2 = txtTili.Text
-                    vastatili = "????"
+                    TiliD = txtTili.Text
+                    TiliS = "????"
                 Else
-                    vastatili = txtTili.Text
-                    selite2 = "????"
+                    TiliS = txtTili.Text
+                    TiliD = "????"
                 End If
 
             End If
@@ -561,7 +559,7 @@ Partial Public Class frmVerkkotiliote
             s2 = SisainenTrim(s2)
 
 
-            grd.Rows.Add(txtTosno.Text, t0, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite0, selite1, selite2, vastatili, s2)
+            grd.Rows.Add(txtTosno.Text, t0, txtLaji.Text, txtKustP.Text, txtLsno.Text, selite0, selite1, TiliD, TiliS, s2)
 
 
             ' ii is the expected sequence number of the current transaction and goes up once per

@@ -127,7 +127,7 @@ Partial Public Class frmVerkkotiliote
             ' The name is the current time to the second, joined to gJuurenPolku without a
             ' separator, so that path must end in one. Two saves within the same second get
             ' the same name, and the older file is deleted.
-            Dim tiedToso As String = Globalit.gJuurenPolku & Format(Now, "yyyy-MM-dd-HH-mm-ss") & ".tul"
+            Dim tiedosto As String = Globalit.gJuurenPolku & Format(Now, "yyyy-MM-dd-HH-mm-ss") & ".tul"
             Dim txt As String = ""
             For r As Integer = 0 To grd.Rows.Count - 1
                 For c As Integer = 0 To grd.Columns.Count - 1
@@ -139,10 +139,10 @@ Partial Public Class frmVerkkotiliote
                 ' vbNewLine is CR+LF, the separator the load splits lines on.
                 txt = txt & vbNewLine
             Next
-            If IO.File.Exists(tiedToso) Then Kill(tiedToso)
-            File.WriteAllText(tiedToso, txt)
-            lblRivejaKpl.Text = "Tallennettu tulkinta nimelle " & tiedToso
-            If chkAvaaTallennettuTulkintatulosMuistiossa.Checked = True Then Process.Start("notepad", tiedToso)
+            If IO.File.Exists(tiedosto) Then Kill(tiedosto)
+            File.WriteAllText(tiedosto, txt)
+            lblRivejaKpl.Text = "Tallennettu tulkinta nimelle " & tiedosto
+            If chkAvaaTallennettuTulkintatulosMuistiossa.Checked = True Then Process.Start("notepad", tiedosto)
         Else
             MsgBox("ei tallennettavia rivejä. Tulkitse ensin", , "EI TULKITTUJA RIVEJÄ")
         End If
@@ -166,8 +166,8 @@ Partial Public Class frmVerkkotiliote
         ofDlg.FilterIndex = 1
         ofDlg.RestoreDirectory = True
         If ofDlg.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim tiedToso As String = ofDlg.FileName
-            Dim txt As String = File.ReadAllText(tiedToso)
+            Dim tiedosto As String = ofDlg.FileName
+            Dim txt As String = File.ReadAllText(tiedosto)
             ' The text after the final line break gives one empty element, which the
             ' field-count check skips.
             Dim rivit() As String = txt.Split({vbCrLf}, StringSplitOptions.None)
@@ -214,7 +214,7 @@ Partial Public Class frmVerkkotiliote
     Private Sub cmdTallennaTulkintaNimella_Click(sender As Object, e As EventArgs) Handles cmdTallennaTulkintaNimella.Click
         If grd.Rows.Count > 0 Then
             ' The suggested name is the timestamp without an extension, inside gJuurenPolku.
-            Dim tiedToso As String = Globalit.gJuurenPolku & Format(Now, "yyyy-MM-dd-HH-mm-ss")
+            Dim tiedosto As String = Globalit.gJuurenPolku & Format(Now, "yyyy-MM-dd-HH-mm-ss")
             Dim tallennaDlg As New SaveFileDialog
             Dim polku As String = Globalit.gJuurenPolku
             tallennaDlg.InitialDirectory = polku
@@ -222,10 +222,10 @@ Partial Public Class frmVerkkotiliote
             tallennaDlg.FilterIndex = 1
             tallennaDlg.RestoreDirectory = True
             tallennaDlg.Title = "Tallennetaan tulkinta (esim. varmuuskopioksi)"
-            tallennaDlg.FileName = tiedToso
+            tallennaDlg.FileName = tiedosto
 
             If tallennaDlg.ShowDialog() = DialogResult.OK Then
-                tiedToso = tallennaDlg.FileName
+                tiedosto = tallennaDlg.FileName
                 Dim txt As String = ""
                 For r As Integer = 0 To grd.Rows.Count - 1
                     For c As Integer = 0 To grd.Columns.Count - 1
@@ -234,10 +234,10 @@ Partial Public Class frmVerkkotiliote
                     txt = txt & vbNewLine
                 Next
                 ' Any existing file with the chosen name is deleted before writing.
-                If IO.File.Exists(tiedToso) Then Kill(tiedToso)
-                File.WriteAllText(tiedToso, txt)
-                lblRivejaKpl.Text = "Tallennettu tulkinta nimelle " & tiedToso
-                If chkAvaaTallennettuTulkintatulosMuistiossa.Checked = True Then Process.Start("notepad", tiedToso)
+                If IO.File.Exists(tiedosto) Then Kill(tiedosto)
+                File.WriteAllText(tiedosto, txt)
+                lblRivejaKpl.Text = "Tallennettu tulkinta nimelle " & tiedosto
+                If chkAvaaTallennettuTulkintatulosMuistiossa.Checked = True Then Process.Start("notepad", tiedosto)
 
             End If
         Else
