@@ -11,7 +11,7 @@ Partial Public Class frmVerkkotiliote
         Dim lahtotiedot As String = Me.txtLahdeAineisto.Text
 
         lahtotiedot = lahtotiedot.Replace("" & vbCr, "")
-        Dim s() As String = lahtotiedot.Split(CType(vbLf, Char))
+        Dim s() As String = lahtotiedot.Split(vbLf)
 
         Dim alkaen As Boolean = False
         Dim i As Integer = 0
@@ -216,7 +216,7 @@ Partial Public Class frmVerkkotiliote
                 LohkoPoisto = LohkoPoisto + 6
                 jatko = y.Substring(LohkoPoisto - 1)
 
-                Dim jat() As String = jatko.Split(CType("/", Char))
+                Dim jat() As String = jatko.Split("/")
                 jatko = jat(0).Trim
                 If UBound(jat) = 0 Then
                     Dim ch As String
@@ -269,30 +269,30 @@ Partial Public Class frmVerkkotiliote
                 jatko = s(indeksi + 1)
             End If
 
-            Dim vaade As Integer
+            Dim lajikoodi As Integer
 
             If jatko.Length < 3 Then
-                vaade = Val(jatko)
+                lajikoodi = Val(jatko)
             Else
-                vaade = Val(jatko.Substring(0, 3))
+                lajikoodi = Val(jatko.Substring(0, 3))
             End If
-            ' vaade is the number in jatko's first three characters. 720 takes the untrimmed line
+            ' lajikoodi is the number in jatko's first three characters. 720 takes the untrimmed line
             ' two below as payee, and 710 clears the payee.
-            If vaade = 720 Then
+            If lajikoodi = 720 Then
                 saaja = s(indeksi + 2)
             End If
 
-            If vaade = 710 Then
+            If lajikoodi = 710 Then
                 saaja = ""
             End If
 
             ' For codes 700–799 the code and the following space are cut from jatko; a bare code
             ' leaves it empty.
-            If vaade >= 700 And vaade <= 799 Then
+            If lajikoodi >= 700 And lajikoodi <= 799 Then
                 jatko = Mid(jatko, 5)
             End If
 
-            If vaade = 702 Then
+            If lajikoodi = 702 Then
 
                 If s(indeksi + 1).Trim.StartsWith("LÄHTEVÄT") Then
 
@@ -343,7 +343,7 @@ Partial Public Class frmVerkkotiliote
         Dim lahtotiedot As String = Me.txtLahdeAineisto.Text
 
         lahtotiedot = lahtotiedot.Replace("" & vbCr, "")
-        Dim s() As String = lahtotiedot.Split(CType(vbLf, Char))
+        Dim s() As String = lahtotiedot.Split(vbLf)
 
         Dim indeksi As Integer = 0
         Dim kpl As Integer = 1
@@ -473,7 +473,7 @@ Partial Public Class frmVerkkotiliote
                 LohkoPoisto = LohkoPoisto + 6
                 jatko = y.Substring(LohkoPoisto - 1)
 
-                Dim jat() As String = jatko.Split(CType("/", Char))
+                Dim jat() As String = jatko.Split("/")
                 jatko = jat(0).Trim
                 If UBound(jat) = 0 Then
                     Dim ch As String
@@ -519,20 +519,20 @@ Partial Public Class frmVerkkotiliote
             End If
 
 
-            Dim vaade As Integer = Val(Mid(jatko, 1, 3))
-            If vaade = 720 Then
+            Dim lajikoodi As Integer = Val(Mid(jatko, 1, 3))
+            If lajikoodi = 720 Then
                 saaja = s(indeksi + 2)
             End If
 
-            If vaade = 710 Then
+            If lajikoodi = 710 Then
                 saaja = ""
             End If
 
-            If vaade >= 700 And vaade <= 799 Then
+            If lajikoodi >= 700 And lajikoodi <= 799 Then
                 jatko = Mid(jatko, 5)
             End If
 
-            If vaade = 702 Then
+            If lajikoodi = 702 Then
 
                 If s(indeksi + 1).Trim.StartsWith("LÄHTEVÄT") Then
 
@@ -572,7 +572,7 @@ Partial Public Class frmVerkkotiliote
         Dim lahtotiedot As String = Me.txtLahdeAineisto.Text
 
         lahtotiedot = lahtotiedot.Replace("" & vbCr, "")
-        Dim s() As String = lahtotiedot.Split(CType(vbLf, Char))
+        Dim s() As String = lahtotiedot.Split(vbLf)
 
         Dim indeksi As Integer = 0
         Dim kpl As Integer = 1
@@ -690,7 +690,7 @@ Partial Public Class frmVerkkotiliote
                 LohkoPoisto = LohkoPoisto + 6
                 jatko = y.Substring(LohkoPoisto - 1)
 
-                Dim jat() As String = jatko.Split(CType("/", Char))
+                Dim jat() As String = jatko.Split("/")
                 jatko = jat(0).Trim
                 If UBound(jat) = 0 Then
                     Dim ch As String

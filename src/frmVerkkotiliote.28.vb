@@ -6,9 +6,9 @@ Partial Public Class frmVerkkotiliote
         ' Tunnistetaan vain emätiedon perusteella. Filussa ei ole otsikkotietoja
 
         Dim txt As String = txtLahdeAineisto.Text
-        Dim aRivi, ylaRivi As String
+        Dim aRivi, pvm As String
         Dim t, RiviNr As Integer
-        Dim l, vaink As String
+        Dim l, rivinLoppu As String
         Dim Rivi() As String = txt.Split(vbLf)
         t = 0
         RiviNr = 1
@@ -23,16 +23,16 @@ Partial Public Class frmVerkkotiliote
             Loop
             If t >= UBound(Rivi) Then Exit Sub
 
-            ylaRivi = htmlTapahtumanPaivays(aRivi)
-            ylaRivi = ylaRivi.Substring(0, 2) & "." & ylaRivi.Substring(2, 2) & "." & txtVuosi.Text
-            vaink = Rivi(t).Substring(82).Trim
+            pvm = htmlTapahtumanPaivays(aRivi)
+            pvm = pvm.Substring(0, 2) & "." & pvm.Substring(2, 2) & "." & txtVuosi.Text
+            rivinLoppu = Rivi(t).Substring(82).Trim
             l = ""
             ' Reads the amount backwards from the end of the line. Digits, minus and spaces are
             ' kept and a period becomes the decimal comma; the first other character ends the
             ' scan. Val("0") is 0, so zero is tested separately. Example: "Maksu 12.50-" gives
             ' "12,50-".
-            For pp = vaink.Length - 1 To 0 Step -1
-                Dim ch As String = vaink.Substring(pp, 1)
+            For pp = rivinLoppu.Length - 1 To 0 Step -1
+                Dim ch As String = rivinLoppu.Substring(pp, 1)
                 If Val(ch) <> 0 Or ch = "0" Or ch = "-" Or ch = " " Then
                     l = ch & l
                 ElseIf ch = "." Then
@@ -79,7 +79,7 @@ Partial Public Class frmVerkkotiliote
             l = l.Replace("-", "")
             ' Spaces used as thousand separators go too. Example: "1 234,56-" becomes "1234,56".
             l = l.Replace(" ", "")
-            grd.Rows.Add(txtTosno.Text, ylaRivi, txtLaji.Text, txtKustP.Text, txtLsno.Text, tapa, ts, ktp, ktl, l)
+            grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tapa, ts, ktp, ktl, l)
             RiviNr = RiviNr + 1
             ' Skips the reference line two below, which would otherwise be searched for a date.
             t = t + 2
@@ -89,7 +89,7 @@ Partial Public Class frmVerkkotiliote
     Sub tulk_aktia_yr_html_verkkotiliote_maal()
 
         Dim txt As String = txtLahdeAineisto.Text
-        Dim l, ktl, ktp, ylaRivi, aRivi, vaink, ts, tapa As String
+        Dim l, ktl, ktp, pvm, aRivi, rivinLoppu, ts, tapa As String
         Dim t, v As Integer
         Dim Rivi() As String = txt.Split(vbLf)
         t = 0
@@ -112,12 +112,12 @@ Partial Public Class frmVerkkotiliote
             ' InStr is 1-based, so index v + 4 is the first character after the five-character
             ' code. That gives ddmm, and the year comes from the form. Example: "... J   0503"
             ' gives "05.03." followed by the year.
-            ylaRivi = aRivi.Substring(v + 4, 2) & "." & aRivi.Substring(v + 6, 2) & "." & txtVuosi.Text
+            pvm = aRivi.Substring(v + 4, 2) & "." & aRivi.Substring(v + 6, 2) & "." & txtVuosi.Text
 
-            vaink = Rivi(t).Substring(82).Trim
+            rivinLoppu = Rivi(t).Substring(82).Trim
             l = ""
-            For pp = vaink.Length - 1 To 0 Step -1
-                Dim ch As String = vaink.Substring(pp, 1)
+            For pp = rivinLoppu.Length - 1 To 0 Step -1
+                Dim ch As String = rivinLoppu.Substring(pp, 1)
                 If Val(ch) <> 0 Or ch = "0" Or ch = "-" Or ch = " " Then
                     l = ch & l
                 ElseIf ch = "." Then
@@ -155,7 +155,7 @@ Partial Public Class frmVerkkotiliote
 
             l = l.Replace("-", "")
             l = l.Replace(" ", "")
-            grd.Rows.Add(txtTosno.Text, ylaRivi, txtLaji.Text, txtKustP.Text, txtLsno.Text, tapa, ts, ktp, ktl, l)
+            grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tapa, ts, ktp, ktl, l)
             t = t + 1
         Loop
     End Sub
@@ -163,7 +163,7 @@ Partial Public Class frmVerkkotiliote
     Sub tulk_omasp_yr_html_verkkotiliote_maal()
 
         Dim txt As String = txtLahdeAineisto.Text
-        Dim l, ktl, ktp, ylaRivi, aRivi, vaink, ts, tapa As String
+        Dim l, ktl, ktp, pvm, aRivi, rivinLoppu, ts, tapa As String
         Dim t, v As Integer
         Dim Rivi() As String = txt.Split(vbLf)
         t = 0
@@ -183,13 +183,13 @@ Partial Public Class frmVerkkotiliote
                 v = InStr(aRivi, " JE  ")
             End If
             ' Muutetaan päivämäärä
-            ylaRivi = aRivi.Substring(v + 4, 2) & "." & aRivi.Substring(v + 6, 2) & "." & txtVuosi.Text
+            pvm = aRivi.Substring(v + 4, 2) & "." & aRivi.Substring(v + 6, 2) & "." & txtVuosi.Text
 
             ' muutetaan valuuta
-            vaink = Rivi(t).Substring(87).Trim
+            rivinLoppu = Rivi(t).Substring(87).Trim
             l = ""
-            For pp = vaink.Length - 1 To 0 Step -1
-                Dim ch As String = vaink.Substring(pp, 1)
+            For pp = rivinLoppu.Length - 1 To 0 Step -1
+                Dim ch As String = rivinLoppu.Substring(pp, 1)
                 If Val(ch) <> 0 Or ch = "0" Or ch = "-" Or ch = " " Then
                     l = ch & l
                 ElseIf ch = "." Then
@@ -224,7 +224,7 @@ Partial Public Class frmVerkkotiliote
 
             l = l.Replace("-", "")
             l = l.Replace(" ", "")
-            grd.Rows.Add(txtTosno.Text, ylaRivi, txtLaji.Text, txtKustP.Text, txtLsno.Text, tapa, ts, ktp, ktl, l)
+            grd.Rows.Add(txtTosno.Text, pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, tapa, ts, ktp, ktl, l)
             t = t + 1
         Loop
     End Sub
@@ -323,13 +323,13 @@ Partial Public Class frmVerkkotiliote
 
         ' Toimii tarkalleen Holvin ensimmäisellä PDF-muodolla
 
-        Dim ktl, ktp, viite, selite As String
+        Dim ktl, ktp, viite, summa As String
         Dim t As Integer
         Dim r2 As String
         Dim r(), viesti, tok, rc As String
         Dim ts As Long = 0
 
-        selite = ""
+        summa = ""
         Dim Rivi() As String = txtLahdeAineisto.Text.Split(vbLf)
 
         t = 0
@@ -387,10 +387,10 @@ Partial Public Class frmVerkkotiliote
             If viite.ToLower.StartsWith("viite:") Then viite = viite.Substring(6).Trim
             If viite.ToLower.StartsWith("viesti:") Then viite = viite.Substring(7).Trim
 
-            selite = Rivi(t).Substring(rc.Length + 1)
+            summa = Rivi(t).Substring(rc.Length + 1)
 
             ' A plus means money in, and the bank account goes to the eighth grid column.
-            If selite.Contains("+") Then
+            If summa.Contains("+") Then
                 ktl = txtTili.Text
                 ktp = "????"
             Else
@@ -398,8 +398,8 @@ Partial Public Class frmVerkkotiliote
                 ktl = "????"
             End If
             ' Drops the trailing space and sign. Example: "3 12,50 +" gives "12,50".
-            selite = selite.Substring(0, selite.Length - 2).Trim
-            grd.Rows.Add(txtTosno.Text, tok, txtLaji.Text, txtKustP.Text, txtLsno.Text, viesti, viite, ktl, ktp, selite)
+            summa = summa.Substring(0, summa.Length - 2).Trim
+            grd.Rows.Add(txtTosno.Text, tok, txtLaji.Text, txtKustP.Text, txtLsno.Text, viesti, viite, ktl, ktp, summa)
             t = t + 1
         Loop
     End Sub

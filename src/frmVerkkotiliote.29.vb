@@ -4,16 +4,16 @@ Partial Public Class frmVerkkotiliote
 #Region "HOLVI - pdf-konvertoitu, joka on Holvin muotoa 2"
 
     Sub tulk_holvi_pdf_3()
-        Dim KorhoPP As String, Viite As String
+        Dim selite As String, Viite As String
 
         Dim SumStr As String = ""
         Dim tapino As Long
         Dim tapstr As String
         Dim ots As String
         Dim rr As Integer
-        Dim ulotsm As String = txtLahdeAineisto.Text
-        Dim otskentat() As String = ulotsm.Split(vbLf)
-        Dim tolokset() As String
+        Dim txt As String = txtLahdeAineisto.Text
+        Dim rivit() As String = txt.Split(vbLf)
+        Dim osat() As String
         Dim ots2() As String
         Dim tapvmstr As String
 
@@ -23,7 +23,7 @@ Partial Public Class frmVerkkotiliote
 
         ' Stops at the first line that starts with "1 " or carries " + " or " - ". This is where
         ' the first transaction's amount line is expected.
-        While rr < UBound(otskentat) - 2 And Not otskentat(rr).StartsWith("1 ") And Not (otskentat(rr).Trim.Contains(" + ") Or otskentat(rr).Trim.Contains(" - "))
+        While rr < UBound(rivit) - 2 And Not rivit(rr).StartsWith("1 ") And Not (rivit(rr).Trim.Contains(" + ") Or rivit(rr).Trim.Contains(" - "))
             rr += 1
         End While
 
@@ -35,44 +35,44 @@ Partial Public Class frmVerkkotiliote
 
         ' The loop ends three lines before the last, so rr+1 to rr+3 are always valid indexes.
         ' Input of fewer than four lines adds no rows.
-        While (rr < UBound(otskentat) - 2)
+        While (rr < UBound(rivit) - 2)
             ' The two appended spaces make Split return at least three items, so ots2(1) exists
             ' even for a one-word line.
-            ots = otskentat(rr) + Strings.Space(2)
+            ots = rivit(rr) + Strings.Space(2)
             ots2 = ots.Split(Chr(32))
 
 
             ' A date line has a dot date as its first token and a non-empty second token. The
             ' second token is used as the transaction date.
-            While rr < UBound(otskentat) - 2 And (ots2(1).Trim = "" Or onkoPaivamaaraMuotoa(ots2(0)) = False)
+            While rr < UBound(rivit) - 2 And (ots2(1).Trim = "" Or onkoPaivamaaraMuotoa(ots2(0)) = False)
                 rr += 1
-                ots = otskentat(rr) + Strings.Space(2)
+                ots = rivit(rr) + Strings.Space(2)
                 ots2 = ots.Split(Chr(32))
             End While
 
             ' If no further date line is found before the stop point, the parse ends. Rows already
             ' added stay in the grid.
-            If rr = UBound(otskentat) - 2 Then
+            If rr = UBound(rivit) - 2 Then
                 Exit Sub
 
             End If
 
             tapvmstr = ots2(1)
 
-            KorhoPP = otskentat(rr + 1)
-            Viite = otskentat(rr + 2)
+            selite = rivit(rr + 1)
+            Viite = rivit(rr + 2)
 
 
             ' If the third line after the date line starts with "Viesti:", the second line becomes
             ' the description and the text after the prefix becomes the reference.
-            If otskentat(rr + 3).ToLower.StartsWith("viesti:") Then
-                KorhoPP = Viite
-                Viite = otskentat(rr + 3).Substring(7).Trim()
+            If rivit(rr + 3).ToLower.StartsWith("viesti:") Then
+                selite = Viite
+                Viite = rivit(rr + 3).Substring(7).Trim()
             End If
 
-            If otskentat(rr + 3).ToLower.StartsWith("viite:") Then
-                KorhoPP = Viite
-                Viite = otskentat(rr + 3).Substring(6).Trim()
+            If rivit(rr + 3).ToLower.StartsWith("viite:") Then
+                selite = Viite
+                Viite = rivit(rr + 3).Substring(6).Trim()
 
             End If
 
@@ -84,15 +84,15 @@ Partial Public Class frmVerkkotiliote
 
             ' Transactions must be numbered 1, 2, 3… in order. The n-th amount line is the next
             ' line starting with "n " that holds " + " or " - "; "12 " does not match "1 ".
-            While rr < UBound(otskentat) - 2 And Not (otskentat(rr).StartsWith(tapstr & " ") And (otskentat(rr).Trim.Contains(" + ") Or otskentat(rr).Trim.Contains(" - ")))
+            While rr < UBound(rivit) - 2 And Not (rivit(rr).StartsWith(tapstr & " ") And (rivit(rr).Trim.Contains(" + ") Or rivit(rr).Trim.Contains(" - ")))
                 rr += 1
             End While
 
 
-            tolokset = otskentat(rr).Split(Chr(32))
+            osat = rivit(rr).Split(Chr(32))
             ' The sign and the amount must be the last two space-separated tokens. For example,
             ' "... + 12,50" gives "+12,50".
-            SumStr = tolokset(UBound(tolokset) - 1) + tolokset(UBound(tolokset))
+            SumStr = osat(UBound(osat) - 1) + osat(UBound(osat))
 
             Dim vastTili As String
             Dim tili As String
@@ -116,17 +116,17 @@ Partial Public Class frmVerkkotiliote
             If Viite.ToLower.StartsWith("viesti:") Then Viite = Viite.Substring(7).Trim
             ' For "Lähtevä maksu" the description is taken five lines above the amount line. If
             ' that line is a "Viesti:" line, it is taken six lines above instead.
-            If Viite.ToLower.StartsWith("lähtevä maksu") Then KorhoPP = otskentat(rr - 5)
-            If KorhoPP.ToLower.StartsWith("viesti:") Then KorhoPP = otskentat(rr - 6)
-            If KorhoPP.ToUpper.StartsWith("FI") Then                   'saajan tilinro
+            If Viite.ToLower.StartsWith("lähtevä maksu") Then selite = rivit(rr - 5)
+            If selite.ToLower.StartsWith("viesti:") Then selite = rivit(rr - 6)
+            If selite.ToUpper.StartsWith("FI") Then                   'saajan tilinro
                 ' The account number moves to the reference column and the reference text to the
                 ' description.
-                Dim vapaaTeksti As String = KorhoPP
-                KorhoPP = Viite
+                Dim vapaaTeksti As String = selite
+                selite = Viite
                 Viite = vapaaTeksti
             End If
 
-            grd.Rows.Add(Me.txtTosno.Text, tapvmstr, Me.txtLaji.Text, Me.txtKustP.Text, Me.txtLsno.Text, KorhoPP, Viite, vastTili, tili, SumStr)
+            grd.Rows.Add(Me.txtTosno.Text, tapvmstr, Me.txtLaji.Text, Me.txtKustP.Text, Me.txtLsno.Text, selite, Viite, vastTili, tili, SumStr)
 
             ' The next date line is searched from the line after the amount line.
             rr += 1
@@ -142,16 +142,16 @@ Partial Public Class frmVerkkotiliote
     ''' and "Reserved:" prefixes. Finnish prefixes are stripped as well.
     ''' </summary>
     Sub tulk_holvi_pdf_4()
-        Dim KorhoPP As String, Viite As String
+        Dim selite As String, Viite As String
 
         Dim SumStr As String = ""
         Dim tapino As Long
         Dim tapstr As String
         Dim ots As String
         Dim rr As Integer
-        Dim ulotsm As String = txtLahdeAineisto.Text
-        Dim otskentat() As String = ulotsm.Split(vbLf)
-        Dim tolokset() As String
+        Dim txt As String = txtLahdeAineisto.Text
+        Dim rivit() As String = txt.Split(vbLf)
+        Dim osat() As String
         Dim ots2() As String
         Dim tapvmstr As String
 
@@ -159,25 +159,25 @@ Partial Public Class frmVerkkotiliote
         tapino = 0
         rr = 0
 
-        While rr < UBound(otskentat) - 2 And Not otskentat(rr).StartsWith("1 ") And Not (otskentat(rr).Trim.Contains(" + ") Or otskentat(rr).Trim.Contains(" - "))
+        While rr < UBound(rivit) - 2 And Not rivit(rr).StartsWith("1 ") And Not (rivit(rr).Trim.Contains(" + ") Or rivit(rr).Trim.Contains(" - "))
             rr += 1
         End While
 
 
         If rr > 6 Then rr -= 6 Else rr = 0
 
-        While (rr < UBound(otskentat) - 2)
-            ots = otskentat(rr) + Strings.Space(2)
+        While (rr < UBound(rivit) - 2)
+            ots = rivit(rr) + Strings.Space(2)
             ots2 = ots.Split(Chr(32))
 
 
-            While rr < UBound(otskentat) - 2 And (ots2(1).Trim = "" Or onkoPaivamaaraMuotoaSlash(ots2(0)) = False)
+            While rr < UBound(rivit) - 2 And (ots2(1).Trim = "" Or onkoPaivamaaraMuotoaSlash(ots2(0)) = False)
                 rr += 1
-                ots = otskentat(rr) + Strings.Space(2)
+                ots = rivit(rr) + Strings.Space(2)
                 ots2 = ots.Split(Chr(32))
             End While
 
-            If rr = UBound(otskentat) - 2 Then
+            If rr = UBound(rivit) - 2 Then
                 Exit Sub
 
             End If
@@ -190,18 +190,18 @@ Partial Public Class frmVerkkotiliote
 
             tapvmstr = fe_KorvaaMerkki(tapvmstr, "/", ".")
 
-            KorhoPP = otskentat(rr + 1)
-            Viite = otskentat(rr + 2)
+            selite = rivit(rr + 1)
+            Viite = rivit(rr + 2)
 
 
-            If otskentat(rr + 3).ToLower.StartsWith("reference:") Then
-                KorhoPP = Viite
-                Viite = otskentat(rr + 3).Substring(10).Trim()
+            If rivit(rr + 3).ToLower.StartsWith("reference:") Then
+                selite = Viite
+                Viite = rivit(rr + 3).Substring(10).Trim()
             End If
 
-            If otskentat(rr + 3).ToLower.StartsWith("message:") Then
-                KorhoPP = Viite
-                Viite = otskentat(rr + 3).Substring(8).Trim()
+            If rivit(rr + 3).ToLower.StartsWith("message:") Then
+                selite = Viite
+                Viite = rivit(rr + 3).Substring(8).Trim()
             End If
 
             If Viite.ToLower.StartsWith("reference:") Then Viite = Viite.Substring(10).Trim
@@ -216,7 +216,7 @@ Partial Public Class frmVerkkotiliote
             tapstr = tapino.ToString.Trim
             rr += 1
 
-            While rr < UBound(otskentat) - 2 And Not (otskentat(rr).StartsWith(tapstr & " ") And (otskentat(rr).Trim.Contains(" + ") Or otskentat(rr).Trim.Contains(" - ")))
+            While rr < UBound(rivit) - 2 And Not (rivit(rr).StartsWith(tapstr & " ") And (rivit(rr).Trim.Contains(" + ") Or rivit(rr).Trim.Contains(" - ")))
                 rr += 1
             End While
 
@@ -224,11 +224,11 @@ Partial Public Class frmVerkkotiliote
             ' amount line.
             If Viite.ToLower.StartsWith("viite:") Then Viite = Viite.Substring(6).Trim
             If Viite.ToLower.StartsWith("viesti:") Then Viite = Viite.Substring(7).Trim
-            If Viite.ToLower.StartsWith("lähtevä maksu") Then KorhoPP = otskentat(rr - 5)
-            If KorhoPP.ToLower.StartsWith("viesti:") Then KorhoPP = otskentat(rr - 6)
+            If Viite.ToLower.StartsWith("lähtevä maksu") Then selite = rivit(rr - 5)
+            If selite.ToLower.StartsWith("viesti:") Then selite = rivit(rr - 6)
 
-            tolokset = otskentat(rr).Split(Chr(32))
-            SumStr = tolokset(UBound(tolokset) - 1) + tolokset(UBound(tolokset))
+            osat = rivit(rr).Split(Chr(32))
+            SumStr = osat(UBound(osat) - 1) + osat(UBound(osat))
 
             Dim vastTili As String
             Dim tili As String
@@ -244,7 +244,7 @@ Partial Public Class frmVerkkotiliote
             SumStr = SumStr.Substring(1)
             SumStr = Summana(SumStr)   'muuttaa suomalaisen luvun eurooppalaiseksi
 
-            grd.Rows.Add(Me.txtTosno.Text, tapvmstr, Me.txtLaji.Text, Me.txtKustP.Text, Me.txtLsno.Text, KorhoPP, Viite, vastTili, tili, SumStr)
+            grd.Rows.Add(Me.txtTosno.Text, tapvmstr, Me.txtLaji.Text, Me.txtKustP.Text, Me.txtLsno.Text, selite, Viite, vastTili, tili, SumStr)
 
             rr += 1
         End While
@@ -324,9 +324,9 @@ Partial Public Class frmVerkkotiliote
         ' read as is.
         If Not chkMuunnaAakkoset.Checked Then
             If d.ShowDialog() = DialogResult.OK Then
-                Dim tilinro As String = d.FileName
+                Dim tiedostonimi As String = d.FileName
                 ' Only a lowercase ".pdf" ending is refused.
-                If tilinro.Substring(tilinro.Length - 4, 4) = ".pdf" Then
+                If tiedostonimi.Substring(tiedostonimi.Length - 4, 4) = ".pdf" Then
                     MsgBox("En voi avata pdf-tiedostoa sellaisenaan. Tarkoitus on, että kävisit maalaamassa ja kopioimassa pdf-tiedoston sisällön ja liittäisit sen alla olevaan tekstikenttään. Taikka tallenna kopioitu tieto tekstitiedostoksi ja avaa tähän tekstitiedosto.")
                     Exit Sub
                 End If
@@ -339,8 +339,8 @@ Partial Public Class frmVerkkotiliote
 
         Else
             If d.ShowDialog() = DialogResult.OK Then
-                Dim tilinro As String = d.FileName
-                If tilinro.Substring(tilinro.Length - 4, 4) = ".pdf" Then
+                Dim tiedostonimi As String = d.FileName
+                If tiedostonimi.Substring(tiedostonimi.Length - 4, 4) = ".pdf" Then
                     MsgBox("En voi avata pdf-tiedostoa sellaisenaan. Tarkoitus on, että kävisit maalaamassa ja kopioimassa pdf-tiedoston sisällön ja liittäisit sen alla olevaan tekstikenttään. Taikka tallenna kopioitu tieto tekstitiedostoksi ja avaa tähän tekstitiedosto.")
                     Exit Sub
                 End If

@@ -24,8 +24,8 @@ Partial Public Class frmVerkkotiliote
         ' at 21–24.
         If t.Substring(18, 1) = " " And t.Substring(23, 1) = " " And vainNumerot(t.Substring(19, 4)) = t.Substring(19, 4) Or t.Substring(20, 1) = " " And t.Substring(25, 1) = " " And vainNumerot(t.Substring(21, 4)) = t.Substring(21, 4) Then
             Dim lk As String
-            Dim kk As Integer
             Dim pp As Integer
+            Dim kk As Integer
 
             ' Markers are tried in the order " A ", " J ", " K ". Whenever the current marker is
             ' absent, fixed position 19 is tried instead, so a valid value there wins before later
@@ -35,15 +35,15 @@ Partial Public Class frmVerkkotiliote
                 If t.Contains(lk) Then
                     ' InStr is 1-based, so InStr + 2 used as a 0-based index is the first
                     ' character after the three-character marker.
-                    kk = Val(t.Substring(InStr(t, lk) + 2, 2))
-                    pp = Val(t.Substring(InStr(t, lk) + 4, 2))
+                    pp = Val(t.Substring(InStr(t, lk) + 2, 2))
+                    kk = Val(t.Substring(InStr(t, lk) + 4, 2))
                     ' The first two digits must be 1–31 and the next two 1–12, so the result is
                     ' day then month, e.g. "2503".
-                    If kk >= 1 And kk <= 31 And pp >= 1 And pp <= 12 Then Return t.Substring(InStr(t, lk) + 2, 4)
+                    If pp >= 1 And pp <= 31 And kk >= 1 And kk <= 12 Then Return t.Substring(InStr(t, lk) + 2, 4)
                 Else
-                    kk = Val(t.Substring(19, 2))
-                    pp = Val(t.Substring(21, 2))
-                    If kk >= 1 And kk <= 31 And pp >= 1 And pp <= 12 Then Return t.Substring(19, 4)
+                    pp = Val(t.Substring(19, 2))
+                    kk = Val(t.Substring(21, 2))
+                    If pp >= 1 And pp <= 31 And kk >= 1 And kk <= 12 Then Return t.Substring(19, 4)
                 End If
             Next
         End If
@@ -54,12 +54,12 @@ Partial Public Class frmVerkkotiliote
     ''' "".
     ''' </summary>
     Function htmlTapahtumanPaivays(t As String) As String
-        Dim kk As Integer
         Dim pp As Integer
+        Dim kk As Integer
         If t.Length > 23 + 5 Then
-            kk = Val(t.Substring(23, 2))
-            pp = Val(t.Substring(25, 2))
-            If kk >= 1 And kk <= 31 And pp >= 1 And pp <= 12 Then Return t.Substring(23, 4)
+            pp = Val(t.Substring(23, 2))
+            kk = Val(t.Substring(25, 2))
+            If pp >= 1 And pp <= 31 And kk >= 1 And kk <= 12 Then Return t.Substring(23, 4)
         End If
         Return ""
     End Function
