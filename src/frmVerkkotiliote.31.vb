@@ -167,93 +167,93 @@ Valmis:
         Dim muokattuAineisto As String = txtLahdeAineisto.Text
         muokattuAineisto = muokattuAineisto.Replace(vbCr, "")
         ' CRs are removed first, so the text splits the same way with CRLF or LF line ends.
-        Dim alkupVastvm() As String = muokattuAineisto.Split(vbLf)
-        Dim treduLiput() As String     'Kentät
-        Dim viimVastvm As String = ""
+        Dim rivit() As String = muokattuAineisto.Split(vbLf)
+        Dim sanat() As String     'Kentät
+        Dim Selite As String = ""
         Dim Tapahtvm As String = ""
         Dim Selite1 As String = ""
         Dim Maara As String = ""
         Dim Tilinumero As String
         Dim Vastatili As String
-        Dim seuraavanTapahtumanAlkupaiva As String
+        Dim pvmRivi As String
         Dim pv As Long = 0      'Rivinumero
         Dim tapvRivinRivinumero As Long
 
         pv = 0
         tapvRivinRivinumero = 1
         ' The last element, which is empty when the text ends with a newline, is never examined.
-        Do While pv < UBound(alkupVastvm)
+        Do While pv < UBound(rivit)
 
-            treduLiput = alkupVastvm(pv).Split(" ")
+            sanat = rivit(pv).Split(" ")
 
             ' A line needs at least two words so that the second-to-last word can be indexed; the
             ' "xxx" words can never equal a running number.
-            If UBound(treduLiput) = 0 Or UBound(treduLiput) = 1 Then    'Vältetään tyhjärivi ja rivi, jossa on vain yksi sana.
+            If UBound(sanat) = 0 Or UBound(sanat) = 1 Then    'Vältetään tyhjärivi ja rivi, jossa on vain yksi sana.
                 Dim apu2(1) As String
                 apu2(0) = "xxx"
                 apu2(1) = "xxx"
-                treduLiput = apu2
+                sanat = apu2
             End If
 
             ' Skips forward to the next reference payment line or to a line carrying the expected
             ' running number. Numbering starts at 1 and grows by one per added row, so
             ' transactions must appear as 1, 2, 3 in that order.
-            Do While pv < UBound(alkupVastvm) And Not alkupVastvm(pv).StartsWith("705 VIITESUORITUSPALV.,PANO// 1") _
-            And Not treduLiput(UBound(treduLiput) - 1) = tapvRivinRivinumero.ToString.Trim _
-            And Not alkupVastvm(pv).StartsWith(tapvRivinRivinumero.ToString.Trim & " ")
+            Do While pv < UBound(rivit) And Not rivit(pv).StartsWith("705 VIITESUORITUSPALV.,PANO// 1") _
+            And Not sanat(UBound(sanat) - 1) = tapvRivinRivinumero.ToString.Trim _
+            And Not rivit(pv).StartsWith(tapvRivinRivinumero.ToString.Trim & " ")
                 pv += 1
-                treduLiput = alkupVastvm(pv).Split(" ")
-                If UBound(treduLiput) = 0 Or UBound(treduLiput) = 1 Then    'Vältetään tyhjärivi ja rivi, jossa on vain yksi sana.
+                sanat = rivit(pv).Split(" ")
+                If UBound(sanat) = 0 Or UBound(sanat) = 1 Then    'Vältetään tyhjärivi ja rivi, jossa on vain yksi sana.
                     Dim apu2(1) As String
                     apu2(0) = "xxx"
                     apu2(1) = "xxx"
-                    treduLiput = apu2
+                    sanat = apu2
                 End If
             Loop
 
-            If pv < UBound(alkupVastvm) Then
+            If pv < UBound(rivit) Then
                 ' For a reference payment line the amount is its last word, and the date is the
                 ' second word of the next line. That next line is consumed here.
-                If alkupVastvm(pv).StartsWith("705 VIITESUORITUSPALV.,PANO//") Then
-                    viimVastvm = "VIITESUORITUSPALV.,PANO"
+                If rivit(pv).StartsWith("705 VIITESUORITUSPALV.,PANO//") Then
+                    Selite = "VIITESUORITUSPALV.,PANO"
                     Selite1 = ""
-                    Dim kentat() As String = alkupVastvm(pv).Split(" ")
+                    Dim kentat() As String = rivit(pv).Split(" ")
                     Maara = kentat(UBound(kentat))
-                    Dim kentat2() As String = alkupVastvm(pv + 1).Split(" ")
+                    Dim kentat2() As String = rivit(pv + 1).Split(" ")
                     Tapahtvm = kentat2(1)
                     pv = pv + 1
-                ElseIf alkupVastvm(pv).StartsWith(tapvRivinRivinumero.ToString.Trim & " ") Then
-                    Dim kentat() As String = alkupVastvm(pv).Split(" ")
+                ElseIf rivit(pv).StartsWith(tapvRivinRivinumero.ToString.Trim & " ") Then
+                    Dim kentat() As String = rivit(pv).Split(" ")
                     Maara = kentat(UBound(kentat)) 'Määrä
                     Dim indx As Integer = pv - 1
-                    seuraavanTapahtumanAlkupaiva = alkupVastvm(indx) & "          "
-                    Do While indx > 0 And (Not seuraavanTapahtumanAlkupaiva.Length = 20 Or Not seuraavanTapahtumanAlkupaiva.Substring(2, 1) = "." Or Not seuraavanTapahtumanAlkupaiva.Substring(5, 1) = ".")
+                    pvmRivi = rivit(indx) & "          "
+                    Do While indx > 0 And (Not pvmRivi.Length = 20 Or Not pvmRivi.Substring(2, 1) = "." Or Not pvmRivi.Substring(5, 1) = ".")
                         indx = indx - 1 'Edellisen rivin päivämäärään, joka on tapahtumien päiväys
-                        seuraavanTapahtumanAlkupaiva = alkupVastvm(indx) & "          "
+                        pvmRivi = rivit(indx) & "          "
                     Loop
-                    Tapahtvm = alkupVastvm(indx)
+                    Tapahtvm = rivit(indx)
                     ' The line after the date holds the descriptions. The text before the first
                     ' "/" becomes Selite1 and the part after it becomes the first description
                     ' column.
-                    Dim nollaanviemispaiva() As String = alkupVastvm(indx + 1).Split("/")
-                    If UBound(nollaanviemispaiva) >= 1 Then viimVastvm = nollaanviemispaiva(1)
-                    If UBound(nollaanviemispaiva) >= 0 Then Selite1 = nollaanviemispaiva(0)
+                    Dim seliteOsat() As String = rivit(indx + 1).Split("/")
+                    If UBound(seliteOsat) >= 1 Then Selite = seliteOsat(1)
+                    If UBound(seliteOsat) >= 0 Then Selite1 = seliteOsat(0)
                 Else
                     ' The running number can also be the second-to-last word. Then the
                     ' descriptions are on this same line and the date is on the line above.
-                    If treduLiput(UBound(treduLiput) - 1) = tapvRivinRivinumero.ToString.Trim Then
-                        Dim nollaanviemispaiva() As String = alkupVastvm(pv).Split("/")
-                        If UBound(nollaanviemispaiva) >= 1 Then viimVastvm = nollaanviemispaiva(1)
-                        Selite1 = nollaanviemispaiva(0)
-                        Dim kentat() As String = alkupVastvm(pv).Split(" ")
+                    If sanat(UBound(sanat) - 1) = tapvRivinRivinumero.ToString.Trim Then
+                        Dim seliteOsat() As String = rivit(pv).Split("/")
+                        If UBound(seliteOsat) >= 1 Then Selite = seliteOsat(1)
+                        Selite1 = seliteOsat(0)
+                        Dim kentat() As String = rivit(pv).Split(" ")
                         Maara = kentat(UBound(kentat)) 'Määrä
-                        Tapahtvm = alkupVastvm(pv - 1) 'Tapvm
+                        Tapahtvm = rivit(pv - 1) 'Tapvm
                     End If
                 End If
 
                 ' Without a "/" part, the whole text moves to the first description column.
-                If viimVastvm = "" Then
-                    viimVastvm = Selite1
+                If Selite = "" Then
+                    Selite = Selite1
                     Selite1 = ""
                 End If
                 ' A minus sign means money out, so the bank account goes to column 8 and column 7
@@ -266,17 +266,17 @@ Valmis:
                     Tilinumero = "????"
                 End If
                 Maara = fe_KorvaaMerkki(Maara, "-", "")
-                Dim voitto As Double
-                voitto = EuroYht.fe_yleisVal(Maara)
+                Dim maaraApu As Double
+                maaraApu = EuroYht.fe_yleisVal(Maara)
                 ' The number is written with at least one integer digit and two decimals, for
                 ' example 1234.5 gives "1234.50" with the current culture's separator.
-                Maara = voitto.ToString("###########0.00")
+                Maara = maaraApu.ToString("###########0.00")
                 Maara = Summana(Maara)
 
-                grd.Rows.Add(txtTosno.Text, Tapahtvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, viimVastvm, Selite1, Vastatili, Tilinumero, Maara)
+                grd.Rows.Add(txtTosno.Text, Tapahtvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, Selite, Selite1, Vastatili, Tilinumero, Maara)
                 tapvRivinRivinumero = tapvRivinRivinumero + 1
                 Tapahtvm = ""
-                viimVastvm = ""
+                Selite = ""
                 Selite1 = ""
                 Maara = ""
             End If  'sama kuin pv < ubound
@@ -287,8 +287,8 @@ Valmis:
     End Sub
 
     Private Sub Button2_Click_3(sender As System.Object, e As System.EventArgs)
-        Dim adsam As String = File.ReadAllText(gJuurenPolku & "~hopohop.txt")
-        If adsam.Substring(0, 1) = "0" Then
+        Dim sisalto As String = File.ReadAllText(gJuurenPolku & "~hopohop.txt")
+        If sisalto.Substring(0, 1) = "0" Then
             MsgBox("Eka merkki on 0 (nolla)")
         Else
             MsgBox("Eka merkki ei ole 0 (nolla)")
@@ -353,82 +353,80 @@ Valmis:
         Dim Vastatili As String = ""
         Dim Tulolaji As String = ""
 
-        Dim tapahtumarivi As String
+        Dim aineisto As String
         Dim Maara As String
         Dim maaraApu As Double
-        Dim maaranMiinusmerkkinen As String
-        Dim maaranMiinusmerkkinenApu As String
+        Dim maaraTeksti As String
         Dim pv As Long
-        Dim tietenIsoKirjainRivi() As String
+        Dim rivit() As String
         Dim Tapvm3 As String
         Dim i As Integer
         Dim lapsenTapahtumaMaara As Integer
 
-        tapahtumarivi = txtLahdeAineisto.Text
+        aineisto = txtLahdeAineisto.Text
         ' LFs are removed and the text is split at CR, so each record must end in CR.
-        If Not tapahtumarivi.StartsWith("T") Then Exit Sub
-        tapahtumarivi = tapahtumarivi.Replace(vbLf, "")
-        tietenIsoKirjainRivi = tapahtumarivi.Split(vbCr)
-        For i = 0 To UBound(tietenIsoKirjainRivi)
-            tietenIsoKirjainRivi(i) = sepa_DosSkanditWiniksi(tietenIsoKirjainRivi(i))
+        If Not aineisto.StartsWith("T") Then Exit Sub
+        aineisto = aineisto.Replace(vbLf, "")
+        rivit = aineisto.Split(vbCr)
+        For i = 0 To UBound(rivit)
+            rivit(i) = sepa_DosSkanditWiniksi(rivit(i))
         Next
         pv = 0
-        Do While pv < UBound(tietenIsoKirjainRivi)
+        Do While pv < UBound(rivit)
 
             ' Only T10 records produce rows. T11 records are read only as the record that directly
             ' follows a T10.
-            If tietenIsoKirjainRivi(pv).StartsWith("T10") Then
+            If rivit(pv).StartsWith("T10") Then
                 ' This is day.month from fixed positions; for example, "0924" at positions 44-47
                 ' gives "24.09.", and the year comes from txtVuosi.
-                Dim LainaaKytketty As String = tietenIsoKirjainRivi(pv).Substring(46, 2) & "." & tietenIsoKirjainRivi(pv).Substring(44, 2) & "."
-                Tapahtvm = tietenIsoKirjainRivi(pv).Substring(40, 2) & "." & tietenIsoKirjainRivi(pv).Substring(38, 2) & "."
+                Dim maksupvm As String = rivit(pv).Substring(46, 2) & "." & rivit(pv).Substring(44, 2) & "."
+                Tapahtvm = rivit(pv).Substring(40, 2) & "." & rivit(pv).Substring(38, 2) & "."
                 If Tapahtvm = "00.00." Then Tapahtvm = ""
-                Tapvm3 = LainaaKytketty & txtVuosi.Text
-                Selite1 = tietenIsoKirjainRivi(pv).Substring(108, 35)
-                Selite2 = tietenIsoKirjainRivi(pv).Substring(52, 35)
+                Tapvm3 = maksupvm & txtVuosi.Text
+                Selite1 = rivit(pv).Substring(108, 35)
+                Selite2 = rivit(pv).Substring(52, 35)
                 ' An all-zero reference field is ignored; otherwise the reference, without leading
                 ' zeros, replaces Selite2.
-                If tietenIsoKirjainRivi(pv).Substring(159, 20) <> "00000000000000000000" Then
-                    Selite2 = ilmanEtunollia(tietenIsoKirjainRivi(pv).Substring(159, 20))
+                If rivit(pv).Substring(159, 20) <> "00000000000000000000" Then
+                    Selite2 = ilmanEtunollia(rivit(pv).Substring(159, 20))
                 End If
                 If Trim(LCase(Selite2)) = "saapuvat viitemaksut" Then
-                    If tietenIsoKirjainRivi(pv + 1).StartsWith("T11") Then
+                    If rivit(pv + 1).StartsWith("T11") Then
                         ' A type "01" T11 record carries the number of reference payments in
                         ' positions 8-15, giving for example "Viitemaksut 12 kpl".
-                        If tietenIsoKirjainRivi(pv + 1).Substring(6, 2) = "01" Then
-                            lapsenTapahtumaMaara = Val(tietenIsoKirjainRivi(pv + 1).Substring(8, 8))
+                        If rivit(pv + 1).Substring(6, 2) = "01" Then
+                            lapsenTapahtumaMaara = Val(rivit(pv + 1).Substring(8, 8))
                             Selite1 = "Viitemaksut " & lapsenTapahtumaMaara & " kpl"
                         End If
                     End If
                 End If
                 If Trim(Selite1 & "") = "" And Trim(LCase(Selite2)) = "palvelumaksu" Then Selite1 = "Palvelumaksu"
                 If Trim(Selite1 & "") = "" And Trim(LCase(Selite2)) = "laskujen maksupalvelu" Then
-                    If tietenIsoKirjainRivi(pv + 1).StartsWith("T11") Then
-                        Selite1 = tietenIsoKirjainRivi(pv + 1).Substring(8).Trim
+                    If rivit(pv + 1).StartsWith("T11") Then
+                        Selite1 = rivit(pv + 1).Substring(8).Trim
                     End If
                 End If
-                Tulolaji = tietenIsoKirjainRivi(pv).Substring(87, 1)
+                Tulolaji = rivit(pv).Substring(87, 1)
                 ' The amount is 18 digits in cents with the sign at position 87; for example
                 ' "000000000000012345" gives 123.45 and then "123,45".
-                maaraApu = Val(tietenIsoKirjainRivi(pv).Substring(88, 18)) / 100
-                maaranMiinusmerkkinenApu = Trim(maaraApu.ToString("###########0.00"))
-                maaranMiinusmerkkinen = maaranMiinusmerkkinenApu.Replace(".", ",")
-                Maara = maaranMiinusmerkkinen
+                maaraApu = Val(rivit(pv).Substring(88, 18)) / 100
+                maaraTeksti = Trim(maaraApu.ToString("###########0.00"))
+                Maara = maaraTeksti.Replace(".", ",")
                 If Tulolaji = "+" Then
                     ' A non-zero character at position 187 puts "****" in place of the bank
                     ' account. Records ending before position 187 count as zero.
-                    If tietenIsoKirjainRivi(pv).Length < 188 Then
+                    If rivit(pv).Length < 188 Then
                         Vastatili = txtTili.Text
-                    ElseIf Val(tietenIsoKirjainRivi(pv).Substring(187, 1)) = 0 Then
+                    ElseIf Val(rivit(pv).Substring(187, 1)) = 0 Then
                         Vastatili = txtTili.Text
                     Else
                         Vastatili = "****"
                     End If
                     Tilinumero = "????"
                 Else
-                    If tietenIsoKirjainRivi(pv).Length < 188 Then
+                    If rivit(pv).Length < 188 Then
                         Tilinumero = txtTili.Text
-                    ElseIf Val(tietenIsoKirjainRivi(pv).Substring(187, 1)) = 0 Then
+                    ElseIf Val(rivit(pv).Substring(187, 1)) = 0 Then
                         Tilinumero = txtTili.Text
                     Else
                         Tilinumero = "****"
@@ -440,7 +438,7 @@ Valmis:
                 ' a zero row is followed by a non-zero one, the "????" placeholder in the previous
                 ' row becomes "****".
                 If grd.Rows.Count > 0 Then
-                    If Val("" & grd.Item(2, grd.Rows.Count - 1).Value.ToString) = 0 And Val(tietenIsoKirjainRivi(pv).PadRight(188).Substring(187, 1)) <> 0 Then
+                    If Val("" & grd.Item(2, grd.Rows.Count - 1).Value.ToString) = 0 And Val(rivit(pv).PadRight(188).Substring(187, 1)) <> 0 Then
                         If grd.Item(7, grd.Rows.Count - 1).Value.ToString = "????" Then
                             grd.Item(7, grd.Rows.Count - 1).Value = "****"
                         ElseIf grd.Item(8, grd.Rows.Count - 1).Value.ToString = "????" Then
@@ -449,7 +447,7 @@ Valmis:
                     End If
                 End If
 
-                grd.Rows.Add(txtTosno.Text, Tapvm3, tietenIsoKirjainRivi(pv).PadRight(188).Substring(187, 1), txtKustP.Text, txtLsno.Text, Selite1, Selite2, Vastatili, Tilinumero, Maara)
+                grd.Rows.Add(txtTosno.Text, Tapvm3, rivit(pv).PadRight(188).Substring(187, 1), txtKustP.Text, txtLsno.Text, Selite1, Selite2, Vastatili, Tilinumero, Maara)
                 pv = pv + 1
             Else
                 pv = pv + 1
@@ -477,21 +475,20 @@ Valmis:
         Dim Selite2 As String = ""
         Dim Vastatili As String = ""
 
-        Dim tapahtumaRivi As String
+        Dim aineisto As String
         Dim Maara As String = ""
         Dim maaraApu As Double
-        Dim maaranMiinusmerkkinenApu As String
-        Dim maaranMiinusmerkkinen As String
+        Dim maaraTeksti As String
         Dim pv As Integer
         Dim tulokenttia() As String
-        Dim tasaiseksiLeikattuRivi() As String
+        Dim rivit() As String
 
-        tapahtumaRivi = txtLahdeAineisto.Text
-        tasaiseksiLeikattuRivi = tapahtumaRivi.Replace(vbLf, "").Split(vbCr)
+        aineisto = txtLahdeAineisto.Text
+        rivit = aineisto.Replace(vbLf, "").Split(vbCr)
 
         pv = 0
-        Do While pv < UBound(tasaiseksiLeikattuRivi)
-            tulokenttia = tasaiseksiLeikattuRivi(pv).Split(";")
+        Do While pv < UBound(rivit)
+            tulokenttia = rivit(pv).Split(";")
 
             ' A "T" record sets the date and description that carry over to all following records
             ' until the next "T" record.
@@ -514,9 +511,8 @@ Valmis:
                     Vastatili = "****"
                     maaraApu = maaraApu
                 End If
-                maaranMiinusmerkkinenApu = Trim(maaraApu.ToString("###########0.00"))
-                maaranMiinusmerkkinen = maaranMiinusmerkkinenApu.Replace(".", ",")
-                Maara = maaranMiinusmerkkinen
+                maaraTeksti = Trim(maaraApu.ToString("###########0.00"))
+                Maara = maaraTeksti.Replace(".", ",")
 
                 ' Selite2 goes to column 5 and Selite1 to column 6.
                 grd.Rows.Add(txtTosno.Text, Tapahtvm, "", "", "", Selite2, Selite1, Tilinumero, Vastatili, Maara)
@@ -542,26 +538,26 @@ Valmis:
         Dim Maara3 As String
         Dim Maara2 As Double
         Dim Tosrivit() As String
-        Dim tapvRiviAlkuperainen As String
+        Dim aineisto As String
         Dim rivino As Integer
 
-        tapvRiviAlkuperainen = txtLahdeAineisto.Text
-        Tosrivit = tapvRiviAlkuperainen.Split(vbCr) 'Erottaa tositteet toisistaan
+        aineisto = txtLahdeAineisto.Text
+        Tosrivit = aineisto.Split(vbCr) 'Erottaa tositteet toisistaan
 
         rivino = 0
         Do While rivino < UBound(Tosrivit)
             ' Each line is tab separated; purchase and sales lists use different field positions.
-            Dim Saap_tapvrivisarja() As String = Tosrivit(rivino).Split(vbTab)
+            Dim kentat() As String = Tosrivit(rivino).Split(vbTab)
 
             If myynti = "osto" Then
 
-                vastvm = Saap_tapvrivisarja(0)
+                vastvm = kentat(0)
                 vastvm = vastvm.Replace("-", "")    'Tositepvm 20160924 / 2016-09-24
-                Tapahtvm = Saap_tapvrivisarja(3)
-                Selite1 = Saap_tapvrivisarja(1)
-                Selite2apu = Saap_tapvrivisarja(2)
-                Maaraapu = SisainenTrim(Saap_tapvrivisarja(5))
-                Selite2 = Saap_tapvrivisarja(7)
+                Tapahtvm = kentat(3)
+                Selite1 = kentat(1)
+                Selite2apu = kentat(2)
+                Maaraapu = SisainenTrim(kentat(5))
+                Selite2 = kentat(7)
 
                 ' A positive purchase puts the bank account in column 8; a negative one puts it in
                 ' column 7 and drops the minus sign.
@@ -576,11 +572,11 @@ Valmis:
             Else
                 ' Sales rows always get "1" in the first column.
                 vastvm = "1"
-                Tapahtvm = Saap_tapvrivisarja(4)
-                Selite1 = Saap_tapvrivisarja(0)
-                Selite2apu = Saap_tapvrivisarja(1)
-                Maaraapu = SisainenTrim(Saap_tapvrivisarja(6))
-                Selite2 = Saap_tapvrivisarja(2)
+                Tapahtvm = kentat(4)
+                Selite1 = kentat(0)
+                Selite2apu = kentat(1)
+                Maaraapu = SisainenTrim(kentat(6))
+                Selite2 = kentat(2)
 
                 ' A positive sale puts the receivables account in column 7; a negative one puts it
                 ' in column 8 and drops the minus sign.

@@ -5,14 +5,14 @@ Partial Public Class frmVerkkotiliote
         Dim rowA1 As String = ""
         Dim rowA2 As String = ""
         Dim rowB1 As String = ""
-        Dim rowC1 As Double
-        Dim rowD1 As String
-        Dim rowE1 As String
+        Dim summaLuku As Double
+        Dim deb As String
+        Dim kred As String
         Dim rowSeuraava As Integer
-        Dim rowS As String = ""
-        Dim rowS2 As String = ""
-        Dim rowF1i As String
-        Dim rowD2 As String
+        Dim selite As String = ""
+        Dim summa As String = ""
+        Dim pvm As String
+        Dim lisaSelite As String
         Dim muutFee_d_c As String
 
         ' CRLF, lone LF and CR all become CR, so any line ending splits the same way.
@@ -39,28 +39,28 @@ Partial Public Class frmVerkkotiliote
                     ' Only amounts with a comma third from the end, that is two decimals, start a
                     ' transaction.
                     If Maara.Substring(Maara.Length - 3, 1) = "," Then
-                        rowF1i = sar0(0).Substring(4, 2) & "." & sar0(0).Substring(2, 2) & ".20" & sar0(0).Substring(0, 2)
-                        rowS = Trim(sarakkeet(2).Split("/")(0))
-                        rowS2 = Maara
+                        pvm = sar0(0).Substring(4, 2) & "." & sar0(0).Substring(2, 2) & ".20" & sar0(0).Substring(0, 2)
+                        selite = Trim(sarakkeet(2).Split("/")(0))
+                        summa = Maara
                         Dim seuraava As String = splitLines(i + 1)
-                        Dim seuraavat10() As String = seuraava.Split(Chr(9))
+                        Dim seuraavanSarakkeet() As String = seuraava.Split(Chr(9))
                         ' The following line carries the counter-party text; "'0000" in its column
                         ' 1 drops the transaction.
-                        If Trim(seuraavat10(1)) <> "'0000" Then
-                            rowD2 = Trim(seuraavat10(2))
+                        If Trim(seuraavanSarakkeet(1)) <> "'0000" Then
+                            lisaSelite = Trim(seuraavanSarakkeet(2))
                             ' A positive amount debits txtTili, with "????" as the counter account
                             ' to fill in. A negative one credits it and is made positive, e.g.
                             ' "-12,50" gives 12.5 shown with two decimals.
-                            If fe_yleisVal(rowS2) > 0 Then
-                                rowD1 = txtTili.Text
-                                rowE1 = "????"
+                            If fe_yleisVal(summa) > 0 Then
+                                deb = txtTili.Text
+                                kred = "????"
                             Else
-                                rowE1 = txtTili.Text
-                                rowD1 = "????"
-                                rowC1 = -fe_yleisVal(rowS2)
-                                rowS2 = Trim(rowC1.ToString("###########0.00"))
+                                kred = txtTili.Text
+                                deb = "????"
+                                summaLuku = -fe_yleisVal(summa)
+                                summa = Trim(summaLuku.ToString("###########0.00"))
                             End If
-                            grd.Rows.Add({txtTosno.Text, rowF1i, "", "", "", rowS, rowD2, rowD1, rowE1, rowS2})
+                            grd.Rows.Add({txtTosno.Text, pvm, "", "", "", selite, lisaSelite, deb, kred, summa})
                         End If
                     End If
                 End If
@@ -75,75 +75,74 @@ Partial Public Class frmVerkkotiliote
         Dim rowA2 As String = ""
         Dim rowB1 As String = ""
         Dim rowC1 As Double
-        Dim rowD1 As String = ""
-        Dim rowE1 As String = ""
+        Dim deb As String = ""
+        Dim kred As String = ""
         Dim rowSeuraava As Integer
-        Dim rowS As String = ""
-        Dim rowS2 As String = ""
-        Dim rowF1i As String = ""
-        Dim rowD2 As String = ""
-        Dim muutFee_d_c As String = ""
+        Dim lisaSelite As String = ""
+        Dim saldoSumma As String = ""
+        Dim pvm As String = ""
+        Dim summa As String = ""
+        Dim selite As String = ""
 
         Dim splitLines As String() = txtLahdeAineisto.Text.Replace(vbCrLf, vbCr).Replace(Chr(10), vbCr).Split(vbCr)
         Dim rivi As Integer = 0
         ' Voucher numbers start from txtTosno and rise by one per voucher; non-numeric text gives
         ' 0.
-        Dim rowA1tavoite As Integer = CInt(Val(txtTosno.Text))
+        Dim tositenumero As Integer = CInt(Val(txtTosno.Text))
         Dim ekaVientiNimi As String = ""
         Dim nimiX As String = ""
         Dim saldo As Double = 0
         Dim edLimi As String = ""
 
         Do While (rivi <= UBound(splitLines))
-            Dim rivineContent As String = splitLines(rivi)
+            Dim riviTeksti As String = splitLines(rivi)
 
             ' A four-digit DDMM line sets the date for the following rows, e.g. "0504" gives
             ' "05.04." plus txtVuosi. "0000" is ignored, so the previous date stays.
-            If rivineContent.Length = 4 Then
-                If fe_vainNumeroita(rivineContent) Then
-                    If rivineContent <> "0000" Then 'äsken muutos: 0000 vastaan
-                        rowF1i = rivineContent.Substring(0, 2) & "." & rivineContent.Substring(2, 2) & "." & txtVuosi.Text
+            If riviTeksti.Length = 4 Then
+                If fe_vainNumeroita(riviTeksti) Then
+                    If riviTeksti <> "0000" Then 'äsken muutos: 0000 vastaan
+                        pvm = riviTeksti.Substring(0, 2) & "." & riviTeksti.Substring(2, 2) & "." & txtVuosi.Text
                     End If
                 End If
             End If
 
-            If rivineContent.Length > 4 Then
+            If riviTeksti.Length > 4 Then
                 ' Amount lines end in "(n,nn)": a closing parenthesis with a comma four characters
                 ' from the end.
-                If rivineContent.EndsWith(")") And rivineContent.Substring(rivineContent.Length - 4, 1) = "," Then
-                    Dim split1x() As String = rivineContent.Split("(")
-                    rowD2 = split1x(1)
-                    rowD2 = rowD2.Substring(0, rowD2.Length - 1)
-                    Dim rivinMaara As String = rowD2
-                    If rivineContent.StartsWith("No ") Then  'New transc on no
-                        Dim splitEka() As String = rivineContent.Split("(")
+                If riviTeksti.EndsWith(")") And riviTeksti.Substring(riviTeksti.Length - 4, 1) = "," Then
+                    Dim sulkuOsat() As String = riviTeksti.Split("(")
+                    summa = sulkuOsat(1)
+                    summa = summa.Substring(0, summa.Length - 1)
+                    Dim rivinMaara As String = summa
+                    If riviTeksti.StartsWith("No ") Then  'New transc on no
+                        Dim splitEka() As String = riviTeksti.Split("(")
                         Dim ed As String = nimiX
                         nimiX = splitEka(0).Trim
-                        Dim splery As String = splitEka(0).Trim
-                        Dim content() As String = splery.Split(" ")
-                        muutFee_d_c = ""
+                        Dim sanat() As String = nimiX.Split(" ")
+                        selite = ""
                         ' Words from index 2 to the second-to-last form the description; the last
                         ' word is the customer account.
-                        For kind As Integer = 2 To content.Length - 2
-                            muutFee_d_c = muutFee_d_c & content(kind) & " "
+                        For k As Integer = 2 To sanat.Length - 2
+                            selite = selite & sanat(k) & " "
                         Next
-                        muutFee_d_c = muutFee_d_c.Trim
+                        selite = selite.Trim
                         ' Kept as the description of the voucher's balancing row.
-                        If ekaVientiNimi = "" Then ekaVientiNimi = muutFee_d_c
+                        If ekaVientiNimi = "" Then ekaVientiNimi = selite
 
-                        Dim ed_asiakastilinro As String = content(UBound(content))
+                        Dim asiakastilinro As String = sanat(UBound(sanat))
                         ' A positive amount credits the customer account. A negative one debits
                         ' it, with the sign removed.
-                        If fe_yleisVal(rowD2) > 0 Then
-                            rowE1 = ed_asiakastilinro
-                            rowD1 = "****"
-                            Dim dbl1 As Double = fe_yleisVal(rowD2)
-                            rowD2 = Trim(dbl1.ToString("###########0.00"))
+                        If fe_yleisVal(summa) > 0 Then
+                            kred = asiakastilinro
+                            deb = "****"
+                            Dim dbl1 As Double = fe_yleisVal(summa)
+                            summa = Trim(dbl1.ToString("###########0.00"))
                         Else
-                            rowD1 = ed_asiakastilinro
-                            rowE1 = "****"
-                            Dim dbl1 As Double = -fe_yleisVal(rowD2)
-                            rowD2 = Trim(dbl1.ToString("###########0.00"))
+                            deb = asiakastilinro
+                            kred = "****"
+                            Dim dbl1 As Double = -fe_yleisVal(summa)
+                            summa = Trim(dbl1.ToString("###########0.00"))
                         End If
 
                         ' A change in the text before "(" closes the previous voucher. Its
@@ -152,21 +151,21 @@ Partial Public Class frmVerkkotiliote
                         ' voucher with its own amount.
                         If nimiX <> ed And ed <> "" Then
                             If saldo > 0 Then
-                                rowS2 = saldo.ToString("###########0.00")
-                                grd.Rows.Add({rowA1tavoite, rowF1i, "", "", "", ekaVientiNimi, "", txtTili.Text, "****", rowS2})
+                                saldoSumma = saldo.ToString("###########0.00")
+                                grd.Rows.Add({tositenumero, pvm, "", "", "", ekaVientiNimi, "", txtTili.Text, "****", saldoSumma})
                             Else
                                 Dim dbl1 As Double = -saldo
-                                rowS2 = dbl1.ToString("###########0.00")
-                                grd.Rows.Add({rowA1tavoite, rowF1i, "", "", "", ekaVientiNimi, "", "****", txtTili.Text, rowS2})
+                                saldoSumma = dbl1.ToString("###########0.00")
+                                grd.Rows.Add({tositenumero, pvm, "", "", "", ekaVientiNimi, "", "****", txtTili.Text, saldoSumma})
                             End If
-                            rowA1tavoite += 1
+                            tositenumero += 1
                             ' Uses the raw text, before it was reformatted.
                             saldo = fe_yleisVal(rivinMaara)
-                            ekaVientiNimi = muutFee_d_c
+                            ekaVientiNimi = selite
                         Else
                             saldo = saldo + fe_yleisVal(rivinMaara)
                         End If
-                        grd.Rows.Add({rowA1tavoite, rowF1i, "", "", "", muutFee_d_c, rowS, rowD1, rowE1, rowD2})
+                        grd.Rows.Add({tositenumero, pvm, "", "", "", selite, lisaSelite, deb, kred, summa})
                     End If
                 End If
             End If
@@ -175,12 +174,12 @@ Partial Public Class frmVerkkotiliote
         ' Closes the last voucher the same way, but with the last line's description instead of
         ' ekaVientiNimi. If no "No " line was read, saldo is 0 and a 0.00 row is still added.
         If saldo > 0 Then
-            rowS2 = saldo.ToString("###########0.00")
-            grd.Rows.Add({rowA1tavoite, rowF1i, "", "", "", muutFee_d_c, "", txtTili.Text, "****", rowS2})
+            saldoSumma = saldo.ToString("###########0.00")
+            grd.Rows.Add({tositenumero, pvm, "", "", "", selite, "", txtTili.Text, "****", saldoSumma})
         Else
             Dim dbl1 As Double = -saldo
-            rowS2 = dbl1.ToString("###########0.00")
-            grd.Rows.Add({rowA1tavoite, rowF1i, "", "", "", muutFee_d_c, "", "****", txtTili.Text, rowS2})
+            saldoSumma = dbl1.ToString("###########0.00")
+            grd.Rows.Add({tositenumero, pvm, "", "", "", selite, "", "****", txtTili.Text, saldoSumma})
         End If
     End Sub
 
@@ -202,12 +201,12 @@ Partial Public Class frmVerkkotiliote
         Dim pop_date As String
         Dim pop_selite As String
         Dim pop_euro As Double
-        Dim rowSeuraava As Long
+        Dim rivi As Long
         Dim pop_lisa As String
         Dim pop_tiliö As String
         Dim pop_tilivas As String
         Dim pop_sarake As Integer
-        Dim l6_savedEuro As String
+        Dim pop_summa As String
 
         Dim lahde = txtLahdeAineisto.Text
         ' CR becomes LF and each pair of LFs becomes one, so a CRLF gives a single break. Longer
@@ -216,21 +215,21 @@ Partial Public Class frmVerkkotiliote
         lahde = lahde.Replace(vbLf & vbLf, vbLf)
 
         Dim splitLines() As String = lahde.Split(vbLf)
-        rowSeuraava = UBound(splitLines)
+        rivi = UBound(splitLines)
 
         ' Scanned from the end, so rows enter the grid in reverse of the pasted order. The four
         ' lines below each date line are read as description, extra text, an unread line and the
         ' amount.
-        Do While (rowSeuraava >= 0)
-            If splitLines(rowSeuraava).Length < 6 Then
-                rowSeuraava -= 1
-            ElseIf splitLines(rowSeuraava).Substring(2, 1) = "." And splitLines(rowSeuraava).Substring(5, 1) = "." Then
-                pop_date = splitLines(rowSeuraava)
-                pop_selite = splitLines(rowSeuraava + 1)
-                pop_lisa = splitLines(rowSeuraava + 2)
-                If splitLines(rowSeuraava + 4).StartsWith("-1") Then pop_sarake = 3
+        Do While (rivi >= 0)
+            If splitLines(rivi).Length < 6 Then
+                rivi -= 1
+            ElseIf splitLines(rivi).Substring(2, 1) = "." And splitLines(rivi).Substring(5, 1) = "." Then
+                pop_date = splitLines(rivi)
+                pop_selite = splitLines(rivi + 1)
+                pop_lisa = splitLines(rivi + 2)
+                If splitLines(rivi + 4).StartsWith("-1") Then pop_sarake = 3
                 ' Non-breaking spaces used as thousands separators are removed before parsing.
-                pop_euro = fe_yleisVal(splitLines(rowSeuraava + 4).Replace(Chr(160), ""))
+                pop_euro = fe_yleisVal(splitLines(rivi + 4).Replace(Chr(160), ""))
                 ' A negative amount credits txtTili; a positive one debits it. "????" is left for
                 ' the counter account either way.
                 If pop_euro < 0 Then
@@ -240,200 +239,200 @@ Partial Public Class frmVerkkotiliote
                     pop_tiliö = txtTili.Text
                     pop_tilivas = "????"
                 End If
-                l6_savedEuro = (Math.Abs(pop_euro).ToString("###########0.00"))
-                l6_savedEuro = Summana(l6_savedEuro)
-                grd.Rows.Add({txtTosno.Text, pop_date, "", "", "", pop_selite, pop_lisa, pop_tiliö, pop_tilivas, l6_savedEuro})
+                pop_summa = (Math.Abs(pop_euro).ToString("###########0.00"))
+                pop_summa = Summana(pop_summa)
+                grd.Rows.Add({txtTosno.Text, pop_date, "", "", "", pop_selite, pop_lisa, pop_tiliö, pop_tilivas, pop_summa})
                 ' Records are taken to be exactly five lines, so stepping back five from a date
                 ' line lands on the previous record's date line.
-                rowSeuraava -= 5
+                rivi -= 5
             Else
-                rowSeuraava -= 1
+                rivi -= 1
             End If
         Loop
     End Sub
 
     Public Sub tulk_csv_paakirja_1()
-        Dim txt90r As String
-        Dim txt720r As String
+        Dim deb As String
+        Dim kred As String
 
         Dim pop_euro As Double
         Dim excelpäiväys As String
-        Dim save_all As String
+        Dim rivi As String
         Dim save_euro As String
         Dim save_02, save_05 As String
-        Dim save_conted() As String
+        Dim kentat() As String
 
-        Dim data_header As String = txtLahdeAineisto.Text
-        data_header = data_header.Replace(Chr(13), Chr(10))
-        data_header = data_header.Replace(Chr(10) & Chr(10), Chr(10))
+        Dim aineisto As String = txtLahdeAineisto.Text
+        aineisto = aineisto.Replace(Chr(13), Chr(10))
+        aineisto = aineisto.Replace(Chr(10) & Chr(10), Chr(10))
         ' Tabs become semicolons so pasted Excel cells and CSV text split the same way.
-        data_header = data_header.Replace(Chr(9), ";")
-        Dim data_lines() As String = data_header.Split(Chr(10))
+        aineisto = aineisto.Replace(Chr(9), ";")
+        Dim data_lines() As String = aineisto.Split(Chr(10))
         excelpäiväys = txtVuosi.Text
 
         For rivinro = 0 To UBound(data_lines)
-            save_all = data_lines(rivinro)
-            save_conted = save_all.Split(";")
+            rivi = data_lines(rivinro)
+            kentat = rivi.Split(";")
             ' Needs at least eight fields: the account in 0, the description in 1 and the amount
             ' in 7. Zero amounts are skipped, and a positive one debits the account. Every row
             ' gets txtVuosi as its date.
-            If UBound(save_conted) >= 7 Then
-                save_02 = save_conted(1)
-                save_05 = save_conted(7)
+            If UBound(kentat) >= 7 Then
+                save_02 = kentat(1)
+                save_05 = kentat(7)
                 pop_euro = fe_yleisVal(save_05)
                 If pop_euro <> 0 Then
                     If pop_euro < 0 Then
-                        txt720r = save_conted(0)
-                        txt90r = "****"
+                        kred = kentat(0)
+                        deb = "****"
                     Else
-                        txt90r = save_conted(0)
-                        txt720r = "****"
+                        deb = kentat(0)
+                        kred = "****"
                     End If
                     save_euro = (Math.Abs(pop_euro).ToString("###########0.00"))
                     save_euro = Summana(save_euro)
-                    grd.Rows.Add({txtTosno.Text, excelpäiväys, "", "", "", save_02, "", txt90r, txt720r, save_euro})
+                    grd.Rows.Add({txtTosno.Text, excelpäiväys, "", "", "", save_02, "", deb, kred, save_euro})
                 End If
             End If
         Next
     End Sub
 
     Public Sub tulk_csv_paakirja_2()
-        Dim txt90r As String
-        Dim txt720r As String
+        Dim deb As String
+        Dim kred As String
 
         Dim pop_euro As Double
         Dim excelpäiväys As String
-        Dim save_all As String
+        Dim rivi As String
         Dim save_euro As String
         Dim save_02, save_05 As String
-        Dim save_conted() As String
+        Dim kentat() As String
 
-        Dim data_header As String = txtLahdeAineisto.Text
-        data_header = data_header.Replace(Chr(13), Chr(10))
-        data_header = data_header.Replace(Chr(10) & Chr(10), Chr(10))
-        data_header = data_header.Replace(Chr(9), ";")
-        Dim data_lines() As String = data_header.Split(Chr(10))
+        Dim aineisto As String = txtLahdeAineisto.Text
+        aineisto = aineisto.Replace(Chr(13), Chr(10))
+        aineisto = aineisto.Replace(Chr(10) & Chr(10), Chr(10))
+        aineisto = aineisto.Replace(Chr(9), ";")
+        Dim data_lines() As String = aineisto.Split(Chr(10))
         excelpäiväys = txtVuosi.Text
 
         For rivinro = 0 To UBound(data_lines)
-            save_all = data_lines(rivinro)
-            save_conted = save_all.Split(";")
-            If UBound(save_conted) >= 7 Then
-                save_02 = save_conted(1)
+            rivi = data_lines(rivinro)
+            kentat = rivi.Split(";")
+            If UBound(kentat) >= 7 Then
+                save_02 = kentat(1)
                 ' Same as the first ledger layout, except the amount is in column 6.
-                save_05 = save_conted(6)
+                save_05 = kentat(6)
                 pop_euro = fe_yleisVal(save_05)
                 If pop_euro <> 0 Then
                     If pop_euro < 0 Then
-                        txt720r = save_conted(0)
-                        txt90r = "****"
+                        kred = kentat(0)
+                        deb = "****"
                     Else
-                        txt90r = save_conted(0)
-                        txt720r = "****"
+                        deb = kentat(0)
+                        kred = "****"
                     End If
                     save_euro = (Math.Abs(pop_euro).ToString("###########0.00"))
                     save_euro = Summana(save_euro)
-                    grd.Rows.Add({txtTosno.Text, excelpäiväys, "", "", "", save_02, "", txt90r, txt720r, save_euro})
+                    grd.Rows.Add({txtTosno.Text, excelpäiväys, "", "", "", save_02, "", deb, kred, save_euro})
                 End If
             End If
         Next
     End Sub
 
     Public Sub tulk_csv_paakirja_3()
-        Dim txt90r As String
-        Dim txt720r As String
+        Dim deb As String
+        Dim kred As String
 
         Dim pop_euro As Double
         Dim excelpäiväys As String
-        Dim save_all As String
+        Dim rivi As String
         Dim save_euro As String
         Dim save_02, save_03, save_04, save_05, save_06, save_07, save_08, save_09, save_10 As String
-        Dim save_conted() As String
+        Dim kentat() As String
 
-        Dim data_header As String = txtLahdeAineisto.Text
-        data_header = data_header.Replace(Chr(13), Chr(10))
-        data_header = data_header.Replace(Chr(10) & Chr(10), Chr(10))
-        data_header = data_header.Replace(Chr(9), ";")
-        Dim data_lines() As String = data_header.Split(Chr(10))
+        Dim aineisto As String = txtLahdeAineisto.Text
+        aineisto = aineisto.Replace(Chr(13), Chr(10))
+        aineisto = aineisto.Replace(Chr(10) & Chr(10), Chr(10))
+        aineisto = aineisto.Replace(Chr(9), ";")
+        Dim data_lines() As String = aineisto.Split(Chr(10))
 
         For rivinro = 0 To UBound(data_lines)
-            save_all = data_lines(rivinro)
-            save_conted = save_all.Split(";")
+            rivi = data_lines(rivinro)
+            kentat = rivi.Split(";")
             ' Zero rows are not skipped here. Column 7 holds the debit amount; when it is not
             ' positive, the amount comes from column 8 as a credit. Column 3 gives the voucher
             ' number and column 6 the date.
-            If UBound(save_conted) >= 10 Then
-                save_03 = save_conted(3)
-                save_06 = save_conted(6)
-                save_02 = save_conted(2)
-                save_09 = save_conted(9)
-                save_10 = save_conted(10)
-                save_05 = save_conted(5)
+            If UBound(kentat) >= 10 Then
+                save_03 = kentat(3)
+                save_06 = kentat(6)
+                save_02 = kentat(2)
+                save_09 = kentat(9)
+                save_10 = kentat(10)
+                save_05 = kentat(5)
                 save_07 = ""
-                pop_euro = fe_yleisVal(save_conted(7))
+                pop_euro = fe_yleisVal(kentat(7))
                 If pop_euro > 0 Then
-                    txt90r = save_conted(0)
-                    txt720r = "****"
+                    deb = kentat(0)
+                    kred = "****"
                 Else
-                    txt90r = "****"
-                    txt720r = save_conted(0)
-                    pop_euro = fe_yleisVal(save_conted(8))
+                    deb = "****"
+                    kred = kentat(0)
+                    pop_euro = fe_yleisVal(kentat(8))
                 End If
                 save_euro = (Math.Abs(pop_euro).ToString("###########0.00"))
                 save_euro = Summana(save_euro)
-                grd.Rows.Add({save_03, save_06, save_02, save_09, save_10, save_05, save_07, txt90r, txt720r, save_euro})
+                grd.Rows.Add({save_03, save_06, save_02, save_09, save_10, save_05, save_07, deb, kred, save_euro})
             End If
         Next
     End Sub
 
     Public Sub tulk_csv_paakirja_4()
-        Dim txt90r As String
-        Dim txt720r As String
+        Dim deb As String
+        Dim kred As String
 
         Dim pop_euro As Double
         Dim pop_euro1 As Double
         Dim pop_euro2 As Double
         Dim excelpäiväys As String
-        Dim save_all As String
+        Dim rivi As String
         Dim save_euro As String
         Dim save_01, save_02, save_03, save_04, save_05, save_06, save_07, save_08, save_09, save_10 As String
-        Dim save_conted() As String
+        Dim kentat() As String
 
-        Dim data_header As String = txtLahdeAineisto.Text
-        data_header = data_header.Replace(Chr(13), Chr(10))
-        data_header = data_header.Replace(Chr(10) & Chr(10), Chr(10))
+        Dim aineisto As String = txtLahdeAineisto.Text
+        aineisto = aineisto.Replace(Chr(13), Chr(10))
+        aineisto = aineisto.Replace(Chr(10) & Chr(10), Chr(10))
 
-        Dim data_lines() As String = data_header.Split(Chr(10))
+        Dim data_lines() As String = aineisto.Split(Chr(10))
 
         ' Starts at 1 to skip the header line. Tabs are not converted, so only semicolon-separated
         ' text splits.
         For rivinro = 1 To UBound(data_lines)
-            save_all = data_lines(rivinro)
-            save_conted = save_all.Split(";")
-            If UBound(save_conted) >= 19 Then
-                save_01 = save_conted(19)
-                save_02 = save_conted(11)
+            rivi = data_lines(rivinro)
+            kentat = rivi.Split(";")
+            If UBound(kentat) >= 19 Then
+                save_01 = kentat(19)
+                save_02 = kentat(11)
                 save_03 = ""
-                save_06 = save_conted(3)
-                save_09 = save_conted(5)
-                save_10 = save_conted(7)
+                save_06 = kentat(3)
+                save_09 = kentat(5)
+                save_10 = kentat(7)
                 save_07 = ""
-                pop_euro1 = fe_yleisVal(save_conted(9))
-                pop_euro2 = fe_yleisVal(save_conted(10))
+                pop_euro1 = fe_yleisVal(kentat(9))
+                pop_euro2 = fe_yleisVal(kentat(10))
                 ' Column 9 is the debit and column 10 the credit amount of the account in column
                 ' 2; the amount is not made absolute here.
                 If pop_euro1 > 0 Then
-                    txt90r = save_conted(2)
-                    txt720r = "****"
+                    deb = kentat(2)
+                    kred = "****"
                     pop_euro = pop_euro1
                 Else
-                    txt90r = "****"
-                    txt720r = save_conted(2)
+                    deb = "****"
+                    kred = kentat(2)
                     pop_euro = pop_euro2
                 End If
                 save_euro = (pop_euro.ToString("###########0.00"))
                 save_euro = Summana(save_euro)
-                grd.Rows.Add({save_01, save_02, save_03, save_06, save_09, save_10, save_07, txt90r, txt720r, save_euro})
+                grd.Rows.Add({save_01, save_02, save_03, save_06, save_09, save_10, save_07, deb, kred, save_euro})
             End If
         Next
     End Sub
@@ -442,7 +441,7 @@ Partial Public Class frmVerkkotiliote
         'Nordea-pankin yrityksen tapahtumat, excelissä.
         Dim rft_content As String
         Dim rft_rivit() As String
-        Dim rft_tx As String, rft_seli As String, rft_alaiset As String, rft_euro As String
+        Dim rft_tx As String, rft_seli As String, rft_tili As String, rft_euro As String
         Dim rft_pvm As String, rft_vastatili As String
         Dim kursori As Integer
 
@@ -483,10 +482,10 @@ Partial Public Class frmVerkkotiliote
                             End If
                             rft_tx = ""
                             If fe_numero(rft_euro) < 0 Then
-                                rft_alaiset = "????"
+                                rft_tili = "????"
                                 rft_vastatili = txtTili.Text
                             Else
-                                rft_alaiset = txtTili.Text
+                                rft_tili = txtTili.Text
                                 rft_vastatili = "????"
                             End If
                             Dim rft_eurof As Double = Math.Abs(fe_yleisVal(rft_euro))
@@ -502,7 +501,7 @@ Partial Public Class frmVerkkotiliote
                                     rft_tx = ""
                                 End If
                             End If
-                            grd.Rows.Add({txtTosno.Text, rft_pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, rft_seli, rft_tx, rft_alaiset, rft_vastatili, rft_euro})
+                            grd.Rows.Add({txtTosno.Text, rft_pvm, txtLaji.Text, txtKustP.Text, txtLsno.Text, rft_seli, rft_tx, rft_tili, rft_vastatili, rft_euro})
                         End If
                     End If
                 End If
@@ -518,12 +517,12 @@ Partial Public Class frmVerkkotiliote
         Dim nc_siirto = ""
         Dim nc_euro As String
         Dim aineisto As String = Me.txtLahdeAineisto.Text
-        Dim eholli As Integer
+        Dim paikka As Integer
 
         'Alustukset kuntoon
         Dim nc_päivämäärä As String
         Dim nc_code1 As String, nc_code2 As String, nc_code3 As String
-        Dim nc_cf1 As String, nc_vastatilinumero As String, nc_vastatiliselite As String
+        Dim nc_selite As String, nc_vastatilinumero As String, nc_vastatiliselite As String
         Dim nc_excelPaiv As String
 
         aineisto = aineisto.Replace(Chr(13), Chr(10))
@@ -537,9 +536,9 @@ Partial Public Class frmVerkkotiliote
                 ' The text after the last "-" of a "Kausi:" line becomes the date for every
                 ' following row until the next such line.
                 If row.Substring(0, 6) = "Kausi:" Then
-                    eholli = fe_CposR(row, "-")
-                    If eholli > 0 Then
-                        nc_päivämäärä = Trim(row.Substring(eholli + 1))   'TOIMII
+                    paikka = fe_CposR(row, "-")
+                    If paikka > 0 Then
+                        nc_päivämäärä = Trim(row.Substring(paikka + 1))   'TOIMII
                     End If
                 End If
                 ' Only rows whose first four characters survive Str unchanged count as account
@@ -547,22 +546,22 @@ Partial Public Class frmVerkkotiliote
                 If Trim(Str(fe_yleisVal(row.Substring(0, 4)))) = row.Substring(0, 4) Then
 
                     nc_code1 = row.Substring(0, 4)
-                    nc_cf1 = row.Substring(4)
+                    nc_selite = row.Substring(4)
                     ' The description is cut up to and including the first "%", or else the first
                     ' ")". InStr is 1-based, so its result serves as the length.
-                    If InStr(nc_cf1, "%") > 0 Then
-                        eholli = InStr(nc_cf1, "%")
-                    ElseIf InStr(nc_cf1, ")") > 0 Then
-                        eholli = InStr(nc_cf1, ")")
+                    If InStr(nc_selite, "%") > 0 Then
+                        paikka = InStr(nc_selite, "%")
+                    ElseIf InStr(nc_selite, ")") > 0 Then
+                        paikka = InStr(nc_selite, ")")
                     Else
-                        eholli = Len(nc_cf1)
+                        paikka = Len(nc_selite)
                     End If
-                    nc_cf1 = nc_cf1.Substring(0, eholli)
+                    nc_selite = nc_selite.Substring(0, paikka)
                     ' The amount is whatever follows the last "e" once the row's final character
                     ' is dropped.
                     nc_euro = row.Substring(0, Len(row) - 1)
-                    eholli = fe_CposR(nc_euro, "e")
-                    nc_euro = nc_euro.Substring(eholli + 1)
+                    paikka = fe_CposR(nc_euro, "e")
+                    nc_euro = nc_euro.Substring(paikka + 1)
                     nc_euro = Summana(nc_euro)
                     ' A negative amount puts the account in debit and the receivables account, or
                     ' "****" when that box is blank, in credit, and the amount is made positive. A
@@ -583,7 +582,7 @@ Partial Public Class frmVerkkotiliote
                             nc_code2 = "****"
                         End If
                     End If
-                    grd.Rows.Add({txtTosno.Text, nc_päivämäärä, nc_code3, nc_vastatiliselite, nc_vastatilinumero, nc_cf1, nc_excelPaiv, nc_code2, nc_code1, nc_euro})
+                    grd.Rows.Add({txtTosno.Text, nc_päivämäärä, nc_code3, nc_vastatiliselite, nc_vastatilinumero, nc_selite, nc_excelPaiv, nc_code2, nc_code1, nc_euro})
                 End If
             End If
         Next

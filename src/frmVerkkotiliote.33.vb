@@ -28,7 +28,7 @@ Partial Public Class frmVerkkotiliote
                 If s.Substring(4, 1) = " " And Len(Trim(s.Substring(0, 4))) = 4 Then
 
 
-                    Dim layyy = s.Substring(0, 4)
+                    Dim laskunro = s.Substring(0, 4)
 
                     Dim laspvm = s.Substring(5, 10)
                     i = fe_cposr(laspvm, ".")
@@ -36,7 +36,7 @@ Partial Public Class frmVerkkotiliote
 
                     ' The date window began at index 5 and kept i + 4 characters, so the text
                     ' starts at index i + 9, right after the kept date.
-                    Dim tekstisekalaisuus = s.Substring(i + 5 + 4, Len(s) - (i + 5 + 4))
+                    Dim selite = s.Substring(i + 5 + 4, Len(s) - (i + 5 + 4))
                     i = fe_cposr(s, ")")
 
                     Dim summaa = s.Substring(i + 1, Len(s) - i - 1)
@@ -45,16 +45,16 @@ Partial Public Class frmVerkkotiliote
                     Dim tiliakohden As String
                     Dim otsikko2 As String
 
-                    i = InStr(tekstisekalaisuus, summaa)
+                    i = InStr(selite, summaa)
                     ' InStr is 1-based, so i + Len(summaa) - 1 is the 0-based index just past the
                     ' first occurrence of the amount in the text. At least six characters must
                     ' follow it, and four must remain after Trim, or Substring throws.
-                    Dim tiliarvio = tekstisekalaisuus.Substring(i + Len(summaa) - 1, 6) ' pidempi, tulkitaan enintään 6 merkkiä
+                    Dim tiliarvio = selite.Substring(i + Len(summaa) - 1, 6) ' pidempi, tulkitaan enintään 6 merkkiä
                     tiliarvio = Trim(tiliarvio)
                     tiliarvio = tiliarvio.Substring(0, 4)
 
                     ' Cuts the text just before the occurrence of the amount.
-                    tekstisekalaisuus = tekstisekalaisuus.Substring(0, i - 1)
+                    selite = selite.Substring(0, i - 1)
 
                     Dim summa As String = summaa.Substring(0, Len(summaa) - 2)
                     summa = SisainenTrim(summa)
@@ -90,7 +90,7 @@ Partial Public Class frmVerkkotiliote
                     End If
 
 
-                    grd.Rows.Add(txtTosno.Text, laspvm, tiliakohden, otsikko2, layyy, tekstisekalaisuus, summaa, tiliarvio, etmp2, summa)
+                    grd.Rows.Add(txtTosno.Text, laspvm, tiliakohden, otsikko2, laskunro, selite, summaa, tiliarvio, etmp2, summa)
 
                 End If
             End If
@@ -123,14 +123,14 @@ Partial Public Class frmVerkkotiliote
         Dim tunnistus As String
         Dim apvm As String
         Dim laskunumero As String
-        Dim sumttt As String
+        Dim ekaSana As String
         Dim verollinen As String
         Dim verollinensumma As String
         Dim verollinentili As String
         Dim verovahennyskelpoinenProsT As String
         Dim apu As String
         Dim verollinenyht As Double
-        Dim apsumma As String
+        Dim laskupvm As String
         Dim Arvioid As String
 
         verollinenyht = 0
@@ -141,37 +141,37 @@ Partial Public Class frmVerkkotiliote
             Dim marvioid As String
             Dim tositetunniste As String
 
-            Dim APal As Boolean = True
+            Dim onLaskurivi As Boolean = True
 
             marvioid = ""
 
-            sumttt = fe_etsiSana(s, 1, " ")
-            apsumma = fe_etsiSana(s, 2, " ")
+            ekaSana = fe_etsiSana(s, 1, " ")
+            laskupvm = fe_etsiSana(s, 2, " ")
 
             ' A second word over 11 characters has something attached after the date. It is cut to
             ' i + 4 characters, with i from fe_cposr on ".", and only when i is positive.
-            If Len(apsumma) > 11 Then
-                i = fe_cposr(apsumma, ".")
-                marvioid = apsumma.Substring(i + 3, Len(apsumma) - i - 4)
-                If i > 0 Then apsumma = apsumma.Substring(0, i + 4) 'ainutkertainen summa pois  !!! 6 merkit blokki
+            If Len(laskupvm) > 11 Then
+                i = fe_cposr(laskupvm, ".")
+                marvioid = laskupvm.Substring(i + 3, Len(laskupvm) - i - 4)
+                If i > 0 Then laskupvm = laskupvm.Substring(0, i + 4) 'ainutkertainen summa pois  !!! 6 merkit blokki
             End If
 
             ' A row is an invoice line only if three things hold: the second word contains a dot,
             ' it passes onkoPaivamaaraMuotoa, and the row is over 10 characters long and ends with
             ' " e".
-            If InStr(apsumma, ".") = 0 Then APal = False
+            If InStr(laskupvm, ".") = 0 Then onLaskurivi = False
 
-            If onkoPaivamaaraMuotoa(apsumma) = False Then APal = False
+            If onkoPaivamaaraMuotoa(laskupvm) = False Then onLaskurivi = False
 
             If Len(s) > 10 Then
                 If s.Substring(Len(s) - 2, 2) <> " e" Then
-                    APal = False
+                    onLaskurivi = False
                 End If
             Else
-                APal = False
+                onLaskurivi = False
             End If
 
-            If APal = True Then
+            If onLaskurivi = True Then
                 apu = s
 
                 ' Drops the first two space-separated words; the 1-based InStr result used with
@@ -205,7 +205,7 @@ Partial Public Class frmVerkkotiliote
                     verollinentili = "****"
                 End If
 
-                grd.Rows.Add(txtTosno.Text, apsumma, tunnistus, laskunumero, sumttt, apu, apvm, verollinentili, tositetunniste, verollinensumma)
+                grd.Rows.Add(txtTosno.Text, laskupvm, tunnistus, laskunumero, ekaSana, apu, apvm, verollinentili, tositetunniste, verollinensumma)
 
             End If
         Next
@@ -281,7 +281,6 @@ Seuraava:
 
         Dim reskontratositenumero As String
         Dim apvm As String
-        Dim apuajanjakso() As String
         Dim riv = txtLahdeAineisto.Text
         riv = riv.Replace(vbCr, vbLf)
         riv = riv.Replace(vbLf & vbLf, vbLf)
@@ -309,22 +308,20 @@ Seuraava:
             ' first apostrophe are tab-separated, and at least five are needed.
             If no > 0 And rivit(i).StartsWith("No ") = False Then ' ykkörivi erotettu tabilla
                 s = rivit(i).Substring(no)
-                Dim satu() As String = s.Split(vbTab)
-                If UBound(satu) >= 4 Then
+                Dim kentat() As String = s.Split(vbTab)
+                If UBound(kentat) >= 4 Then
 
-                    apvm = satu(0)
+                    apvm = kentat(0)
 
 
                     ' The first field holds day and month as four digits, and the year comes from
                     ' txtVuosi, e.g. "0401" with 2010 gives "04.01.2010".
-                    apuajanjakso = New String() {apvm.Substring(0, 2), ".", apvm.Substring(2, 2), ".", txtVuosi.Text}
-
-                    apvm = String.Concat(apuajanjakso)
+                    apvm = apvm.Substring(0, 2) & "." & apvm.Substring(2, 2) & "." & txtVuosi.Text
 
 
-                    reskontratositenumero = satu(1).Trim
+                    reskontratositenumero = kentat(1).Trim
 
-                    alkuperainensummaa = satu(4).Trim
+                    alkuperainensummaa = kentat(4).Trim
                     Summa = fe_yleisVal(alkuperainensummaa)
 
                     i = i - 0 + 1
@@ -484,7 +481,6 @@ Seuraava:
 
         Dim s As String
         Dim apvm As String
-        Dim apuajanjakso() As String
         Dim Summa, valuutta As Double
         Dim alkuperainensummaa As String
         Dim kirjaustili, kohdistusti As String
@@ -492,7 +488,7 @@ Seuraava:
         Dim kpale As Integer
         Dim kpl As Integer
 
-        Dim nymm() As String
+        Dim osat() As String
         Dim Nimike, Nimi As String
 
 
@@ -546,24 +542,22 @@ Seuraava:
             no = InStr(rivit(i), "'")
             If ykkonen = True Then
                 s = rivit(i).Substring(no)
-                Dim satu() As String = s.Split(vbTab)
+                Dim kentat() As String = s.Split(vbTab)
 
 
-                If UBound(satu) >= 4 Then
+                If UBound(kentat) >= 4 Then
 
-                    apvm = satu(0)
-
-
-                    apuajanjakso = New String() {apvm.Substring(0, 2), ".", apvm.Substring(2, 2), ".", txtVuosi.Text}
-
-                    apvm = String.Concat(apuajanjakso)
+                    apvm = kentat(0)
 
 
-                    reskontratositenumero = satu(1).Trim
-                    nymm = reskontratositenumero.Split("/")
-                    reskontratositenumero = nymm(0).Trim
+                    apvm = apvm.Substring(0, 2) & "." & apvm.Substring(2, 2) & "." & txtVuosi.Text
 
-                    alkuperainensummaa = satu(4).Trim
+
+                    reskontratositenumero = kentat(1).Trim
+                    osat = reskontratositenumero.Split("/")
+                    reskontratositenumero = osat(0).Trim
+
+                    alkuperainensummaa = kentat(4).Trim
                     Summa = fe_yleisVal(alkuperainensummaa)
 
 
@@ -633,8 +627,8 @@ Seuraava:
 
                         If valuutta <> 0 Then
                             reskontratositenumero = stu(2).Trim
-                            nymm = reskontratositenumero.Split("/")
-                            reskontratositenumero = nymm(0).Trim
+                            osat = reskontratositenumero.Split("/")
+                            reskontratositenumero = osat(0).Trim
                             If valuutta < 0 Then
                                 kohdistusti = "****"
                                 kirjaustili = Nimi
@@ -661,8 +655,8 @@ Seuraava:
                                 Do While rivit(i).Contains("'") = True And rivit(i).StartsWith("No ") = True
                                     stu = rivit(i).Split(vbTab)
                                     reskontratositenumero = stu(2).Trim
-                                    nymm = reskontratositenumero.Split("/")
-                                    reskontratositenumero = nymm(0).Trim
+                                    osat = reskontratositenumero.Split("/")
+                                    reskontratositenumero = osat(0).Trim
                                     Nimi = stu(4).Trim.Substring(1)
 
                                     Nimike = stu(5).Trim

@@ -4,59 +4,59 @@ Module yhteiset
     ''' Turns "17 September 2017" into "17.9.2017". An unrecognised month word gives "".
     ''' </summary>
     Public Function fe_september(rivi As Object) As String
-        Dim kuvitus As String
+        Dim tulos As String
         Dim kk As Object
         Dim vv, pp As String
         kk = fe_etsiSana(rivi, 2, " ")
 
         Select Case kk
             Case "January"
-                kuvitus = "1"
+                tulos = "1"
 
             Case "February"
-                kuvitus = "2"
+                tulos = "2"
 
             Case "March"
-                kuvitus = "3"
+                tulos = "3"
 
             Case "April"
-                kuvitus = "4"
+                tulos = "4"
 
             Case "May"
-                kuvitus = "5"
+                tulos = "5"
 
             Case "June"
-                kuvitus = "6"
+                tulos = "6"
 
             Case "July"
-                kuvitus = "7"
+                tulos = "7"
 
             Case "August"
-                kuvitus = "8"
+                tulos = "8"
 
             Case "September"
-                kuvitus = "9"
+                tulos = "9"
 
             Case "October"
-                kuvitus = "10"
+                tulos = "10"
 
             Case "November"
-                kuvitus = "11"
+                tulos = "11"
 
             Case "December"
-                kuvitus = "12"
+                tulos = "12"
 
             Case Else
-                kuvitus = ""
+                tulos = ""
         End Select
 
-        If kuvitus <> "" Then
+        If tulos <> "" Then
             pp = fe_etsiSana(rivi, 1, " ")
             vv = fe_etsiSana(rivi, 3, " ")
-            kuvitus = pp & "." & kuvitus & "." & vv
+            tulos = pp & "." & tulos & "." & vv
         End If
 
-        Return kuvitus
+        Return tulos
 
     End Function
 
@@ -187,21 +187,21 @@ Module yhteiset
     ''' so "abcdef" with 3 and 10 gives "cdef". A pos beyond the length gives "".
     ''' </summary>
     Public Function fe_mid(ByVal teksti As String, ByVal pos As Integer, ByVal pituus2 As Integer) As String
-        Dim desiti As String
+        Dim tulos As String
         Dim pituus As Integer
-        desiti = ""
+        tulos = ""
         pituus = pituus2
         If pituus = -1 Then
             pituus = Len(teksti)
         End If
         If pos > Len(teksti) Then
-            Return desiti
+            Return tulos
         End If
         If Len(teksti) - pos < pituus Then
             pituus = Len(teksti) - pos + 1
         End If
-        desiti = teksti.Substring((pos - 1), pituus)
-        Return desiti
+        tulos = teksti.Substring((pos - 1), pituus)
+        Return tulos
     End Function
     ''' <summary>
     ''' A reference is valid when, with spaces removed, it is all digits and its last digit equals
@@ -511,16 +511,16 @@ virhe:
     ''' never ends.
     ''' </summary>
     Public Function fe_KorvaaMerkki(teksti As String, merkki As String, uusimerkki As String) As String
-        Dim taakse As String
+        Dim tulos As String
         Dim ekamerkki As Long
-        taakse = teksti
+        tulos = teksti
         Do
-            ekamerkki = InStr(taakse, merkki)
+            ekamerkki = InStr(tulos, merkki)
             If ekamerkki > 0 Then
-                taakse = Microsoft.VisualBasic.Left(taakse, ekamerkki - 1) & uusimerkki & Microsoft.VisualBasic.Mid(taakse, ekamerkki + Len(merkki))
+                tulos = Microsoft.VisualBasic.Left(tulos, ekamerkki - 1) & uusimerkki & Microsoft.VisualBasic.Mid(tulos, ekamerkki + Len(merkki))
             End If
         Loop Until ekamerkki = 0
-        Return taakse
+        Return tulos
     End Function
     Public Function SisainenTrim(teksti As String) As String
         Dim lask As Integer
