@@ -1,4 +1,0 @@
-Partial Class frmVerkkotiliote
-    Inherits System.Windows.Forms.Form
-
-End Class
